@@ -1,0 +1,51 @@
+Partial Class Form4
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Label4 As Label
+    Friend WithEvents Timer1 As Timer
+    Friend WithEvents Label1 As Label
+    Friend WithEvents Label2 As Label
+    Friend WithEvents MenuStrip1 As MenuStrip
+    Friend WithEvents ToolStripMenuItem1 As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem2 As ToolStripMenuItem
+    Friend WithEvents ΠρόσθεταToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ΒοήθειαToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ΠερίToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem4 As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem5 As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem6 As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem7 As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem8 As ToolStripMenuItem
+    Friend WithEvents Panel1 As Panel
+    Friend WithEvents Button1 As Button
+    Friend WithEvents Button4 As Button
+    Friend WithEvents ImageList1 As ImageList
+    Friend WithEvents Button3 As Button
+    Friend WithEvents ΒίντεοToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ΑναλόγίαToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem10 As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem11 As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem12 As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem13 As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem14 As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem15 As ToolStripMenuItem
+    Friend WithEvents ΑποκοπήToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem16 As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem17 As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem18 As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem19 As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem20 As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem21 As ToolStripMenuItem
+    Friend WithEvents Label3 As Label
+    Friend WithEvents NoneToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents Button7 As Button
+    Friend WithEvents OpenFileDialog1 As OpenFileDialog
+    Friend WithEvents TextBox3 As TextBox
+    Friend WithEvents TextBox4 As TextBox
+    Friend WithEvents ΆνοιγμαΒίντεοToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ΉχοςToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ΣυσκευήΕξόδουΤωνWindowsToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ContextMenuStrip11 As ContextMenuStrip
+    Friend WithEvents FullScToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents EmfaToolStripMenuItem As ToolStripMenuItem
+End Class

@@ -1,0 +1,50 @@
+Partial Class MusicPlayer
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents MenuStrip1 As MenuStrip
+    Friend WithEvents ColorSlider1 As CSlider.ColorSlider
+    Friend WithEvents ColorSlider2 As CSlider.ColorSlider
+    Friend WithEvents ColorSlider3 As CSlider.ColorSlider
+    Friend WithEvents Button5 As Button
+    Friend WithEvents Button6 As Button
+    Friend WithEvents Button7 As Button
+    Friend WithEvents Button8 As Button
+    Friend WithEvents Label2 As Label
+    Friend WithEvents Label1 As Label
+    Friend WithEvents pictureBoxTop As PictureBox
+    Friend WithEvents VerticalBar As PictureBox
+    Friend WithEvents VerticalBar2 As PictureBox
+    Friend WithEvents pictureBoxTop2 As PictureBox
+    Friend WithEvents PictureBox1 As PictureBox
+    Friend WithEvents Button1 As Button
+    Friend WithEvents SliderMic As CSlider.ColorSlider
+    Friend WithEvents LblTime As Label
+    Friend WithEvents PictureBox2 As PictureBox
+    Friend WithEvents Label3 As Label
+    Friend WithEvents Label4 As Label
+    Friend WithEvents PictureBox3 As PictureBox
+    Friend WithEvents LblTime2 As Label
+    Friend WithEvents PlaybackOutput As ToolStripMenuItem
+    Friend WithEvents HeadphonesOutput As ToolStripMenuItem
+    Friend WithEvents MicrophoneInput As ToolStripMenuItem
+    Friend WithEvents Label5 As Label
+    Friend WithEvents ToolTip1 As ToolTip
+    Friend WithEvents OnTopWin As ToolStripMenuItem
+    Friend WithEvents OnTop As ToolStripMenuItem
+    Friend WithEvents PitchA As CSlider.ColorSlider
+    Friend WithEvents PitchB As CSlider.ColorSlider
+    Friend WithEvents Button2 As Button
+    Friend WithEvents Button3 As Button
+    Friend WithEvents ImageList1 As ImageList
+    Friend WithEvents BtnClose As Button
+    Friend WithEvents BtnMinimize As Button
+    Friend WithEvents Ico1 As ToolStripMenuItem
+    Friend WithEvents SimplyMixer As ToolStripMenuItem
+    Friend WithEvents Label7 As Label
+    Friend WithEvents Label8 As Label
+    Friend WithEvents PictureBox5 As PictureBox
+    Friend WithEvents Label9 As Label
+    Friend WithEvents LBpm2 As Label
+    Friend WithEvents LBpm1 As Label
+    Friend WithEvents Label11 As Label
+End Class

@@ -1,0 +1,53 @@
+Partial Class MusicPlayer
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Button10 As Button
+    Friend WithEvents Button11 As Button
+    Friend WithEvents MasterPeakL As PictureBox
+    Friend WithEvents MasterPeakR As PictureBox
+    Friend WithEvents Label12 As Label
+    Friend WithEvents Label13 As Label
+    Friend WithEvents AutoMix2 As Button
+    Friend WithEvents AutoSync As CheckBox
+    Friend WithEvents AutoMixMode As Label
+    Friend WithEvents Loop1 As Button
+    Friend WithEvents StartA As Button
+    Friend WithEvents EndA As Button
+    Friend WithEvents EndB As Button
+    Friend WithEvents StartB As Button
+    Friend WithEvents Loop2 As Button
+    Friend WithEvents AutoMix1 As Button
+    Friend WithEvents SetTool As ToolStripMenuItem
+    Friend WithEvents AutoBeat As CheckBox
+    Friend WithEvents LabelA1 As Label
+    Friend WithEvents LabelA2 As Label
+    Friend WithEvents LabelA4 As Label
+    Friend WithEvents LabelA3 As Label
+    Friend WithEvents LabelB4 As Label
+    Friend WithEvents LabelB3 As Label
+    Friend WithEvents LabelB2 As Label
+    Friend WithEvents LabelB1 As Label
+    Friend WithEvents AX2 As Label
+    Friend WithEvents Adia2 As Label
+    Friend WithEvents Bdia2 As Label
+    Friend WithEvents BX2 As Label
+    Friend WithEvents Label14 As Label
+    Friend WithEvents Label15 As Label
+    Friend WithEvents APitch As CSlider.ColorSlider
+    Friend WithEvents Label16 As Label
+    Friend WithEvents Label17 As Label
+    Friend WithEvents BPitch As CSlider.ColorSlider
+    Friend WithEvents Button12 As Button
+    Friend WithEvents Button13 As Button
+    Friend WithEvents PictureBox4 As PictureBox
+    Friend WithEvents Button14 As Button
+    Friend WithEvents Button15 As Button
+    Friend WithEvents Button16 As Button
+    Friend WithEvents Button17 As Button
+    Friend WithEvents Panel1 As Panel
+    Friend WithEvents Panel2 As Panel
+    Friend WithEvents SplitContainer1 As SplitContainer
+    Friend WithEvents SplitContainer2 As SplitContainer
+    Friend WithEvents TreeView1 As TreeView
+    Friend WithEvents ListView1 As ListView
+End Class

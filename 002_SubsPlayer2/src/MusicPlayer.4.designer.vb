@@ -1,0 +1,52 @@
+Partial Class MusicPlayer
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents ListView2 As ListView
+    Friend WithEvents ContextMenuStrip1 As ContextMenuStrip
+    Friend WithEvents AddToPlaylistTool As ToolStripMenuItem
+    Friend WithEvents Play1Tool As ToolStripMenuItem
+    Friend WithEvents Play2Tool As ToolStripMenuItem
+    Friend WithEvents ContextMenuStrip2 As ContextMenuStrip
+    Friend WithEvents PlayDeckA As ToolStripMenuItem
+    Friend WithEvents PlayDeckB As ToolStripMenuItem
+    Friend WithEvents DetectBpmTool As ToolStripMenuItem
+    Friend WithEvents DetectKeyTool As ToolStripMenuItem
+    Friend WithEvents BpmX2Tool As ToolStripMenuItem
+    Friend WithEvents Bpmdia2Tool As ToolStripMenuItem
+    Friend WithEvents SetTimeZoneTool As ToolStripMenuItem
+    Friend WithEvents RemoveFromPlaylist As ToolStripMenuItem
+    Friend WithEvents NumericUpDown1 As NumericUpDown
+    Friend WithEvents Label18 As Label
+    Friend WithEvents NumericUpDown2 As NumericUpDown
+    Friend WithEvents NumericUpDown3 As NumericUpDown
+    Friend WithEvents NumericUpDown4 As NumericUpDown
+    Friend WithEvents Label6 As Label
+    Friend WithEvents Label10 As Label
+    Friend WithEvents Zone1Tool As ToolStripMenuItem
+    Friend WithEvents Zone2Tool As ToolStripMenuItem
+    Friend WithEvents Zone3Tool As ToolStripMenuItem
+    Friend WithEvents Zone4Tool As ToolStripMenuItem
+    Friend WithEvents AutoMixModeToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents NormalTool As ToolStripMenuItem
+    Friend WithEvents SpeedUpTool As ToolStripMenuItem
+    Friend WithEvents HardTool As ToolStripMenuItem
+    Friend WithEvents ImmediateTool As ToolStripMenuItem
+    Friend WithEvents Button18 As System.Windows.Forms.Button
+    Friend WithEvents Button19 As System.Windows.Forms.Button
+    Friend WithEvents Button20 As System.Windows.Forms.Button
+    Friend WithEvents SaveFileDialog1 As SaveFileDialog
+    Friend WithEvents OpenFileDialog1 As OpenFileDialog
+    Friend WithEvents ToolStripSeparator1 As ToolStripSeparator
+    Friend WithEvents ToolStripSeparator2 As ToolStripSeparator
+    Friend WithEvents ToolStripSeparator3 As ToolStripSeparator
+    Friend WithEvents ToolStripSeparator4 As ToolStripSeparator
+    Friend WithEvents ExtendTool As ToolStripMenuItem
+    Friend WithEvents KeyboardTool As ToolStripMenuItem
+    Friend WithEvents BackTool As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator5 As ToolStripSeparator
+    Friend WithEvents ToolStripSeparator6 As ToolStripSeparator
+    Friend WithEvents Label19 As Label
+    Friend WithEvents Label20 As Label
+    Friend WithEvents Label21 As Label
+    Friend WithEvents Label25 As Label
+End Class
