@@ -250,7 +250,7 @@ ErrorHandler:
             If StrPth.Contains("\SubsPlayerVideo") Then
                 ' Only the top-level subfolders are deleted, with all their contents. Files
                 ' directly inside the selected folder stay.
-                For Each dir In My.Computer.FileSystem.GetDirectories(StrPth, FileIO.SearchOption.SearchTopLevelOnly, "*")
+                For Each dir As String In My.Computer.FileSystem.GetDirectories(StrPth, FileIO.SearchOption.SearchTopLevelOnly, "*")
                     ' Before each folder is deleted, a newly created DirectorySecurity is written
                     ' to it, after an Everyone deny-FullControl rule is removed from that object.
                     ' A failure here leaves the handler, and folders already deleted stay deleted.

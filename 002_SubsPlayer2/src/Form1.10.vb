@@ -404,6 +404,32 @@ Partial Public Class Form1
         ToolStripMenuItem4_Click(sender, e)
     End Sub
 
+    Private Sub ToolStripMenuItem8_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItem8.Click
+        If ToolStripMenuItem8.Checked = False Then
+            If My.Settings.ExploDock = True Then Me.AddOwnedForm(Explorer1)
+            Explorer1.Show()
+            ToolStripMenuItem8.Checked = True
+            My.Settings.ExpolrerCheck = True
+            My.Settings.Save()
+        Else
+            Explorer1.Close()
+            ToolStripMenuItem8.Checked = False
+            My.Settings.ExpolrerCheck = False
+            My.Settings.Save()
+        End If
+    End Sub
+
+    Private Sub ToolStripMenuItem4_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItem4.Click
+        If ToolStripMenuItem4.Checked = False Then
+            Me.AddOwnedForm(Dialog1)
+            Dialog1.Show()
+            ToolStripMenuItem4.Checked = True
+        Else
+            Dialog1.Close()
+            ToolStripMenuItem4.Checked = False
+        End If
+    End Sub
+
     Private Sub Button9_MouseEnter(sender As System.Object, e As System.EventArgs) Handles Button9.MouseEnter
         Button9.ImageIndex = 13
     End Sub
