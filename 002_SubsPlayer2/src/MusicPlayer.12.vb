@@ -25,48 +25,59 @@ Imports System.EventArgs
 Partial Public Class MusicPlayer
     Inherits Form
 
-    Public Async Sub DrawWaveform(mp3Path As String, extpicture As Integer)
-        Dim bmpA As New Bitmap(305, 30)
-        ' Any path other than SongA is treated as deck B.
-        If mp3Path = SongA Then
-            ButA_Close()
-            _extwaveformBitmapA = Nothing
-            _waveformBitmap = Nothing
-            pictureBoxTop.Image = Nothing
-            PictureBox4.Image = Nothing
-        Else
-            ButB_Close()
-            _waveformBitmap2 = Nothing 'png
-            _extwaveformBitmap2B = Nothing
-            pictureBoxTop2.Image = Nothing
-            PictureBox5.Image = Nothing
+    ''' <summary>
+    ''' Builds deck A's chain on _soundOutA: decoder at 48030 Hz, the equalizer GetEqualiserA makes,
+    ''' the SoundTouch source _pitchShifterA, and the notification stream that feeds the meters and
+    ''' the beat detection (OnSingleBlockRead). Button5_Click builds the headphone chain itself.
+    ''' </summary>
+    Private Sub InitializeDeckA()
+        GetEqualiserA(SongA)
+        notificationStream = New CSCore.Streams.SingleBlockNotificationStream(_equalizerA.AppendSource(Function(x) New SoundTouchSampleSource(x), _pitchShifterA))
+        AddHandler notificationStream.SingleBlockRead, AddressOf OnSingleBlockRead
+        _soundOutA.Initialize(notificationStream.ToWaveSource())
+    End Sub
+
+    ''' <summary>
+    ''' Plain start: deck A's output and, if there is one, its headphone output.
+    ''' </summary>
+    Private Sub StartDeckA()
+        _soundOutA.Play()
+        If _soundOutAH IsNot Nothing Then _soundOutAH.Play()
+    End Sub
+
+    ''' <summary>
+    ''' AutoBeat: while deck B plays, deck A waits for deck B's next detected beat (at most 2 s) and
+    ''' starts on it; with deck B silent it starts at once.
+    ''' </summary>
+    Private Sub StartDeckAAutoBeat()
+        If _soundOutB IsNot Nothing AndAlso _soundOutB.PlaybackState = PlaybackState.Playing Then
+            Dim beat As Integer = beatIndexB
+            Dim waitBeat As Stopwatch = Stopwatch.StartNew()
+            While beat = beatIndexB AndAlso waitBeat.ElapsedMilliseconds < 2000
+                Threading.Thread.Sleep(1)
+            End While
         End If
-        Dim Mp3 As New Uri(mp3Path)
-        Await Task.Run(
-Sub()
-    Dim header = New Byte() {66, 77, 102, 2, 0, 0, 0, 0, 0, 0, 70, 0, 0, 0, 40, 0, 0, 0, CByte(305 And 255), CByte((305 >> 8) And 255), 0, 0,
-    CByte(30 And 255), CByte((30 >> 8) And 255), 0, 0, 1, 0, 24, 0}
-    Dim headerok As Boolean = False
-    Dim blue As Single = 0.0F
-    Dim green As Single = 0.0F
-    Dim red As Single = 0.0F
-    Dim cachePath As String
-    If mp3Path = SongA Then
-        ' When extpicture is 1 the cache goes to the temp folder; otherwise it uses the song's own
-        ' path.
-        If extpicture = 1 Then
-            cachePath = Path.GetTempPath()
+        StartDeckA()
+    End Sub
+
+    ''' <summary>
+    ''' Deck B plays: deck A starts on its beat and TimerA_Tick keeps the two beats together.
+    ''' </summary>
+    Private Sub StartDeckAWithBeatSync()
+        Program.MixAB = True
+        StartDeckAAutoBeat()
+    End Sub
+
+    ''' <summary>
+    ''' Deck B plays in Immediate mode: AutoMix1_Click starts deck A and hands over from deck B.
+    ''' Otherwise deck A simply starts.
+    ''' </summary>
+    Private Sub StartDeckAWithAutoMix()
+        If _soundOutB.PlaybackState = PlaybackState.Playing Then
+            Me.Invoke(Sub() AutoMix1_Click(Me, EventArgs.Empty))
         Else
-            cachePath = SongA
+            StartDeckA()
         End If
-    Else
-        If extpicture = 1 Then
-            cachePath = Path.GetTempPath()
-        Else
-            cachePath = SongB
-        End If
-    End If
-End Sub)
     End Sub
 
     Private Async Sub Button5_Click(sender As Object, e As EventArgs) Handles Button5.Click

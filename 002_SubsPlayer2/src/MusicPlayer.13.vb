@@ -1,4 +1,5 @@
 Imports System.Threading
+Imports CSCore
 Imports CSCore.CoreAudioAPI
 Imports CSCore.SoundOut
 
@@ -115,14 +116,8 @@ Partial Public Class MusicPlayer
 
                 Await Task.Run(
                 Sub()
-                    ' These two sources are replaced by the main load below; the headphone output
-                    ' keeps its own decoder through Initialize.
-                    _sampleSourceB = CSCore.Codecs.CodecFactory.Instance.GetCodec(songUriB).ToSampleSource().ToWaveSource(16).ToSampleSource()
-                    _sampleSourceLoopB = CSCore.Codecs.CodecFactory.Instance.GetCodec(songUriB).ToSampleSource().ToWaveSource(16).ToSampleSource()
-                    _soundOutBH.Initialize(_sampleSourceLoopB.ToWaveSource(16))
-                    ' The shifter is built after Initialize because it needs the output's sample
-                    ' rate.
-                    _pitchShifterBH = New DspLib.PitchShifter(_soundOutBH.WaveFormat.SampleRate)
+                    ' The headphone chain has its own SoundTouch source, as deck A's does.
+                    _soundOutBH.Initialize(CSCore.Codecs.CodecFactory.Instance.GetCodec(songUriB).ChangeSampleRate(48030).ToSampleSource().AppendSource(Function(x) New SoundTouchWrapper.SoundTouchSampleSource(x), _pitchShifterBH).ToWaveSource())
 
                 End Sub)
 
@@ -133,15 +128,11 @@ Partial Public Class MusicPlayer
             Await Task.Run(
         Sub()
             'Init soundout
-            _sampleSourceB = CSCore.Codecs.CodecFactory.Instance.GetCodec(New Uri(SongB)).ToSampleSource().ToWaveSource(16).ToSampleSource()
-            ' The cue source is the same object as _sampleSourceB, not a second decoder.
-            _sampleSourseBCue = _sampleSourceB
-            _sampleSourceLoopB = CSCore.Codecs.CodecFactory.Instance.GetCodec(New Uri(SongB)).ToSampleSource().ToWaveSource(16).ToSampleSource()
-
-            ' As with headphones, the pitch shifter below must wait for Initialize to get the
-            ' sample rate.
-            _soundOutB.Initialize(_sampleSourceLoopB.ToWaveSource(16))
-            _pitchShifterB = New DspLib.PitchShifter(_soundOutB.WaveFormat.SampleRate)
+            ' The same chain as deck A's (InitializeDeckA): equalizer, SoundTouch, notification stream.
+            GetEqualiserB(SongB)
+            notificationStream2 = New CSCore.Streams.SingleBlockNotificationStream(_equalizerB.AppendSource(Function(x) New SoundTouchWrapper.SoundTouchSampleSource(x), _pitchShifterB))
+            AddHandler notificationStream2.SingleBlockRead, AddressOf OnSingleBlockRead2
+            _soundOutB.Initialize(notificationStream2.ToWaveSource())
         End Sub)
 
             _pitchShifterB.Tempo = TempoB

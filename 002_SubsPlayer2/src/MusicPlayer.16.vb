@@ -239,4 +239,13 @@ Partial Public Class MusicPlayer
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Runs on the UI thread after a ListView1 load: the list is usable again (BackTool_Click
+    ''' waits for this).
+    ''' </summary>
+    Private Sub LoadStars()
+        ListView1.Enabled = True
+        ListView1.Cursor = Cursors.Default
+    End Sub
+
 End Class

@@ -65,7 +65,7 @@ Partial Public Class MusicPlayer
                 Dim tagA As TagLib.File = TagLib.File.Create(StorB, ReadStyle.Average)
                 If tagA.Tag.Pictures.Length >= 1 Then
                     Dim pictureDataA As Byte() = tagA.Tag.Pictures(0).Data.Data
-                    Label2.Image = Image.FromStream(New System.IO.MemoryStream(pictureDataA)).GetThumbnailImage(120, 120, Nothing, Nothing)
+                    Label2.Image = Drawing.Image.FromStream(New System.IO.MemoryStream(pictureDataA)).GetThumbnailImage(120, 120, Nothing, Nothing)
                 Else
                     Dim bmp4 As New Bitmap(My.Resources.smixer_win2, New Size(110, 70))
                     Label2.Image = bmp4
@@ -143,7 +143,7 @@ Partial Public Class MusicPlayer
                 Dim tagA As TagLib.File = TagLib.File.Create(StorA, ReadStyle.Average)
                 If tagA.Tag.Pictures.Length >= 1 Then
                     Dim pictureDataA As Byte() = tagA.Tag.Pictures(0).Data.Data
-                    Label1.Image = Image.FromStream(New System.IO.MemoryStream(pictureDataA)).GetThumbnailImage(120, 120, Nothing, Nothing)
+                    Label1.Image = Drawing.Image.FromStream(New System.IO.MemoryStream(pictureDataA)).GetThumbnailImage(120, 120, Nothing, Nothing)
                 Else
                     Dim bmp4 As New Bitmap(My.Resources.smixer_win2, New Size(110, 70))
                     Label1.Image = bmp4
@@ -260,7 +260,7 @@ Partial Public Class MusicPlayer
                 Dim tagA As TagLib.File = TagLib.File.Create(StorB, ReadStyle.Average)
                 If tagA.Tag.Pictures.Length >= 1 Then
                     Dim pictureDataA As Byte() = tagA.Tag.Pictures(0).Data.Data
-                    Label2.Image = Image.FromStream(New System.IO.MemoryStream(pictureDataA)).GetThumbnailImage(120, 120, Nothing, Nothing)
+                    Label2.Image = Drawing.Image.FromStream(New System.IO.MemoryStream(pictureDataA)).GetThumbnailImage(120, 120, Nothing, Nothing)
                 Else
                     Dim bmp4 As New Bitmap(My.Resources.smixer_win2, New Size(110, 70))
                     Label2.Image = bmp4

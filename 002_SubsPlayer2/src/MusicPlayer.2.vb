@@ -11,8 +11,8 @@ Partial Public Class MusicPlayer
     ''' A Windows Forms timer raises Tick on the UI thread, so its handler may touch controls
     ''' directly but blocks the window while it runs.
     ''' </summary>
-    Private Property _renderTimerA As New System.Windows.Forms.Timer()
-    Private Property _renderTimerB As New System.Windows.Forms.Timer()
+    Private WithEvents _renderTimerA As New System.Windows.Forms.Timer()
+    Private WithEvents _renderTimerB As New System.Windows.Forms.Timer()
     Private lastValue As Integer = 0
     Private lastValueL As Integer = 0
     Private lastValueR As Integer = 0
@@ -108,16 +108,16 @@ Partial Public Class MusicPlayer
     Private levelPercentR2 As Integer = -60
     Private ColCountB As Integer = 0
     Private ReadOnly _timerMic As New System.Windows.Forms.Timer
-    Private Property TimerMixA As New System.Windows.Forms.Timer
-    Private Property TimerMixB As New System.Windows.Forms.Timer
-    Private Property longPressTimer As System.Windows.Forms.Timer = New System.Windows.Forms.Timer()
+    Private WithEvents TimerMixA As New System.Windows.Forms.Timer
+    Private WithEvents TimerMixB As New System.Windows.Forms.Timer
+    Private WithEvents longPressTimer As System.Windows.Forms.Timer = New System.Windows.Forms.Timer()
     Private isLongPress As Boolean = False 'Flag to track if it is a long press
-    Private Property longPressTimer1 As System.Windows.Forms.Timer = New System.Windows.Forms.Timer()
+    Private WithEvents longPressTimer1 As System.Windows.Forms.Timer = New System.Windows.Forms.Timer()
     Private isLongPress1 As Boolean = False 'Flag to track if it is a long press
 
     Private PreviusPathFind As String = ""
     Private CurrentPathFind As String = ""
-    Private Property lvToolTip As New System.Windows.Forms.ToolTip()
+    Private WithEvents lvToolTip As New System.Windows.Forms.ToolTip()
 
     Private ZX As Integer = 0
     Private ZX1 As Integer = 0

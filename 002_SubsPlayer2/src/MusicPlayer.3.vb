@@ -384,6 +384,22 @@ Partial Public Class MusicPlayer
 
     End Sub
 
+    ''' <summary>
+    ''' readThread's loop: pulling the mic's samples through notificationSourceMic raises
+    ''' OnVolumeRead for each of them; the samples themselves are dropped. It ends when the thread
+    ''' is aborted or the capture is disposed.
+    ''' </summary>
+    Private Sub NotificationThread()
+        Thread.CurrentThread.IsBackground = True
+        Dim buffer(notificationSourceMic.WaveFormat.Channels * 480 - 1) As Single
+        Try
+            While True
+                If notificationSourceMic.Read(buffer, 0, buffer.Length) = 0 Then Thread.Sleep(10)
+            End While
+        Catch
+        End Try
+    End Sub
+
     Private Sub OnVolumeRead(sender As Object, e As SingleBlockReadEventArgs)
         Dim level As Single = Math.Max(Math.Abs(e.Left), Math.Abs(e.Right))
         ' Peak hold with decay: a louder block sets the meter at once, and a quieter one lets it

@@ -200,7 +200,6 @@ Partial Public Class MusicPlayer
 #Region "Navigatie"
 
 
-    Private WithEvents _renderTimerA As System.Windows.Forms.Timer
 
     Private Sub StartRenderA()
         ' Calling this repeatedly leaves a running timer as it is.
@@ -229,7 +228,6 @@ Partial Public Class MusicPlayer
     End Sub
 
 
-    Private WithEvents _renderTimerB As System.Windows.Forms.Timer
 
     Private Sub StartRenderB()
         If _renderTimerB.Enabled = False Then

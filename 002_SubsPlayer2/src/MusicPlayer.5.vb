@@ -16,8 +16,6 @@ Partial Public Class MusicPlayer
 
     Private Const DWMWA_WINDOW_CORNER_PREFERENCE As Integer = 33
 
-    Private WithEvents TimerMixA As System.Windows.Forms.Timer
-    Private WithEvents TimerMixB As System.Windows.Forms.Timer
 
     ''' <summary>
     ''' Deck A tick: meters, beat loop, progress bar, automix trigger and end-of-track handling. The

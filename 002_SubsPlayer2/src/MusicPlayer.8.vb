@@ -6,8 +6,6 @@ Imports CSCore.SoundOut
 Partial Public Class MusicPlayer
     Inherits System.Windows.Forms.Form
 
-    Private WithEvents longPressTimer As Timer
-    Private WithEvents longPressTimer1 As Timer
 
     ' FileExplorer
 
@@ -387,7 +385,6 @@ Partial Public Class MusicPlayer
     End Function
 
     ' ToolTips
-    Private WithEvents lvToolTip As ToolTip
 
     Private Sub ListView_MouseMove(List As ListView, sender As Object, e As MouseEventArgs)
         Dim item As ListViewItem = List.GetItemAt(e.X, e.Y)
