@@ -146,6 +146,21 @@ ErrorHandler:
         End If
     End Sub
 
+    ''' <summary>
+    ''' The fixed aspect ratios: the clicked item alone is checked (the source ratio too is
+    ''' unchecked) and its ratio is set; plays and resizes apply the checked one again.
+    ''' "Ελεύθερη" (15) fits the picture to the video area.
+    ''' </summary>
+    Private Sub ToolStripMenuItem10_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem10.Click, ToolStripMenuItem11.Click, ToolStripMenuItem12.Click, ToolStripMenuItem13.Click, ToolStripMenuItem14.Click, ToolStripMenuItem15.Click
+        Dim items() As ToolStripMenuItem = {ToolStripMenuItem10, ToolStripMenuItem11, ToolStripMenuItem12, ToolStripMenuItem13, ToolStripMenuItem14, ToolStripMenuItem15}
+        Dim ratios() As String = {"16:9", "16:10", "4:3", "5:4", "14:10", VlcControl1.Width & ":" & VlcControl1.Height}
+        For i As Integer = 0 To items.Length - 1
+            items(i).Checked = items(i) Is sender
+            If items(i) Is sender Then VlcControl1.Video.AspectRatio = ratios(i)
+        Next
+        FormatpigiToolStripMenuItem.Checked = False
+    End Sub
+
     Private Sub GProCodeToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GProCodeToolStripMenuItem.Click
         Me.AddOwnedForm(FormGPro)
         FormGPro.Show()
@@ -165,6 +180,18 @@ ErrorHandler:
 
     Private Sub ToolStripMenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem1.DropDownOpening
         ToolStripMenuItem3.Image = My.Resources.CloseExit
+    End Sub
+
+    ''' <summary>
+    ''' File > Open: always through the file dialog, as Button5 opens it.
+    ''' </summary>
+    Private Sub ToolStripMenuItem2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem2.Click
+        TextBox4.Text = ""
+        Button5_Click_1(sender, e)
+    End Sub
+
+    Private Sub ToolStripMenuItem3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem3.Click
+        Me.Close()
     End Sub
 
     Private Sub AutomaticToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AutomaticToolStripMenuItem.Click
@@ -226,6 +253,26 @@ ErrorHandler:
         VlcText.Left = Me.Left + Me.Width - 210 : VlcText.Top = Me.Top + 80
         VlcText.BringToFront()
         Timer5.Start()
+    End Sub
+
+    ''' <summary>
+    ''' Keys, as on the second screen (Form4): Ctrl+N normal speed, Ctrl+B slower, Ctrl+M faster,
+    ''' Space play/pause.
+    ''' </summary>
+    Private Sub Form1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
+        If e.Control AndAlso e.KeyCode = Keys.N Then
+            ZeroToolStripMenuItem_Click(sender, e)
+            e.Handled = True
+        ElseIf e.Control AndAlso e.KeyCode = Keys.B Then
+            MinusToolStripMenuItem_Click(sender, e)
+            e.Handled = True
+        ElseIf e.Control AndAlso e.KeyCode = Keys.M Then
+            PlusToolStripMenuItem_Click(sender, e)
+            e.Handled = True
+        ElseIf e.KeyCode = Keys.Space Then
+            VlcControl1_MouseClick(sender, Nothing)
+            e.Handled = True
+        End If
     End Sub
 
     Private Sub ActivateUsbStickToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ActivateUsbStickToolStripMenuItem.Click
@@ -380,6 +427,36 @@ ErrorHandler:
             ' "Maximized".
             If Me.Tag.ToString <> "Maximized" And Explorer1.Tag.ToString <> "Maximized" Then CheckIfInForeground(Explorer1)
         End If
+    End Sub
+
+    ''' <summary>
+    ''' Docked companions follow a move the user makes (this window active), as on the second
+    ''' screen: Explorer1 2 px to the right, FormList 2 px below, the VlcText message inside. Not
+    ''' while this window or the companion is maximized.
+    ''' </summary>
+    Private Sub Form1_Move(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Move
+        If Form.ActiveForm IsNot Me OrElse CStr(Me.Tag) = "Maximized" Then Exit Sub
+        If Me.OwnedForms.OfType(Of Explorer1).Any AndAlso My.Settings.ExploDock AndAlso CStr(Explorer1.Tag) <> "Maximized" Then
+            Explorer1.Top = Me.Top
+            Explorer1.Left = Me.Left + Me.Width + 2
+        End If
+        If Me.OwnedForms.OfType(Of FormList).Any AndAlso FormList.WindowState <> FormWindowState.Maximized Then
+            FormList.Top = Me.Top + Me.Height + 2
+            FormList.Left = Me.Left
+        End If
+        If Application.OpenForms.OfType(Of VlcText).Any Then
+            VlcText.Left = Me.Left + Me.Width - 210
+            VlcText.Top = Me.Top + 80
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' At start the playlist and Subs Player Explorer open again if they were open at the last
+    ''' close (FormClosing records them), through their own menu items.
+    ''' </summary>
+    Private Sub Form1_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
+        If My.Settings.FormListCheck And Not ListToolStripMenuItem.Checked Then ListToolStripMenuItem_Click(sender, e)
+        If My.Settings.ExpolrerCheck And Not ToolStripMenuItem8.Checked Then ToolStripMenuItem8_Click(sender, e)
     End Sub
 
     Private Sub SimplyMixer_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SimplyMixer.Click

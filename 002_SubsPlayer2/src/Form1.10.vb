@@ -299,6 +299,59 @@ Partial Public Class Form1
     End Sub
 
     ''' <summary>
+    ''' Play/pause, as a click on the picture toggles it. With nothing loaded, the last file
+    ''' (TextBox5) is opened again, or the file dialog when there is none.
+    ''' </summary>
+    Private Sub Button1_Click(sender As System.Object, e As System.EventArgs) Handles Button1.Click
+        If _soundOut IsNot Nothing OrElse VlcControl1.GetCurrentMedia() IsNot Nothing Then
+            VlcControl1_MouseClick(sender, Nothing)
+        Else
+            TextBox4.Text = TextBox5.Text
+            Button5_Click_1(sender, e)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Stop: the sequence Timer2_Tick runs when nothing follows the last track. TextBox5 keeps
+    ''' the file, so Button1 plays it again from the start.
+    ''' </summary>
+    Private Sub Button3_Click(sender As System.Object, e As System.EventArgs) Handles Button3.Click
+        VlcControl1.Stop()
+        VlcControl1.ResetMedia()
+        If Tok1 IsNot Nothing Then Tok1.Cancel() : Tok1 = Nothing
+        If StreamVid10 IsNot Nothing Then StreamVid10.Dispose() : StreamVid10 = Nothing
+        If _soundOut IsNot Nothing Then
+            _soundOut.Stop() : _soundOut.Dispose() : _soundOut = Nothing
+            If _equalizer IsNot Nothing Then _equalizer.Dispose() : _equalizer = Nothing
+        End If
+        SubMenuItem.Enabled = False
+        Timer2.Stop()
+        TrackBar1.Value = 0
+        Label3.Text = ""
+        Label7.Text = ""
+        Button1.ImageIndex = 0
+        If Application.OpenForms().OfType(Of Form4).Any Then Form4.Button1.ImageIndex = 0
+        If Application.OpenForms().OfType(Of ControlBar).Any Then ControlBar.Button1.ImageIndex = 0
+    End Sub
+
+    ''' <summary>
+    ''' Mute/unmute. Image 10 (11 under the pointer) means muted. Unmuting gives back TrackBar2's
+    ''' volume and level image, as a move of TrackBar2 does.
+    ''' </summary>
+    Private Sub Button4_Click(sender As System.Object, e As System.EventArgs) Handles Button4.Click
+        If Button4.ImageIndex = 10 Or Button4.ImageIndex = 11 Then
+            VlcControl1.Audio.IsMute = False
+            TrackBar2_Scroll(sender, e)
+        Else
+            VlcControl1.Audio.IsMute = True
+            If _soundOut IsNot Nothing Then _soundOut.Volume = 0
+            Button4.ImageIndex = 10
+        End If
+        ' The pointer is still on the button, so the new image takes its hover version.
+        If Button4.ClientRectangle.Contains(Button4.PointToClient(Cursor.Position)) Then Button4_MouseEnter(sender, e)
+    End Sub
+
+    ''' <summary>
     ''' FormList is owned by this form, and its visibility is saved in FormListCheck.
     ''' </summary>
     Private Sub ListToolStripMenuItem_Click(sender As Object, e As System.EventArgs) Handles ListToolStripMenuItem.Click
@@ -638,6 +691,18 @@ Partial Public Class Form1
         End If
         Timer5.Stop()
         Timer5.Dispose()
+    End Sub
+
+    ''' <summary>
+    ''' Started when a video has begun to play. Once that play is over (ended or stopped), the
+    ''' USB-export message (Label1, shown for an export) is taken away and the timer stops.
+    ''' </summary>
+    Private Sub Timer1_Tick(sender As System.Object, e As System.EventArgs) Handles Timer1.Tick
+        Select Case VlcControl1.State.ToString
+            Case "Ended", "Stopped", "Error", "NothingSpecial"
+                Label1.Visible = False
+                Timer1.Stop()
+        End Select
     End Sub
 
     ''' <summary>

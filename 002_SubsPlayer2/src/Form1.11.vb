@@ -311,6 +311,32 @@ Partial Public Class Form1
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Help, as on the second screen (Form4): "Γιατί υπάρχει" and "Συχνές Ερωτήσεις" (Greek only)
+    ''' put their texts into Form2, "Άδεια" shows Form2 (the licence), "Περί" the about box.
+    ''' </summary>
+    Private Sub ToolStripMenuItem5_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ToolStripMenuItem5.Click
+        Me.AddOwnedForm(Form2)
+        Form2.Show()
+        Dim comments As String = "Πολλοί μεταφραστές έχουν σταματήσει να μεταφράζουν λόγω της αγανάκτησης που προκαλεί η καπήλευση των υποτίτλων τους από άτομα που αλλοιώνοντας τα credits παρουσίαζαν τους υπότιτλους ως δικούς τους." & vbCrLf & "Ο κόσμος δεν μάθαινε ποτέ ποια είναι η πηγή του υπότιτλου. Αγανάκτησης επειδή κάποιος κέρδιζε από τον δικό τους κόπο, ακόμα κι αν αυτό που εισέπραττε ήταν ασήμαντο." & ChrW(&H200B) & vbCrLf & "Δεν θέλουμε να μπούμε σε αντιπαράθεση με κανέναν και ο λόγος που ανοίξαμε το translatorsforum.example είναι η αγάπη μας για τη μετάφραση. Στο φόρουμ μας συγκεντρώνουμε υλικό από διάφορους μεταφραστές, ερασιτέχνες και επαγγελματίες, το οποίο θα είναι πάντα διαθέσιμο ΔΩΡΕΑΝ για όποιον θέλει να μάθει πόσο μαγικός είναι ο κόσμος του μεταφραστή." & vbCrLf & "Δεν θέλουμε να ανταγωνιστούμε κανέναν και αυτός είναι ο λόγος που δεν ανεβάζουμε υπότιτλους στο φόρουμ αυτό." & vbCrLf & "Όμως, είμαστε κι εμείς μεταφραστές και η αγανάκτηση -οργή πολλές φορές- απέναντι σε όποιον θέλησε να εκμεταλλευτεί ή εκμεταλλεύεται τη δουλειά μας, ξεχειλίζει και σε εμάς. Μπορεί να ανεχτήκαμε σιωπηλά όλα όσα συνέβαιναν λόγω της αγάπης μας για αυτό το χόμπι, αλλά τώρα είμαστε σε θέση να προστατεύσουμε το έργο μας." & vbCrLf & "Η κωδικοποίηση υποτίτλων και η αναπαραγωγή τους μόνο μέσω ειδικού player ΕΙΝΑΙ ΓΕΓΟΝΟΣ. Όπως προσφέρουμε κανόνες γραμματικής, κανόνες επιμέλειας και βοήθεια στη χρήση των μεταφραστικών προγραμμάτων, έτσι προσφέρουμε και τον player στη διάθεση όλων σας." & vbCrLf & "Όποια ομάδα ή μεταφραστής θελήσει λεπτομέρειες χρήσης της κωδικοποίησης, ας έρθει σε επαφή με τον @forumadmin" & vbCrLf & "Το φόρουμ θα έχει υποστηρικτικό ρόλο σε όποιον χρειαστεί βοήθεια στη χρήση, είτε είναι μεταφραστής είτε είναι τελικός χρήστης." & ChrW(&H200B)
+        Form2.TextBox1.Text = comments
+    End Sub
+
+    Private Sub ToolStripMenuItem6_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ToolStripMenuItem6.Click
+        Me.AddOwnedForm(Form2)
+        Form2.Show()
+        Dim comments As String = "Τι είναι;" & vbCrLf & "Ένας player αναπαραγωγής υποτίτλων." & vbCrLf & vbCrLf & "Αναπαράγει κανονικούς υπότιτλους;" & vbCrLf & "Ναι." & vbCrLf & vbCrLf & "Αναπαράγει κωδικοποιημένους υπότιτλους;" & vbCrLf & "Ναι." & vbCrLf & vbCrLf & "Είναι απαραίτητη η χρήση του για την αναπαραγωγή κωδικοποιημένων υποτίτλων;" & vbCrLf & "Ναι." & vbCrLf & vbCrLf & "Είναι επικίνδυνος για τον υπολογιστή;" & vbCrLf & "Όχι, έχει ελεγχθεί από την google και είναι virus free." & vbCrLf & vbCrLf & "Είναι παράνομο λογισμικό;" & vbCrLf & "Όχι, είναι μια απλή εφαρμογή αναπαραγωγής." & vbCrLf & vbCrLf & "'Παίζει' στην τηλεόραση;" & vbCrLf & "Ναι, αν συνδεθεί με υπολογιστή ή tv box με λειτουργικό windows ή μέσω του οικιακού δικτύου σε τηλεόραση Android. Όχι, απευθείας από usb stick ή σκληρό δίσκο." & vbCrLf & vbCrLf & "Πώς βλέπω;" & vbCrLf & "Ως συνήθως, βίντεο και υπότιτλος στον ίδιο φάκελο και με το ίδιο όνομα. Άνοιγμα μέσα από τον player." & vbCrLf & vbCrLf & "Ο κωδικοποιημένος υπότιτλος θα υποστηρίζεται διαρκώς από τον Subs Player;" & vbCrLf & "Ναι." & vbCrLf & vbCrLf & "Τι άλλα πλεονεκτήματα έχει;" & vbCrLf & "Μέσω του Subs Player Explorer μπορείς να δεις online επιλεγμένα βίντεο σε άριστη ποιότητα, χωρίς να κατεβάσεις τίποτα στον υπολογιστή σου. Επίσης, σου δίνονται link για να κατεβάσεις υπότιτλους και για να βρεις το βίντεο με ένα κλικ. Ακόμη, μπορείς να στριμάρεις εικόνα ή ήχο και μέσω του οικιακού δικτύου να δεις το αγαπημένο σου θέαμα ή να ακούσεις την αγαπημένη σου μουσική σε συσκευές android." & vbCrLf & vbCrLf
+        Form2.TextBox1.Text = comments
+    End Sub
+
+    Private Sub ToolStripMenuItem7_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ToolStripMenuItem7.Click
+        Form2.Show()
+    End Sub
+
+    Private Sub ΠερίToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ΠερίToolStripMenuItem.Click
+        AboutBox1.Show()
+    End Sub
+
 
     Private Sub SubMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) _
         Handles SubMenuItem.Click

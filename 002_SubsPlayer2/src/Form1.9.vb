@@ -167,6 +167,17 @@ Partial Public Class Form1
         NoneToolStripMenuItem.Checked = True
     End Sub
 
+    Private Sub ToolStripMenuItem16_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItem16.Click
+        VlcControl1.Video.CropGeometry = "16:9"
+        ToolStripMenuItem16.Checked = True
+        ToolStripMenuItem17.Checked = False
+        ToolStripMenuItem18.Checked = False
+        ToolStripMenuItem19.Checked = False
+        ToolStripMenuItem20.Checked = False
+        ToolStripMenuItem21.Checked = False
+        NoneToolStripMenuItem.Checked = False
+    End Sub
+
     Private Sub ToolStripMenuItem17_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItem17.Click
         VlcControl1.Video.CropGeometry = "16:10"
         ToolStripMenuItem16.Checked = False
