@@ -8,25 +8,25 @@ Partial Public Class Explorer1
     Friend WithEvents TreeView As TreeView
     Friend WithEvents ListView As ListView
 
-    Dim MgItEx1 As String
-    Dim MgItEx2 As String
-    Dim MgItEx3 As String
-    Dim MgItEx4 As String
-    Dim MgItEx5 As String
-    Dim MgItEx6 As String
-    Dim MgItEx7 As String
-    Dim MgItEx8 As String
-    Dim MgItEx9 As String
-    Dim TxtSearch As String
-    Dim TxtShow As String
-    Dim TxtMsgB1 As String
-    Dim TxtMsgB2 As String
-    Dim TxtMsgB3 As String
-    Dim TxtMsgB4 As String
-    Dim TxtMsgB5 As String
+    Dim MgItEx1 As String = "Λεπτομέρειες"
+    Dim MgItEx2 As String = "Μεγάλα Εικονίδια"
+    Dim MgItEx3 As String = "Λίστα"
+    Dim MgItEx4 As String = "Μουσική"
+    Dim MgItEx5 As String = "Διάφορα"
+    Dim MgItEx6 As String = "Ταινίες"
+    Dim MgItEx7 As String = "Σειρές"
+    Dim MgItEx8 As String = "Νέα"
+    Dim MgItEx9 As String = "Αγαπημένα"
+    Dim TxtSearch As String = "Αναζήτηση"
+    Dim TxtShow As String = "Υπόθεση:"
+    Dim TxtMsgB1 As String = "Επιλέξτε πρώτα έναν τίτλο."
+    Dim TxtMsgB2 As String = "Υπάρχει ήδη στα Αγαπημένα."
+    Dim TxtMsgB3 As String = "Δεν επιλέξατε τίποτα."
+    Dim TxtMsgB4 As String = "Τα Αγαπημένα δεν άλλαξαν."
+    Dim TxtMsgB5 As String = "Μόνο τίτλοι μπαίνουν στα Αγαπημένα."
     Dim TxtMsgB6 As String
-    Dim TxtMsgB25 As String
-    Dim TxtMsgB26 As String
+    Dim TxtMsgB25 As String = "Να ακυρωθεί η λήψη;"
+    Dim TxtMsgB26 As String = "Δεν γίνεται καμία λήψη."
     Dim OriginalLogo As Bitmap
     Private Const DWMWA_WINDOW_CORNER_PREFERENCE As Integer = 33
     Private Declare Function DwmSetWindowAttribute Lib "dwmapi.dll" (ByVal hWnd As IntPtr, ByVal dwAttribute As Integer, ByRef pvAttribute As Integer, ByVal cbAttribute As Integer) As Integer

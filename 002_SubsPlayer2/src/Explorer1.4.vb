@@ -9,9 +9,10 @@ Partial Public Class Explorer1
     Dim TreeTeSel As String
     Dim ListTeSel As String
     Dim ListTeSel1 As String
-    ReadOnly MgItEx4_1 As String
+    ReadOnly MgItEx4_1 As String = "Live TV"
     Private LastVideoWidth As Integer
     Private tempPathLogo As String
+    Private Declare Function GetActiveWindow Lib "user32" () As IntPtr
 
     Private Sub ListView_DoubleClick(sender As Object, e As EventArgs) Handles ListView.DoubleClick
 
@@ -343,10 +344,10 @@ Partial Public Class Explorer1
         End Try
     End Sub
 
-    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
-
-        Try
-            Dim serT As String = ListView.SelectedItems(0).SubItems(0).Text
+    ''' <summary>
+    ''' The paid-access check of Button1 and Button2 for the selected row; False when it refuses.
+    ''' </summary>
+    Private Function ProGateOK(serT As String) As Boolean
             ' A "*" in the name marks an item that needs paid access. "*!" items are checked
             ' against ProDate first, before the date window below.
             If serT.Contains("*") Then
@@ -371,12 +372,12 @@ Partial Public Class Explorer1
                         ' download with their own message.
                         If ProDate = #12/31/2000# Then
                             MsgBox(TxtMsgB20 & vbCrLf & TxtMsgB16 & vbCrLf & TxtMsgB19, , "Subs Player")
-                            Exit Sub
+                            Return False
                         ElseIf ProDate <= telD1 Then
                             MsgBox(TxtMsgB18 & vbCrLf & TxtMsgB9, , "Subs Player")
                             FormGPro.Label1.Text = TxtMsgB10 & vbCrLf & TxtMsgB11
                             FormGPro.Show()
-                            Exit Sub
+                            Return False
                         End If
                     End If
 
@@ -386,19 +387,27 @@ Partial Public Class Explorer1
                     If serT.Contains("*") And CDate(Format(telD1, "Short Date")) < DateAdd("d", ProCountDate + 1, Format(arxD1, "Short Date")) Then
                         If ProDate = #12/31/2000# Then
                             MsgBox(TxtMsgB20 & vbCrLf & TxtMsgB16 & vbCrLf & TxtMsgB22 & DateAdd("d", ProCountDate, Format(arxD1, "Short Date")), , "Subs Player")
-                            Exit Sub
+                            Return False
                         ElseIf ProDate <= telD1 Then
                             MsgBox(TxtMsgB18 & vbCrLf & TxtMsgB9 & vbCrLf & TxtMsgB22 & DateAdd("d", ProCountDate, Format(arxD1, "Short Date")), , "Subs Player")
                             FormGPro.Label1.Text = TxtMsgB10 & vbCrLf & TxtMsgB11
                             FormGPro.Show()
-                            Exit Sub
+                            Return False
                         End If
                     End If
                 Catch
                     MsgBox("Pro activation Error.", , "Subs Player")
-                    Exit Sub
+                    Return False
                 End Try
             End If
+            Return True
+    End Function
+
+    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
+
+        Try
+            Dim serT As String = ListView.SelectedItems(0).SubItems(0).Text
+            If Not ProGateOK(serT) Then Exit Sub
 
             Dim SrtL As String = ListView.SelectedItems(0).SubItems(1).Text
             ' Rewrites the direct-content host to the main host and moves "dl=1" to the end of the
@@ -468,6 +477,50 @@ Partial Public Class Explorer1
             Button1.Enabled = False
         Catch
             MsgBox("link Error.", , "Subs Player")
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Plays the selected entry's link (column 2) in the player after Button1's paid-access check.
+    ''' A ".sbpl" list in column 3 fills the playlist with its "name^source" lines, the sources made
+    ''' as Button9 makes them, and plays the first.
+    ''' </summary>
+    Private Async Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
+        Try
+            Dim serT As String = ListView.SelectedItems(0).SubItems(0).Text
+            Dim url As String = ListView.SelectedItems(0).SubItems(2).Text
+            Dim listUrl As String = ListView.SelectedItems(0).SubItems(3).Text
+            If url.Length <= 3 Then MsgBox("link error.", , "Subs Player") : Exit Sub
+            If Not ProGateOK(serT) Then Exit Sub
+            Dim first As String = url.Replace("raw=0", "dl=1").Replace("raw=1", "dl=1").Replace("dl=0", "dl=1")
+            If listUrl.Contains(".sbpl") Then
+                Dim cts As New System.Threading.CancellationTokenSource()
+                Dim lines As String() = (Await GetHttpString(listUrl, cts)).Replace(vbCr, "").Split(Chr(10))
+                If Not Application.OpenForms.OfType(Of FormList).Any Then Form1.Button8_Click(sender, e)
+                FormList.ListView1.Items.Clear()
+                first = ""
+                For Each line As String In lines
+                    If line.Contains("^") Then
+                        Dim src As String = line.Split("^")(1)
+                        src = If(src.Contains("*"), src.Split("*")(1).Replace("raw=0", "dl=1").Replace("raw=1", "dl=1").Replace("dl=0", "dl=1"), url & line.Split("^")(0))
+                        Dim row As ListViewItem = FormList.ListView1.Items.Add(CStr(FormList.ListView1.Items.Count + 1))
+                        row.SubItems.AddRange({line.Split("^")(0), src, "", ""})
+                        If first = "" Then first = src : row.ForeColor = Color.Blue
+                    End If
+                Next
+                If first = "" Then MsgBox("link error.", , "Subs Player") : Exit Sub
+            End If
+            Form1.TextBox4.Text = ""
+            Form1.TextBox4.Text = first
+            Form1.Button5_Click_1(sender, e)
+            ' Form1 clears iptv when it opens a file; a live stream keeps the seek bar still.
+            Dim ext As String = first.ToLower
+            If ext.Contains(".m3u8") Or ext.EndsWith(".ts") Or ext.EndsWith(".2ts") Or ext.EndsWith(".mpd") Then iptv = True
+            Me.Text = "Subs Player Explorer - " & serT
+            LabelTitle.Text = Me.Text
+            Button2.Enabled = False
+        Catch
+            MsgBox("link error.", , "Subs Player")
         End Try
     End Sub
 

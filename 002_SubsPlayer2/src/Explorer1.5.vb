@@ -248,7 +248,7 @@ Partial Public Class Explorer1
                     Dim Uri = "https://www.themoviedb.org/search" & ASA2 & "query=" & Filmimdb
                     ' The request blocks the UI thread for at most 3 seconds. A timeout or any
                     ' network error is caught below and opens the site home page instead.
-                    Dim river1 As New Http.HttpClient With {.Timeout = TimeSpan.FromMilliseconds(3000)}
+                    Dim river1 As New HttpClient With {.Timeout = TimeSpan.FromMilliseconds(3000)}
                     Dim reader1 = river1.GetStreamAsync(Uri).Result
                     Dim f01 As New StreamReader(reader1)
                     ASA = f01.ReadToEnd()

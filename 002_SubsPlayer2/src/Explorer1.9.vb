@@ -3,6 +3,7 @@ Imports System.Threading
 
 Partial Public Class Explorer1
     Inherits System.Windows.Forms.Form
+    Dim IO As Integer
 
     ''' <summary>
     ''' Runs on both mouse clicks and key releases, so arrow-key navigation through the list
