@@ -21,6 +21,7 @@ namespace SoundTouchWrapper
         private readonly float[] _outputBuffer;
 
         private bool _disposed;
+        private bool _flushed;
         private readonly int _channels;
         private readonly int _sampleRate;
         /// <summary>
@@ -116,12 +117,12 @@ namespace SoundTouchWrapper
                 // Read from source
                 int sourceRead = _source.Read(_inputBuffer, 0, _inputBuffer.Length);
 
-                // At end of source the engine is flushed so its buffered tail comes out; the loop
-                // ends once a flush yields nothing.
+                // At end of source the engine is flushed once, as each flush pads with silence;
+                // the loop ends once its buffered tail has been drained.
                 if (sourceRead == 0)
                 {
                     // End of source - Flush
-                    _soundTouch.Flush();
+                    if (!_flushed) { _soundTouch.Flush(); _flushed = true; }
                     _outputBufferLen = (int)_soundTouch.ReceiveSamples(_outputBuffer, (uint)_outputBuffer.Length);
                     _outputBufferPos = 0;
 
@@ -174,6 +175,7 @@ namespace SoundTouchWrapper
                 if (!_source.CanSeek) throw new InvalidOperationException("Source is not seekable.");
                 _source.Position = value;
                 _soundTouch.Clear();
+                _flushed = false;
             }
         }
 
