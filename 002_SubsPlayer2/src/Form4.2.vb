@@ -137,6 +137,28 @@ Partial Public Class Form4
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Aspect ratio (10-15) and crop (none, 16-21): the same item of Form1 is clicked, so Form1
+    ''' sets the ratio and its own check marks (which it applies again on resize and saves), and
+    ''' this menu copies those marks.
+    ''' </summary>
+    Private Sub ToolStripMenuItem10_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItem10.Click, ToolStripMenuItem11.Click, ToolStripMenuItem12.Click, ToolStripMenuItem13.Click, ToolStripMenuItem14.Click, ToolStripMenuItem15.Click,
+            NoneToolStripMenuItem.Click, ToolStripMenuItem16.Click, ToolStripMenuItem17.Click, ToolStripMenuItem18.Click, ToolStripMenuItem19.Click, ToolStripMenuItem20.Click, ToolStripMenuItem21.Click
+        Dim items() As ToolStripMenuItem = {ToolStripMenuItem10, ToolStripMenuItem11, ToolStripMenuItem12, ToolStripMenuItem13, ToolStripMenuItem14, ToolStripMenuItem15,
+            NoneToolStripMenuItem, ToolStripMenuItem16, ToolStripMenuItem17, ToolStripMenuItem18, ToolStripMenuItem19, ToolStripMenuItem20, ToolStripMenuItem21}
+        Dim twins() As ToolStripMenuItem = {Form1.ToolStripMenuItem10, Form1.ToolStripMenuItem11, Form1.ToolStripMenuItem12, Form1.ToolStripMenuItem13, Form1.ToolStripMenuItem14, Form1.ToolStripMenuItem15,
+            Form1.NoneToolStripMenuItem, Form1.ToolStripMenuItem16, Form1.ToolStripMenuItem17, Form1.ToolStripMenuItem18, Form1.ToolStripMenuItem19, Form1.ToolStripMenuItem20, Form1.ToolStripMenuItem21}
+        twins(Array.IndexOf(items, sender)).PerformClick()
+        For i As Integer = 0 To items.Length - 1
+            items(i).Checked = twins(i).Checked
+        Next
+    End Sub
+
+    Private Sub ΣυσκευήΕξόδουΤωνWindowsToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ΣυσκευήΕξόδουΤωνWindowsToolStripMenuItem.Click
+        Me.AddOwnedForm(Form5)
+        Form5.Show()
+    End Sub
+
     Private Sub ΠερίToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ΠερίToolStripMenuItem.Click
         AboutBox1.Show()
     End Sub

@@ -316,6 +316,51 @@ Partial Public Class Form4
         End If
     End Sub
 
+    ''' <summary>
+    ''' Play/pause through Form1's Button1, which toggles Form1's player; this button then shows
+    ''' Form1's image (0 play, 1 pause; 2/3 under the pointer). With nothing loaded, the file is
+    ''' chosen here, as Button7 does.
+    ''' </summary>
+    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
+        If _soundOut Is Nothing AndAlso Form1.VlcControl1.GetCurrentMedia() Is Nothing Then
+            ButtonOpen_Click(sender, e)
+            Exit Sub
+        End If
+        InvokeOnClick(Form1.Button1, e)
+        Button1.ImageIndex = Form1.Button1.ImageIndex Mod 2
+        If Button1.ClientRectangle.Contains(Button1.PointToClient(Cursor.Position)) Then Button1_MouseEnter(sender, e)
+        Timer1.Start()
+    End Sub
+
+    ''' <summary>
+    ''' Stop through Form1's Button3 (which also sets this window's play image); the seek bar and
+    ''' times here follow at once.
+    ''' </summary>
+    Private Sub Button3_Click(sender As Object, e As EventArgs) Handles Button3.Click
+        InvokeOnClick(Form1.Button3, e)
+        Timer1_Tick(sender, e)
+    End Sub
+
+    ''' <summary>
+    ''' Mute/unmute through Form1's Button4, whose image holds the mute state; this button then
+    ''' shows the same state.
+    ''' </summary>
+    Private Sub Button4_Click(sender As Object, e As EventArgs) Handles Button4.Click
+        InvokeOnClick(Form1.Button4, e)
+        MirrorVolumeImage()
+    End Sub
+
+    ''' <summary>
+    ''' Form1's volume images 10 (muted) and 4/5/6 (by volume; 11/7/8/9 under the pointer) are
+    ''' 5 and 4/9/10 here, and 13/16/17/18 while the pointer is on Button4.
+    ''' </summary>
+    Private Sub MirrorVolumeImage()
+        Dim i As Integer = Array.IndexOf({10, 4, 5, 6, 11, 7, 8, 9}, Form1.Button4.ImageIndex) Mod 4
+        If i < 0 Then Exit Sub
+        Button4.ImageIndex = {5, 4, 9, 10}(i)
+        If Button4.ClientRectangle.Contains(Button4.PointToClient(Cursor.Position)) Then Button4_MouseEnter(Button4, EventArgs.Empty)
+    End Sub
+
     Private Sub MenuToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles MenuToolStripMenuItem.Click
         Button5_Click(sender, e)
 

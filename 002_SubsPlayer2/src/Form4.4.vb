@@ -202,6 +202,39 @@ Partial Public Class Form4
             End If
         End If
     End Sub
+
+    ''' <summary>
+    ''' Each second this window follows Form1's player, whose Timer2 keeps Form1's seek bar (in
+    ''' seconds) and times: the seek bar (left alone while it has the focus, as a drag needs it),
+    ''' "elapsed  - remaining / total", the play/pause image and the volume.
+    ''' </summary>
+    Private Sub Timer1_Tick(sender As Object, e As EventArgs) Handles Timer1.Tick
+        TrackBar1.Maximum = Form1.TrackBar1.Maximum
+        If Not TrackBar1.Focused Then TrackBar1.Value = Form1.TrackBar1.Value
+        Label3.Text = Form1.Label7.Text & "  " & Form1.Label3.Text
+        Dim playing As Boolean = If(_soundOut IsNot Nothing, _soundOut.PlaybackState = PlaybackState.Playing, Form1.VlcControl1.IsPlaying)
+        Button1.ImageIndex = If(playing, 1, 0) + If(Button1.ImageIndex > 1, 2, 0)
+        TrackBar2.Value = Form1.TrackBar2.Value
+        MirrorVolumeImage()
+    End Sub
+
+    ''' <summary>
+    ''' Volume, as Form1's TrackBar2 sets it (0-125; a value above 0 clears the mute), on
+    ''' Form1's slider and player; the images follow the bands 0, 1-40, 41-80, 81-125.
+    ''' </summary>
+    Private Sub TrackBar2_Scroll(sender As Object, e As EventArgs) Handles TrackBar2.Scroll
+        ToolTip1.SetToolTip(TrackBar2, CStr(TrackBar2.Value))
+        Form1.TrackBar2.Value = TrackBar2.Value
+        If _soundOut IsNot Nothing Then
+            _soundOut.Volume = TrackBar2.Value / 125
+        Else
+            Form1.VlcControl1.Audio.Volume = Convert.ToInt32(TrackBar2.Value)
+        End If
+        Dim band As Integer = Math.Min(3, (TrackBar2.Value + 39) \ 40)
+        If band > 0 Then Form1.VlcControl1.Audio.IsMute = False
+        Form1.Button4.ImageIndex = {10, 4, 5, 6}(band)
+        Button4.ImageIndex = {5, 4, 9, 10}(band)
+    End Sub
     Private Sub Form4_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
         Try
             ' Ctrl+N resets the speed to 1x, Ctrl+B lowers it by 0.1 and Ctrl+M raises it by 0.1.

@@ -230,7 +230,7 @@ Partial Class Form4
         '
         Me.ToolStripMenuItem14.Name = "ToolStripMenuItem14"
         Me.ToolStripMenuItem14.Size = New System.Drawing.Size(136, 24)
-        Me.ToolStripMenuItem14.Text = "2.21:1"
+        Me.ToolStripMenuItem14.Text = "14:10"
         '
         'ΑποκοπήToolStripMenuItem
         '
