@@ -668,4 +668,9 @@ Partial Public Class Form1
             My.Settings.Save()
         End If
     End Sub
+    ''' <summary>Form5 sets the Windows default output device, as Form4's twin item opens it.</summary>
+    Private Sub DefaultToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles DefaultToolStripMenuItem.Click
+        Me.AddOwnedForm(Form5)
+        Form5.Show()
+    End Sub
 End Class

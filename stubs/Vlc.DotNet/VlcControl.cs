@@ -104,6 +104,10 @@ namespace Vlc.DotNet.Forms
         void Load(string where, FromType type, string[] options)
         {
             _ = Player;
+            // The program writes Windows paths ("...\Temp\Mpouki\..."); MONO_IOMAP maps them for its own file
+            // calls, and here for the subtitle file libvlc opens.
+            if (Path.DirectorySeparatorChar == '/')
+                options = Array.ConvertAll(options, o => o.StartsWith(":sub-file=") ? o.Replace('\\', '/') : o);
             using (var media = new Media(libVlc, where, type, options)) player.Media = media;
         }
 
