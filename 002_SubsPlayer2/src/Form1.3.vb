@@ -79,7 +79,7 @@ Partial Public Class Form1
 
                 ' This match is case-sensitive, so ".M3U" falls through to the video branch.
                 If Str_DirWithout = ".m3u" Then
-                    Dim pos As Integer = InStrRev(TextBox4.Text, "\")
+                    Dim pos As Integer = Math.Max(InStrRev(TextBox4.Text, "\"), InStrRev(TextBox4.Text, "/")) ' Mono gives "/" paths
                     Dim Filename As String = Mid(TextBox4.Text, pos + 1, pos2 - pos - 1)
                     Dim Pigi As String = IO.File.ReadAllText((TextBox4.Text), System.Text.Encoding.UTF8)
 

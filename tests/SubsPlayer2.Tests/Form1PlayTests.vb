@@ -1,0 +1,114 @@
+Imports Subs_Player_2
+Imports Sets = Subs_Player_2.My.MySettings
+
+''' <summary>
+''' Issue 8, Form1's jobs 1-3 (open and play; transport and resume; sound), through Form1's own
+''' handlers on media the tests make with ffmpeg, then the rules they rest on.
+''' </summary>
+Public Class Form1PlayTests
+
+    Private Shared ReadOnly Dir As String = Path.Combine(Path.GetTempPath(), "subsplayer2-play")
+
+    ''' <summary>Makes a test file with ffmpeg once; the arguments come before the output name.</summary>
+    Private Shared Function Media(name As String, args As String) As String
+        Directory.CreateDirectory(Dir)
+        Dim file = Path.Combine(Dir, name)
+        If Not IO.File.Exists(file) Then
+            Using p = Process.Start(New ProcessStartInfo("ffmpeg", "-loglevel error -y " & args & " """ & file & """") With {.UseShellExecute = False})
+                p.WaitForExit()
+            End Using
+        End If
+        Return file
+    End Function
+
+    Private Shared Function Video(name As String) As String
+        Return Media(name, "-f lavfi -i testsrc=size=320x240:rate=25 -f lavfi -i sine=frequency=440 -t 20 -c:v libx264 -pix_fmt yuv420p -c:a aac -shortest")
+    End Function
+
+    Private Shared Function Until(condition As Func(Of Boolean), Optional seconds As Double = 10) As Boolean
+        Dim limit = Date.Now.AddSeconds(seconds)
+        Do Until condition() OrElse Date.Now > limit
+            Pump(50)
+        Loop
+        Return condition()
+    End Function
+
+    ''' <summary>Answers the dialog's next showing with a path, as a user types it and presses Open.</summary>
+    Private Shared Sub AnswerFileDialog(dialog As FileDialog, file As String)
+        Dim field = Function(name As String) GetType(FileDialog).GetField(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(dialog)
+        Dim t As New Timer With {.Interval = 100}
+        AddHandler t.Tick,
+            Sub()
+                If Not CType(field("form"), Form).Visible Then Exit Sub
+                t.Stop()
+                CType(field("fileNameComboBox"), ComboBox).Text = file
+                CType(field("openSaveButton"), Button).PerformClick()
+            End Sub
+        t.Start()
+    End Sub
+
+    Private Shared Sub Handler(f As Form1, name As String, e As EventArgs)
+        f.GetType().GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {f, e})
+    End Sub
+
+    ''' <summary>Stops whatever a test left playing, with Form1's stop button.</summary>
+    Private Shared Function Fresh() As Form1
+        Dim f = MainForm()
+        f.Button3.PerformClick()
+        Messages.Clear()
+        Sets.Default.EqOn = False
+        Return f
+    End Function
+
+    <Fact>
+    Public Sub Job1_OpensVideoWithEncodedSubtitleMusicAndIptvList()
+        Dim f = Fresh()
+        ' A subtitle the program's own encoder (File menu) writes: its first line carries a marquee.
+        Directory.CreateDirectory(Dir)
+        Dim srt = Path.Combine(Dir, "film.srt")
+        Dim cues = Enumerable.Range(1, 120).Select(Function(i) $"{i}{vbCrLf}00:00:{i Mod 60:00},000 --> 00:00:{i Mod 60:00},900{vbCrLf}Γραμμή υπότιτλου αριθμός {i}{vbCrLf}")
+        IO.File.WriteAllText(srt, "Καλωσόρισμα^FF0000" & vbCrLf & String.Join(vbCrLf, cues), Text.Encoding.UTF8)
+        AnswerFileDialog(f.OpenFileDialog1, srt)
+        f.Prisavex.PerformClick()
+        Assert.True(IO.File.Exists(Path.Combine(Dir, "film_encoded.srt")), String.Join("|", Messages))
+        Assert.DoesNotContain("Καλωσόρισμα", IO.File.ReadAllText(Path.Combine(Dir, "film_encoded.srt")))
+        ' File > Open, the video beside it: VLC plays it with the decoded subtitle and marquee.
+        Dim film = Video("film_encoded.mp4")
+        AnswerFileDialog(f.OpenFileDialog1, film)
+        f.ToolStripMenuItem2.PerformClick()
+        Assert.True(Until(Function() f.VlcControl1.IsPlaying AndAlso f.VlcControl1.SubTitles.Count > 0), f.VlcControl1.IsPlaying & f.VlcControl1.SubTitles.Count & f.TextBox5.Text & String.Join("|", Messages))
+        Assert.Equal("Καλωσόρισμα", f.VlcControl1.Video.Marquee.Text)
+        Assert.Contains("Res:320x240", f.LabelTitle.Text)
+        Assert.DoesNotContain("Error 2", Messages)
+
+        ' An MP3 dropped on the picture, with the equalizer on: CSCore with the equalizer, tags and cover.
+        Sets.Default.EqOn = True
+        Dim cover = Media("cover.png", "-f lavfi -i color=c=red:s=64x64 -frames:v 1")
+        Dim song = Media("song.mp3", $"-f lavfi -i sine=frequency=330 -t 8 -i ""{cover}"" -map 0 -map 1 -c:v png -id3v2_version 3 -metadata artist=Καλλιτέχνης -metadata title=Τραγούδι -disposition:v attached_pic")
+        Dim drop As New DataObject(DataFormats.FileDrop, New String() {song})
+        Handler(f, "VlcControl1_DragDrop", New DragEventArgs(drop, 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
+        Assert.True(Until(Function() _soundOut IsNot Nothing AndAlso _soundOut.PlaybackState = CSCore.SoundOut.PlaybackState.Playing), String.Join("|", Messages))
+        Assert.NotNull(_equalizer)
+        Assert.Contains("Καλλιτέχνης", f.Label5.Text)
+        Assert.Contains("Τραγούδι", f.Label5.Text)
+        Assert.NotNull(f.Text7.BackgroundImage)
+
+        ' An .m3u from Button5 is kept as an IPTV list.
+        Dim m3u = Path.Combine(Dir, "Κανάλια.m3u")
+        IO.File.WriteAllText(m3u, "#EXTM3U" & vbLf & "#EXTINF:-1,Ένα" & vbLf & "http://example.invalid/one.m3u8" & vbLf)
+        f.TextBox4.Text = m3u
+        f.Button5.PerformClick()
+        Assert.True(Until(Function() Messages.Contains(".m3u list saved")), String.Join("|", Messages))
+        Dim sptv = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), "SubsPlayer", "livetv", "Κανάλια.sptv")
+        Assert.Contains("example.invalid/one.m3u8", IO.File.ReadAllText(sptv))
+
+        ' A second start of the program hands its file to this one.
+        Dim app = Global.Subs_Player_2.My.MyProject.Application
+        app.GetType().GetMethod("MyApplication_StartupNextInstance", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(app,
+            {app, New Microsoft.VisualBasic.ApplicationServices.StartupNextInstanceEventArgs(New ObjectModel.ReadOnlyCollection(Of String)({film}), True)})
+        Assert.True(Until(Function() f.VlcControl1.IsPlaying AndAlso _soundOut Is Nothing), String.Join("|", Messages))
+        Assert.Equal(film, f.TextBox5.Text)
+        f.Button3.PerformClick()
+    End Sub
+
+End Class
