@@ -63,7 +63,7 @@ Partial Public Class Explorer1
                         For Each foundFile As String In My.Computer.FileSystem.GetFiles(
                                                         path, FileIO.SearchOption.SearchTopLevelOnly, "*.sptv")
                             Dim Str5m3u = System.IO.File.ReadAllText(foundFile, System.Text.Encoding.UTF8)
-                            Dim strf As Integer = InStrRev(foundFile, "\")
+                            Dim strf As Integer = InStrRev(foundFile, System.IO.Path.DirectorySeparatorChar)
                             Dim NameLV As String = Mid(foundFile, strf + 1)
                             NameLV = NameLV.Replace(".sptv", "")
                             ' Lines are split on Cr first. If that gives a single piece, the file
@@ -112,7 +112,7 @@ Partial Public Class Explorer1
                     For Each foundFile As String In My.Computer.FileSystem.GetFiles(
                                                             path1, FileIO.SearchOption.SearchTopLevelOnly, "*.sptv")
                         Dim Str5m3u = System.IO.File.ReadAllText(foundFile, System.Text.Encoding.UTF8)
-                        Dim strf As Integer = InStrRev(foundFile, "\")
+                        Dim strf As Integer = InStrRev(foundFile, System.IO.Path.DirectorySeparatorChar)
                         Dim NameLV As String = Mid(foundFile, strf + 1)
                         NameLV = NameLV.Replace(".sptv", "")
                         Dim linesLV1 As String() = Str5m3u.Split(ControlChars.Cr)
