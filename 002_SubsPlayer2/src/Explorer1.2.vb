@@ -105,7 +105,10 @@ Partial Public Class Explorer1
 
             ' Owned forms always stay above their owner, so ownership is dropped first; otherwise
             ' BringToFront could not raise the player over the maximized explorer.
-            If Me.Owner Is Form1 Then
+            ' Mono takes a form out of its owner's list by unparenting its window, which hides it,
+            ' so there the explorer stays owned.
+            If Type.GetType("Mono.Runtime") IsNot Nothing Then
+            ElseIf Me.Owner Is Form1 Then
                 Form1.RemoveOwnedForm(Me)
             ElseIf Me.Owner Is Form4 Then
                 Form4.RemoveOwnedForm(Me)
@@ -199,9 +202,8 @@ Partial Public Class Explorer1
         End Select
         My.Settings.SplitterDist = SplitContainer.SplitterDistance
         My.Settings.Save()
-        ' This tests WindowState only; the title-bar maximize tracks its state in Tag and leaves
-        ' WindowState unchanged.
-        If Me.WindowState <> FormWindowState.Maximized Then
+        ' The title-bar maximize tracks its state in Tag and leaves WindowState unchanged.
+        If Me.WindowState <> FormWindowState.Maximized And CStr(Me.Tag) <> "Maximized" Then
 
             My.Settings.ExploWind = Me.Width
             My.Settings.ExploTop = Me.Top
