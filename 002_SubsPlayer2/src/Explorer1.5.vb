@@ -299,8 +299,8 @@ Partial Public Class Explorer1
             End Try
         Catch
             ' Any failure while choosing the text or link, such as no selected node or list item,
-            ' falls back to the home page.
-            Process.Start("https://www.themoviedb.org/")
+            ' falls back to the home page. Where no browser can be started, nothing opens.
+            Try : Process.Start("https://www.themoviedb.org/") : Catch : End Try
         End Try
     End Sub
 

@@ -7,10 +7,10 @@ Partial Public Class Explorer1
 
     Private Sub NoProsthToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles NoProsthToolStripMenuItem.Click
         ' Only child nodes (with a parent) can be removed from the favourites.
-        If TreeView.Nodes.Count > 0 And TreeView.SelectedNode.Parent IsNot Nothing AndAlso My.Settings.FavorT.Contains(TreeView.SelectedNode.Text) Then
-            Dim Fsl As Integer = InStrRev(My.Settings.FavorT, TreeView.SelectedNode.Text)
-            ' Each favourite is stored as one prefix character, the name, and ChrW(160). Taking
-            ' the character before the last match and the one after it removes the whole entry.
+        If TreeView.Nodes.Count > 0 And TreeView.SelectedNode.Parent IsNot Nothing AndAlso My.Settings.FavorT.Contains(TreeView.SelectedNode.Text & ChrW(160)) Then
+            Dim Fsl As Integer = InStrRev(My.Settings.FavorT, TreeView.SelectedNode.Text & ChrW(160))
+            ' Each favourite is stored as one prefix character, the name, and ChrW(160). Matching
+            ' the name with its ChrW(160) and taking the character before removes the whole entry.
             ' For example, in "2Music" & ChrW(160) the name is at position 2, so Mid(…, 1, 7) is
             ' removed. Replace removes every identical copy of that entry.
             My.Settings.FavorT = My.Settings.FavorT.Replace(Mid(My.Settings.FavorT, Fsl - 1, TreeView.SelectedNode.Text.Length + 2), "")
@@ -125,9 +125,9 @@ Partial Public Class Explorer1
                 Return
             End If
             If ListView.SelectedItems(0).ImageIndex = 3 Or ListView.SelectedItems(0).ImageIndex = 4 Then
-                ' This check matches the name alone, without its prefix.
-                If My.Settings.FavorT.Contains(ListView.SelectedItems(0).Text) = True And (ListView.SelectedItems(0).ImageIndex = 3 Or ListView.SelectedItems(0).ImageIndex = 4) Then
-                    Dim Lvfind As Integer = InStrRev(My.Settings.FavorT, ListView.SelectedItems(0).Text)
+                ' This check matches the name and its end mark, without its prefix.
+                If My.Settings.FavorT.Contains(ListView.SelectedItems(0).Text & ChrW(160)) = True And (ListView.SelectedItems(0).ImageIndex = 3 Or ListView.SelectedItems(0).ImageIndex = 4) Then
+                    Dim Lvfind As Integer = InStrRev(My.Settings.FavorT, ListView.SelectedItems(0).Text & ChrW(160))
                     My.Settings.FavorT = My.Settings.FavorT.Replace(Mid(My.Settings.FavorT, Lvfind - 1, ListView.SelectedItems(0).Text.Length + 2), "")
                     My.Settings.Save()
                     LoadTree()
