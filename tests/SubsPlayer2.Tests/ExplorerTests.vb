@@ -40,11 +40,20 @@ Public Class ExplorerTests
         Return x
     End Function
 
-    ''' <summary>The lists stay while a test runs, as the tree is read again after each favourite change.</summary>
+    Private ReadOnly Title As String = MainForm().LabelTitle.Text
+
+    ''' <summary>
+    ''' The lists stay while a test runs, as the tree is read again after each favourite change.
+    ''' Afterwards the explorer is closed and Form1 left idle with its title as found.
+    ''' </summary>
     Public Sub Dispose() Implements IDisposable.Dispose
         For Each name In {"Test TV.sptv", "Test.sptv"}
             File.Delete(Path.Combine(LiveTv, name))
         Next
+        Dim f = MainForm()
+        If IsOpen(Of Explorer1)() Then f.Button9.PerformClick() : Pump()
+        f.VlcControl1.Stop()
+        f.Text = Title : f.LabelTitle.Text = Title
     End Sub
 
     ''' <summary>Lists the entries of the local list: Live TV, then its title drilled into.</summary>
