@@ -48,7 +48,12 @@ Public Class Form1PlayTests
     End Sub
 
     Private Shared Sub Handler(f As Form1, name As String, e As EventArgs)
-        f.GetType().GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {f, e})
+        Handler(f, name, f, e)
+    End Sub
+
+    ''' <summary>A handler the designer joins to an event, called as the event calls it.</summary>
+    Private Shared Sub Handler(f As Form1, name As String, sender As Object, e As EventArgs)
+        f.GetType().GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {sender, e})
     End Sub
 
     ''' <summary>Stops whatever a test left playing, with Form1's stop button.</summary>
@@ -109,6 +114,97 @@ Public Class Form1PlayTests
         Assert.True(Until(Function() f.VlcControl1.IsPlaying AndAlso _soundOut Is Nothing), String.Join("|", Messages))
         Assert.Equal(film, f.TextBox5.Text)
         f.Button3.PerformClick()
+    End Sub
+
+    <Fact>
+    Public Sub Job2_PausesSeeksStopsAndResumes()
+        Dim f = Fresh()
+        Dim film = Video("transport.mp4")
+        Sets.Default.PlayPos = ""
+        f.TextBox4.Text = film
+        f.Button5.PerformClick()
+        Assert.True(Until(Function() f.VlcControl1.IsPlaying AndAlso f.VlcControl1.Time > 3500), String.Join("|", Messages))
+        f.Button1.PerformClick()
+        Assert.True(Until(Function() Not f.VlcControl1.IsPlaying), "pause")
+        f.Button1.PerformClick()
+        Assert.True(Until(Function() f.VlcControl1.IsPlaying), "play")
+        f.Button12.PerformClick()
+        Assert.InRange(f.VlcControl1.Time, 13000, 16000)
+        Assert.True(Until(Function() f.Label7.Text.StartsWith("00:00:1") AndAlso f.Label3.Text.EndsWith(" / 00:00:20") AndAlso f.TrackBar1.Value >= 13), $"{f.Label7.Text}|{f.Label3.Text}|{f.TrackBar1.Value}|{f.Timer2.Enabled}")
+        f.Button11.PerformClick()
+        Assert.InRange(f.VlcControl1.Time, 3000, 6000)
+        f.Button12.PerformClick()
+        ' Opening another file keeps where this one was; opening it again starts there.
+        Dim at = f.VlcControl1.Time
+        f.TextBox4.Text = Video("other.mp4")
+        f.Button5.PerformClick()
+        Assert.Matches(Text.RegularExpressions.Regex.Escape(film) & "\^1[3-6]\d{3}" & ChrW(160), Sets.Default.PlayPos)
+        f.TextBox4.Text = film
+        f.Button5.PerformClick()
+        Assert.True(Until(Function() f.VlcControl1.IsPlaying), "again")
+        Assert.InRange(f.VlcControl1.Time, at - 1000, at + 3000)
+        f.Button3.PerformClick()
+        Assert.Null(f.VlcControl1.GetCurrentMedia())
+        Assert.Equal(0, f.TrackBar1.Value)
+        Assert.Equal("", f.Label7.Text)
+        Assert.Equal(0, f.Button1.ImageIndex)
+        f.MemplayToolStripMenuItem.PerformClick()
+        Assert.Equal("", Sets.Default.PlayPos)
+        Assert.True(Until(Function() Messages.Count = 1), "cleared")
+    End Sub
+
+    <Fact>
+    Public Sub Job3_VolumeMuteTracksAndOutputDevice()
+        Dim f = Fresh()
+        Dim film = Media("twolang.mkv", "-f lavfi -i testsrc=size=320x240:rate=25 -f lavfi -i sine=frequency=440 -f lavfi -i sine=frequency=660 -t 10 -map 0 -map 1 -map 2 -c:v libx264 -pix_fmt yuv420p -c:a aac -shortest")
+        f.TextBox4.Text = film
+        f.Button5.PerformClick()
+        Assert.True(Until(Function() f.VlcControl1.IsPlaying), String.Join("|", Messages))
+        f.TrackBar2.Value = 60
+        Handler(f, "TrackBar2_Scroll", New ScrollEventArgs(ScrollEventType.ThumbPosition, 60))
+        Assert.Equal(60, f.VlcControl1.Audio.Volume)
+        f.Button4.PerformClick()
+        Assert.True(f.VlcControl1.Audio.IsMute)
+        Assert.Equal(10, f.Button4.ImageIndex)
+        f.Button4.PerformClick()
+        Assert.False(f.VlcControl1.Audio.IsMute)
+        Assert.Equal(5, f.Button4.ImageIndex)
+        ' The second audio track, from the Sound menu's track list.
+        Dim second = f.Lang1ToolStripMenuItem.DropDownItems.Cast(Of ToolStripMenuItem).Last()
+        second.PerformClick()
+        Assert.True(second.Checked)
+        Assert.Equal(f.VlcControl1.Audio.Tracks.All.Last().ID, f.VlcControl1.Audio.Tracks.Current.ID)
+        f.Button3.PerformClick()
+
+        ' Output device and engine: the chosen endpoint and mode carry a CSCore play.
+        Handler(f, "ΉχοςToolStripMenuItem_DropDownOpening", f.ΉχοςToolStripMenuItem, EventArgs.Empty)
+        Dim device = f.exdirxToolStripMenuItem.DropDownItems(1)
+        device.PerformClick()
+        Assert.Equal(device.Text, Sets.Default.AudioSetOut)
+        f.DirectSoundToolStripMenuItem.PerformClick()
+        Sets.Default.EqOn = True
+        Dim tone = Media("tone.wav", "-f lavfi -i sine=frequency=440 -t 6")
+        f.TextBox4.Text = tone
+        f.Button5.PerformClick()
+        Assert.True(Until(Function() _soundOut IsNot Nothing), String.Join("|", Messages))
+        Assert.IsType(Of CSCore.SoundOut.DirectSoundOut)(_soundOut)
+        f.WasapiToolStripMenuItem.PerformClick()
+        f.TextBox4.Text = tone
+        f.Button5.PerformClick()
+        Assert.True(Until(Function() TypeOf _soundOut Is CSCore.SoundOut.WasapiOut))
+        f.Button3.PerformClick()
+
+        ' The Windows default output device: Form5 from the Sound menu, through the endpoints.
+        f.DefaultToolStripMenuItem.PerformClick()
+        Pump()
+        Assert.True(IsOpen(Of Form5)())
+        Dim form5 = Global.Subs_Player_2.My.MyProject.Forms.Form5
+        form5.ComboBox_EndPointDevices.SelectedIndex = form5.ComboBox_EndPointDevices.Items.Count - 1
+        Dim chosen = CType(form5.ComboBox_EndPointDevices.SelectedItem, EndPointDeviceInfo).Id
+        form5.Button_SetDefault.PerformClick()
+        Pump()
+        Assert.False(IsOpen(Of Form5)())
+        Assert.Equal(chosen, AudioEndPoints.GetEndPointNames(AudioEndPoints.EDataFlow.eRender)(0).Id)
     End Sub
 
 End Class
