@@ -207,4 +207,63 @@ Public Class Form1PlayTests
         Assert.Equal(chosen, AudioEndPoints.GetEndPointNames(AudioEndPoints.EDataFlow.eRender)(0).Id)
     End Sub
 
+    <Fact>
+    Public Sub EndOfTrackLoopsPlaysTheNextItemOrStops()
+        Dim f = Fresh()
+        Dim a = Media("shortA.mp4", "-f lavfi -i testsrc=size=160x120:rate=25 -f lavfi -i sine=frequency=440 -t 3 -c:v libx264 -pix_fmt yuv420p -c:a aac -shortest")
+        Dim b = Media("shortB.mp4", "-f lavfi -i testsrc=size=160x120:rate=25 -f lavfi -i sine=frequency=550 -t 3 -c:v libx264 -pix_fmt yuv420p -c:a aac -shortest")
+        ' No playlist: the track stops.
+        f.TextBox4.Text = a
+        f.Button5.PerformClick()
+        Assert.True(Until(Function() f.VlcControl1.GetCurrentMedia() Is Nothing AndAlso f.Label7.Text = ""), $"{f.VlcControl1.Time}|{f.VlcControl1.Length}|{f.VlcControl1.State}|{f.Label3.Text}|{f.Label7.Text}|{f.Timer2.Enabled}")
+        ' The playlist with two items and "next" on: the second one follows the first.
+        Sets.Default.CList = True
+        Sets.Default.LstLoop = False
+        f.ListToolStripMenuItem.PerformClick()
+        f.TextBox4.Text = a
+        f.Button5.PerformClick()
+        f.TextBox4.Text = b
+        f.Button5.PerformClick()
+        f.Button6.PerformClick()
+        Assert.True(Until(Function() f.TextBox5.Text = a AndAlso f.VlcControl1.IsPlaying), "previous")
+        Dim list = Global.Subs_Player_2.My.MyProject.Forms.FormList.ListView1
+        Assert.Equal(2, list.Items.Count)
+        Assert.True(Until(Function() f.TextBox5.Text = b AndAlso f.VlcControl1.IsPlaying), $"next {f.TextBox5.Text}|{f.VlcControl1.Time}|{f.VlcControl1.State}|{f.Label3.Text}|{f.Timer2.Enabled}|{list.SelectedItems.Count}|{list.Items(0).ForeColor}|{list.Items(1).ForeColor}")
+        Assert.Equal(Color.Blue, list.Items(1).ForeColor)
+        ' Loop on: the same item plays again.
+        Sets.Default.LstLoop = True
+        Assert.True(Until(Function() f.TextBox5.Text = b AndAlso f.VlcControl1.IsPlaying AndAlso f.VlcControl1.Time < 1000, 8), $"loop {f.TextBox5.Text}|{f.VlcControl1.Time}|{f.VlcControl1.State}|{f.Label3.Text}|{f.Timer2.Enabled}")
+        Sets.Default.LstLoop = False
+        Sets.Default.CList = False
+        f.ListToolStripMenuItem.PerformClick()
+        f.Button3.PerformClick()
+    End Sub
+
+    <Fact>
+    Public Sub ResumeListKeepsTheLastTenFilesOncePerFile()
+        Dim f = Fresh()
+        Dim film = Video("resume.mp4")
+        Dim older = String.Concat(Enumerable.Range(0, 10).Select(Function(i) $"/films/f{i}.mp4^{i}000{ChrW(160)}"))
+        Sets.Default.PlayPos = older
+        f.TextBox4.Text = film
+        f.Button5.PerformClick()
+        Assert.True(Until(Function() f.VlcControl1.Time > 1000), String.Join("|", Messages))
+        f.TextBox4.Text = Video("other.mp4")
+        f.Button5.PerformClick()
+        Dim entries = Sets.Default.PlayPos.Split(ChrW(160))
+        Assert.Equal(11, entries.Length)
+        Assert.Equal("/films/f1.mp4^1000", entries(0))
+        Assert.StartsWith(film & "^", entries(9))
+        ' The same file again replaces its own entry instead of adding one.
+        f.TextBox4.Text = film
+        f.Button5.PerformClick()
+        Assert.True(Until(Function() f.VlcControl1.IsPlaying AndAlso f.TextBox5.Text = film))
+        Pump(500)
+        f.TextBox4.Text = Video("other.mp4")
+        f.Button5.PerformClick()
+        entries = Sets.Default.PlayPos.Split(ChrW(160))
+        Assert.Single(entries.Where(Function(x) x.StartsWith(film & "^")))
+        f.Button3.PerformClick()
+    End Sub
+
 End Class
