@@ -219,14 +219,16 @@ Public Class Form1PlayTests
         ' The playlist with two items and "next" on: the second one follows the first.
         Sets.Default.CList = True
         Sets.Default.LstLoop = False
+        If IsOpen(Of FormList)() Then f.ListToolStripMenuItem.Checked = True : f.ListToolStripMenuItem.PerformClick()
         f.ListToolStripMenuItem.PerformClick()
+        Dim list = Global.Subs_Player_2.My.MyProject.Forms.FormList.ListView1
+        list.Items.Clear()
         f.TextBox4.Text = a
         f.Button5.PerformClick()
         f.TextBox4.Text = b
         f.Button5.PerformClick()
         f.Button6.PerformClick()
         Assert.True(Until(Function() f.TextBox5.Text = a AndAlso f.VlcControl1.IsPlaying), "previous")
-        Dim list = Global.Subs_Player_2.My.MyProject.Forms.FormList.ListView1
         Assert.Equal(2, list.Items.Count)
         Assert.True(Until(Function() f.TextBox5.Text = b AndAlso f.VlcControl1.IsPlaying), $"next {f.TextBox5.Text}|{f.VlcControl1.Time}|{f.VlcControl1.State}|{f.Label3.Text}|{f.Timer2.Enabled}|{list.SelectedItems.Count}|{list.Items(0).ForeColor}|{list.Items(1).ForeColor}")
         Assert.Equal(Color.Blue, list.Items(1).ForeColor)
