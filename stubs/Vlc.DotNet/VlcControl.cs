@@ -104,6 +104,8 @@ namespace Vlc.DotNet.Forms
         void Load(string where, FromType type, string[] options)
         {
             _ = Player;
+            // The program writes Windows paths (the run maps them with MONO_IOMAP); libvlc reads the platform's.
+            if (!RuntimeInformation.IsOSPlatform(OSPlatform.Windows)) options = Array.ConvertAll(options, o => o.Replace('\\', '/'));
             using (var media = new Media(libVlc, where, type, options)) player.Media = media;
         }
 
