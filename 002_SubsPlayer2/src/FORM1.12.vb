@@ -294,18 +294,21 @@ ErrorHandler:
             StrPth = FolderBrowserDialog1.SelectedPath
             ' The check is a case-sensitive substring match anywhere in the path. A path such as
             ' "D:\SubsPlayerVideoOld" also passes.
-            If StrPth.Contains("\SubsPlayerVideo") Then
+            If StrPth.Contains(IO.Path.DirectorySeparatorChar & "SubsPlayerVideo") Then
                 ' Only the top-level subfolders are deleted, with all their contents. Files
                 ' directly inside the selected folder stay.
                 For Each dir As String In My.Computer.FileSystem.GetDirectories(StrPth, FileIO.SearchOption.SearchTopLevelOnly, "*")
                     ' Before each folder is deleted, a newly created DirectorySecurity is written
                     ' to it, after an Everyone deny-FullControl rule is removed from that object.
                     ' A failure here leaves the handler, and folders already deleted stay deleted.
+                    Try
                     Dim everyoneAccount As New SecurityIdentifier(WellKnownSidType.WorldSid, Nothing) 'Gets the "everyone" account
                     Dim directory As New DirectoryInfo(dir)
                     Dim directorySecurity As New DirectorySecurity 'creates new directory security
                     directorySecurity.RemoveAccessRule(New FileSystemAccessRule(everyoneAccount, FileSystemRights.FullControl, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Deny)) 'sets security
                     directory.SetAccessControl(directorySecurity) 'Save directory
+                    Catch ex As Exception When TypeOf ex Is PlatformNotSupportedException Or TypeOf ex Is NotImplementedException ' no NTFS ACLs off Windows: the step is skipped
+                    End Try
                     My.Computer.FileSystem.DeleteDirectory(dir, FileIO.DeleteDirectoryOption.DeleteAllContents)
                 Next
                 MsgBox("Ok", , "Subs Player")

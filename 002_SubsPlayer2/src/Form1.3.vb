@@ -975,7 +975,7 @@ Partial Public Class Form1
                         ' chosen path already contains that name.
                         If FolderBrowserDialog1.ShowDialog() = DialogResult.OK Then
                             Dim Dovl As String = FolderBrowserDialog1.SelectedPath
-                            If Dovl.Contains("\SubsPlayerVideo") Then
+                            If Dovl.Contains(IO.Path.DirectorySeparatorChar & "SubsPlayerVideo") Then
                                 Dovl = FolderBrowserDialog1.SelectedPath + "\"
                             Else
                                 Dovl = FolderBrowserDialog1.SelectedPath + "\SubsPlayerVideo\"
@@ -986,7 +986,7 @@ Partial Public Class Form1
                                 Loop Until My.Computer.FileSystem.DirectoryExists(Dovl) = True
                             End If
                             Dim Fileok As String
-                            Dim pos5 As Integer = InStrRev(TextBox4.Text, "\")
+                            Dim pos5 As Integer = InStrRev(TextBox4.Text, IO.Path.DirectorySeparatorChar)
                             Dim pos6 As Integer = InStrRev(TextBox4.Text, ".")
                             Dim namo As String = Mid(TextBox4.Text, pos5 + 1, pos6 - pos5 - 1) + "."
                             ' Each export gets its own folder, named "movie." followed by time
