@@ -190,13 +190,18 @@ Public Class Form1ViewTests
         Assert.True(WaitFor(Function() playing() IsNot Nothing AndAlso playing().Contains("short1")), "previous: " & playing())
         Assert.True(WaitFor(Function() playing().Contains("short2"), 8), "auto-next: " & playing())
         f.Button3.PerformClick()
+        ' Each toggle starts closed, whatever an earlier test left open.
+        For Each other In Application.OpenForms.Cast(Of Form).Where(Function(x) x IsNot f).ToList()
+            other.Close()
+        Next
+        f.EqualizerToolStripMenuItem.Checked = False : f.ToolStripMenuItem4.Checked = False : f.ToolStripMenuItem8.Checked = False
         For Each open In {Sub() f.EqualizerToolStripMenuItem.PerformClick(), Sub() f.ToolStripMenuItem4.PerformClick(),
                           Sub() f.ToolStripMenuItem8.PerformClick(), Sub() f.SimplyMixer.PerformClick(),
                           Sub() f.ToolStripMenuItem5.PerformClick(), Sub() f.ΠερίToolStripMenuItem.PerformClick()}
             open()
         Next
         Pump()
-        Assert.True(IsOpen(Of EqualizerForm)() And IsOpen(Of Dialog1)() And IsOpen(Of Explorer1)() And IsOpen(Of MusicPlayer)() And IsOpen(Of Form2)() And IsOpen(Of AboutBox1)())
+        Assert.Equal({True, True, True, True, True, True}, {IsOpen(Of EqualizerForm)(), IsOpen(Of Dialog1)(), IsOpen(Of Explorer1)(), IsOpen(Of MusicPlayer)(), IsOpen(Of Form2)(), IsOpen(Of AboutBox1)()})
         ' Greek asks for a restart (English comes from lang\English.lng beside the exe, which the test host's
         ' StartupPath does not hold: run as a user). Then exit.
         Messages.Clear()
