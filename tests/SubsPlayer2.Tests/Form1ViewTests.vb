@@ -208,7 +208,7 @@ Public Class Form1ViewTests
         f.LamgMenuItem.ShowDropDown()
         Item(f.LamgMenuItem, "Ελληνικά").PerformClick()
         Pump()
-        Assert.NotEmpty(Messages)
+        Assert.Equal({"Κάνε επανεκκίνηση του Subs Player."}, Messages.ToArray())
         For Each other In Application.OpenForms.Cast(Of Form).Where(Function(x) x IsNot f).ToList()
             other.Close()
         Next
