@@ -104,10 +104,8 @@ namespace Vlc.DotNet.Forms
         void Load(string where, FromType type, string[] options)
         {
             _ = Player;
-            // The program writes Windows paths ("...\Temp\Mpouki\..."); MONO_IOMAP maps them for its own file
-            // calls, and here for the subtitle file libvlc opens.
-            if (Path.DirectorySeparatorChar == '/')
-                options = Array.ConvertAll(options, o => o.StartsWith(":sub-file=") ? o.Replace('\\', '/') : o);
+            // The program writes Windows paths (the run maps them with MONO_IOMAP); libvlc reads the platform's.
+            if (!RuntimeInformation.IsOSPlatform(OSPlatform.Windows)) options = Array.ConvertAll(options, o => o.Replace('\\', '/'));
             using (var media = new Media(libVlc, where, type, options)) player.Media = media;
         }
 
