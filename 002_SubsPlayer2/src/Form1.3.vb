@@ -800,12 +800,15 @@ Partial Public Class Form1
                     Loop
                     str_Temp_Mpouki = Environment.GetFolderPath(Dir_Path) + "\Temp\Mpouki"
                     If My.Computer.FileSystem.DirectoryExists(str_Temp_Mpouki) = True Then
+                        Try
                         Dim ac As System.Security.AccessControl.FileSystemSecurity = IO.File.GetAccessControl(str_Temp_Mpouki)
                         ' A Deny FullControl rule for the current user, left on Mpouki by an
                         ' earlier play, is removed here so that folders can be created inside it.
                         ' The rule has no inheritance flags, so it covers only the folder itself.
                         ac.RemoveAccessRule(New System.Security.AccessControl.FileSystemAccessRule(Environment.UserName, System.Security.AccessControl.FileSystemRights.FullControl, System.Security.AccessControl.AccessControlType.Deny))
                         IO.File.SetAccessControl(str_Temp_Mpouki, ac)
+                        Catch ex As PlatformNotSupportedException ' The ACL step has no meaning off Windows.
+                        End Try
                     Else
                         ' If the folder does not appear within ten seconds, MgItem2 is shown, the
                         ' window is restored and enabled, and this play is abandoned. The other
@@ -823,9 +826,12 @@ Partial Public Class Form1
                                 Exit Sub
                             End If
                         Loop Until My.Computer.FileSystem.DirectoryExists(str_Temp_Mpouki) = True
+                        Try
                         Dim ac As System.Security.AccessControl.FileSystemSecurity = IO.File.GetAccessControl(str_Temp_Mpouki)
                         ac.RemoveAccessRule(New System.Security.AccessControl.FileSystemAccessRule(Environment.UserName, System.Security.AccessControl.FileSystemRights.FullControl, System.Security.AccessControl.AccessControlType.Deny))
                         IO.File.SetAccessControl(str_Temp_Mpouki, ac)
+                        Catch ex As PlatformNotSupportedException ' The ACL step has no meaning off Windows.
+                        End Try
                     End If
 
                     Dim di2 As New IO.DirectoryInfo(str_Temp_Mpouki)
@@ -881,12 +887,15 @@ Partial Public Class Form1
                     Loop Until CInt(di3.Attributes = IO.FileAttributes.System) Or 2
 
                     str_Temp_Mpouki = Environment.GetFolderPath(Dir_Path) + "\Temp\Mpouki"
+                    Try
                     Dim ac2 As System.Security.AccessControl.FileSystemSecurity = IO.File.GetAccessControl(str_Temp_Mpouki)
                     ' The Deny rule goes back on Mpouki once the fol folder exists and before the
                     ' subtitle file is written. Like the rule it replaces, it has no inheritance
                     ' flags and covers only Mpouki itself.
                     ac2.AddAccessRule(New System.Security.AccessControl.FileSystemAccessRule(Environment.UserName, System.Security.AccessControl.FileSystemRights.FullControl, System.Security.AccessControl.AccessControlType.Deny))
                     IO.File.SetAccessControl(str_Temp_Mpouki, ac2)
+                    Catch ex As PlatformNotSupportedException ' The ACL step has no meaning off Windows.
+                    End Try
 
                     ' The file name has no extension. At 14:05:09 it is "024209" + "210905".
                     Dim fo_ As String = Format(Now, "hh42ss") + Format(Now, "21ssmm")
@@ -906,9 +915,12 @@ Partial Public Class Form1
                     Loop Until My.Computer.FileSystem.FileExists(str_Temp_Mpouki) = True
 
                     str_Temp_Mpouki = Environment.GetFolderPath(Dir_Path) + "\Temp\Mpouki\" + fol + ""
-                    ac2 = IO.File.GetAccessControl(str_Temp_Mpouki)
+                    Try
+                    Dim ac2 As System.Security.AccessControl.FileSystemSecurity = IO.File.GetAccessControl(str_Temp_Mpouki)
                     ac2.AddAccessRule(New System.Security.AccessControl.FileSystemAccessRule(Environment.UserName, System.Security.AccessControl.FileSystemRights.FullControl, System.Security.AccessControl.AccessControlType.Deny))
                     IO.File.SetAccessControl(str_Temp_Mpouki, ac2)
+                    Catch ex As PlatformNotSupportedException ' The ACL step has no meaning off Windows.
+                    End Try
 
                     Dim t2 As DateTime = DateTime.Now.AddSeconds(0.1)
                     Do While (DateTime.Now <= t2)
@@ -1133,9 +1145,12 @@ Partial Public Class Form1
                         Do While (DateTime.Now <= t2_)
                             Application.DoEvents()
                         Loop
+                        Try
                         Dim ac1 As System.Security.AccessControl.FileSystemSecurity = IO.File.GetAccessControl(Environment.GetFolderPath(Dir_Path) + "\Temp\Mpouki\" + fol + "")
                         ac1.RemoveAccessRule(New System.Security.AccessControl.FileSystemAccessRule(Environment.UserName, System.Security.AccessControl.FileSystemRights.FullControl, System.Security.AccessControl.AccessControlType.Deny))
                         IO.File.SetAccessControl(Environment.GetFolderPath(Dir_Path) + "\Temp\Mpouki\" + fol + "", ac1)
+                        Catch ex As PlatformNotSupportedException ' The ACL step has no meaning off Windows.
+                        End Try
                     End If
                     Pigi2 = ""
                     Stra1 = ""
