@@ -417,15 +417,11 @@ Partial Public Class Form4
 
     Private Sub ListToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ListToolStripMenuItem.Click
         If ListToolStripMenuItem.Checked = False Then
-            ' FormList becomes owned and its check is set only when a MusicPlayer window is open.
-            ' Otherwise it is shown unowned and the check stays off.
-            If Application.OpenForms().OfType(Of MusicPlayer).Any Then
-
-                Me.AddOwnedForm(FormList)
-                ListToolStripMenuItem.Checked = True
-                My.Settings.FormListCheck = True
-                My.Settings.Save()
-            End If
+            ' FormList is docked (owned) here only when no MusicPlayer window is open, as in Shown.
+            If Not Application.OpenForms().OfType(Of MusicPlayer).Any Then Me.AddOwnedForm(FormList)
+            ListToolStripMenuItem.Checked = True
+            My.Settings.FormListCheck = True
+            My.Settings.Save()
             FormList.Show()
 
 

@@ -1,0 +1,298 @@
+Imports System.Reflection
+Imports Subs_Player_2
+
+''' <summary>
+''' Issue 10, Form4: the second-screen remote, opened from Form1's second-screen menu, each job
+''' through Form4's own controls and handlers, playing through Form1's player.
+''' </summary>
+Public Class Form4Tests
+
+    Private Shared ReadOnly TestDir As String = Path.Combine(Path.GetTempPath(), "subsplayer2-form4")
+
+    ''' <summary>A short video (ffmpeg test picture and tone), made once.</summary>
+    Private Shared Function Video(name As String) As String
+        Directory.CreateDirectory(TestDir)
+        Dim file = Path.Combine(TestDir, name)
+        If Not IO.File.Exists(file) Then
+            Process.Start(New ProcessStartInfo("ffmpeg", "-loglevel error -y -f lavfi -i testsrc=size=160x120:rate=25 -f lavfi -i sine=frequency=440 -t 30 -c:v libx264 -pix_fmt yuv420p -c:a aac -shortest """ & file & """") With {.UseShellExecute = False}).WaitForExit()
+        End If
+        Return file
+    End Function
+
+    Private Shared ReadOnly Property Forms As Global.Subs_Player_2.My.MyProject.MyForms = Global.Subs_Player_2.My.MyProject.Forms
+    Private Shared ReadOnly Property Settings As Global.Subs_Player_2.My.MySettings = Global.Subs_Player_2.My.MySettings.Default
+
+    Private Shared Function F1() As Form1
+        Return Global.Subs_Player_2.My.MyProject.Forms.Form1
+    End Function
+
+    Private Shared Function F4() As Form4
+        Return Global.Subs_Player_2.My.MyProject.Forms.Form4
+    End Function
+
+    ''' <summary>Form1 in second-screen mode, as its menu puts it, with Form4 open.</summary>
+    Private Shared Function OpenForm4() As Form4
+        Dim f = MainForm()
+        If Not IsOpen(Of Form4)() Then f.MenuToolStripMenuItem.PerformClick()
+        Pump()
+        Assert.True(IsOpen(Of Form4)(), "Form4 " & String.Join("|", Messages))
+        Return F4()
+    End Function
+
+    Private Shared Sub PumpUntil(cond As Func(Of Boolean), Optional ms As Integer = 8000)
+        Dim until = Date.Now.AddMilliseconds(ms)
+        Do Until cond() OrElse Date.Now > until
+            Pump(50)
+        Loop
+    End Sub
+
+    ''' <summary>Answers the open dialog as a user does: types the file name and presses Open.</summary>
+    Private Shared Sub AnswerDialog(dialog As OpenFileDialog, file As String)
+        Dim t As New Timer With {.Interval = 100}
+        AddHandler t.Tick, Sub()
+                               Dim name = CType(GetType(FileDialog).GetField("fileNameComboBox", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dialog), ComboBox)
+                               If name Is Nothing OrElse name.FindForm() Is Nothing OrElse Not name.FindForm().Visible Then Exit Sub
+                               t.Stop()
+                               name.Text = file
+                               CType(GetType(FileDialog).GetField("openSaveButton", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dialog), Button).PerformClick()
+                           End Sub
+        t.Start()
+    End Sub
+
+    ''' <summary>Opens a file through Form4's open button and waits until Form1's player plays it.</summary>
+    Private Shared Function PlayThroughForm4(file As String) As Form4
+        Dim f4 = OpenForm4()
+        AnswerDialog(f4.OpenFileDialog1, file)
+        f4.Button7.PerformClick()
+        PumpUntil(Function() F1.VlcControl1.IsPlaying AndAlso F1.VlcControl1.Time > 300)
+        Assert.True(F1.VlcControl1.IsPlaying, "not playing " & String.Join("|", Messages))
+        Return f4
+    End Function
+
+    Private Shared Sub Raise(target As Object, method As String, e As EventArgs)
+        target.GetType().GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, {e})
+    End Sub
+
+    <Fact>
+    Public Sub ExitSecondScreenGivesForm1ItsWindowBack()
+        Dim f4 = OpenForm4()
+        Assert.True(F1.FullScreenSt)
+        f4.Button13.PerformClick()
+        Pump()
+        Assert.False(IsOpen(Of Form4)())
+        Assert.False(F1.FullScreenSt)
+        Assert.Equal(FormWindowState.Normal, F1.WindowState)
+        Assert.True(F1.PanelTitleBar.Visible)
+    End Sub
+
+    <Fact>
+    Public Sub OpenFileBuildsTheTrackMenusAndFollowsThePlayer()
+        Dim file = Video("a.mp4")
+        Dim f4 = PlayThroughForm4(file)
+        Assert.Equal(file, F1.TextBox5.Text)
+        Dim menu = f4.ΒίντεοToolStripMenuItem.DropDownItems
+        Assert.Equal(8, menu.Count)
+        ' The audio menu lists the file's one audio track; choosing it switches Form1's player to it.
+        Dim audio = CType(menu(7), ToolStripMenuItem)
+        Assert.Equal(1, audio.DropDownItems.Count)
+        audio.DropDownItems(0).PerformClick()
+        Assert.True(CType(audio.DropDownItems(0), ToolStripMenuItem).Checked)
+        ' The subtitle menu's first entry turns subtitles off.
+        Dim subs = CType(menu(6), ToolStripMenuItem)
+        subs.DropDownItems(0).PerformClick()
+        Assert.True(CType(subs.DropDownItems(0), ToolStripMenuItem).Checked)
+        ' Opening again replaces the two menus.
+        AnswerDialog(f4.OpenFileDialog1, file)
+        f4.Button7.PerformClick()
+        PumpUntil(Function() F1.VlcControl1.IsPlaying)
+        Assert.Equal(8, f4.ΒίντεοToolStripMenuItem.DropDownItems.Count)
+        PumpUntil(Function() f4.TrackBar1.Maximum > 100, 3000)
+        Assert.InRange(f4.TrackBar1.Maximum, 29, 31)
+        Assert.Contains("/", f4.Label3.Text)
+    End Sub
+
+    <Fact>
+    Public Sub DroppedFilePlays()
+        Dim file = Video("b.mp4")
+        Dim f4 = OpenForm4()
+        Dim data As New DataObject(DataFormats.FileDrop, {file})
+        Raise(f4.PictureBox1, "OnDragDrop", New DragEventArgs(data, 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
+        PumpUntil(Function() F1.VlcControl1.IsPlaying)
+        Assert.True(F1.VlcControl1.IsPlaying, String.Join("|", Messages))
+        Assert.Equal(file, F1.TextBox5.Text)
+    End Sub
+
+    <Fact>
+    Public Sub PlayPauseStopAndSeek()
+        Dim f4 = PlayThroughForm4(Video("a.mp4"))
+        f4.Button1.PerformClick()
+        PumpUntil(Function() Not F1.VlcControl1.IsPlaying, 3000)
+        Assert.False(F1.VlcControl1.IsPlaying)
+        Assert.Equal(0, f4.Button1.ImageIndex Mod 2)
+        f4.Button1.PerformClick()
+        PumpUntil(Function() F1.VlcControl1.IsPlaying, 3000)
+        Assert.Equal(1, f4.Button1.ImageIndex Mod 2)
+        ' Seek: the bar has the focus while the user drags it; 20 means 20 s.
+        PumpUntil(Function() f4.TrackBar1.Maximum > 100, 3000)
+        f4.Activate()
+        f4.TrackBar1.Focus()
+        Pump(100)
+        Raise(f4.TrackBar1, "OnKeyDown", New KeyEventArgs(Keys.End))
+        PumpUntil(Function() F1.VlcControl1.Time > 25000, 3000)
+        Assert.True(F1.VlcControl1.Time > 25000, "time " & F1.VlcControl1.Time)
+        f4.Button3.Focus()
+        f4.Button3.PerformClick()
+        Pump()
+        Assert.False(F1.VlcControl1.IsPlaying)
+        Assert.Equal(0, f4.TrackBar1.Value)
+        Assert.Equal(0, f4.Button1.ImageIndex Mod 2)
+    End Sub
+
+    <Fact>
+    Public Sub MuteAndVolume()
+        Dim f4 = PlayThroughForm4(Video("a.mp4"))
+        f4.Button4.PerformClick()
+        Assert.True(F1.VlcControl1.Audio.IsMute)
+        Assert.Equal(5, f4.Button4.ImageIndex Mod 8)
+        f4.Button4.PerformClick()
+        Assert.False(F1.VlcControl1.Audio.IsMute)
+        ' Volume: a move of the slider sets Form1's slider and player and the level image.
+        f4.TrackBar2.Focus()
+        Raise(f4.TrackBar2, "OnKeyDown", New KeyEventArgs(Keys.Home))
+        Assert.Equal(0, F1.TrackBar2.Value)
+        Assert.Equal(5, f4.Button4.ImageIndex)
+        Raise(f4.TrackBar2, "OnKeyDown", New KeyEventArgs(Keys.End))
+        Assert.Equal(125, F1.TrackBar2.Value)
+        Assert.Equal(10, f4.Button4.ImageIndex)
+        PumpUntil(Function() F1.VlcControl1.Audio.Volume = 125, 2000)
+        Assert.Equal(125, F1.VlcControl1.Audio.Volume)
+    End Sub
+
+    <Fact>
+    Public Sub PreviousNextAndPlaylistToggle()
+        Dim a = Video("a.mp4"), b = Video("b.mp4")
+        Dim f4 = OpenForm4()
+        f4.Button10.PerformClick()
+        If Not IsOpen(Of FormList)() Then f4.Button10.PerformClick()
+        Pump()
+        Assert.True(IsOpen(Of FormList)())
+        Assert.True(f4.ListToolStripMenuItem.Checked)
+        Forms.FormList.ListView1.Items.Clear()
+        For Each file In {a, b}
+            Forms.FormList.ListView1.Items.Add(New ListViewItem({IO.Path.GetFileName(file), "", file}))
+        Next
+        Forms.FormList.ListView1.Items(0).ForeColor = Color.Blue
+        f4.Button9.PerformClick()
+        PumpUntil(Function() F1.VlcControl1.IsPlaying)
+        Assert.Equal(b, F1.TextBox5.Text)
+        Assert.Equal(Color.Blue, Forms.FormList.ListView1.Items(1).ForeColor)
+        f4.Button8.PerformClick()
+        PumpUntil(Function() F1.TextBox5.Text = a)
+        Assert.Equal(a, F1.TextBox5.Text)
+        Assert.Equal(Color.Blue, Forms.FormList.ListView1.Items(0).ForeColor)
+        f4.Button10.PerformClick()
+        Pump()
+        Assert.False(IsOpen(Of FormList)())
+        Assert.False(Settings.FormListCheck)
+    End Sub
+
+    <Fact>
+    Public Sub ExplorerToggles()
+        Dim f4 = OpenForm4()
+        If IsOpen(Of Explorer1)() Then f4.Button11.PerformClick()
+        f4.Button11.PerformClick()
+        Pump()
+        Assert.True(IsOpen(Of Explorer1)())
+        Assert.True(Settings.ExpolrerCheck)
+        f4.Button11.PerformClick()
+        Pump()
+        Assert.False(IsOpen(Of Explorer1)())
+        Assert.False(Settings.ExpolrerCheck)
+    End Sub
+
+    <Fact>
+    Public Sub SubtitleDelaySteps()
+        Dim f4 = PlayThroughForm4(Video("a.mp4"))
+        f4.Label9.Text = "0"
+        F1.VlcControl1.SubTitles.Delay = 0
+        f4.Button14.PerformClick()
+        f4.Button14.PerformClick()
+        f4.Button15.PerformClick()
+        Assert.Equal(100000, F1.VlcControl1.SubTitles.Delay)
+        Assert.Equal(0.1, CDbl(f4.Label9.Text), 6)
+        Raise(f4.Label9, "OnDoubleClick", EventArgs.Empty)
+        Assert.Equal(0, F1.VlcControl1.SubTitles.Delay)
+    End Sub
+
+    <Fact>
+    Public Sub AspectAndCropSetForm1sPlayer()
+        Dim f4 = PlayThroughForm4(Video("a.mp4"))
+        f4.ToolStripMenuItem12.PerformClick()
+        Assert.Equal("4:3", F1.VlcControl1.Video.AspectRatio)
+        f4.ToolStripMenuItem18.PerformClick()
+        Assert.Equal("4:3", F1.VlcControl1.Video.CropGeometry)
+        f4.NoneToolStripMenuItem.PerformClick()
+        Assert.True(F1.NoneToolStripMenuItem.Checked)
+    End Sub
+
+    <Fact>
+    Public Sub SpeedKeys()
+        Dim f4 = PlayThroughForm4(Video("a.mp4"))
+        Raise(f4, "OnKeyDown", New KeyEventArgs(Keys.Control Or Keys.M))
+        Assert.Equal(1.1, F1.VlcControl1.Rate, 3)
+        Raise(f4, "OnKeyDown", New KeyEventArgs(Keys.Control Or Keys.B))
+        Raise(f4, "OnKeyDown", New KeyEventArgs(Keys.Control Or Keys.B))
+        Assert.Equal(0.9, F1.VlcControl1.Rate, 3)
+        Raise(f4, "OnKeyDown", New KeyEventArgs(Keys.Control Or Keys.N))
+        Assert.Equal(1.0, F1.VlcControl1.Rate, 3)
+        Assert.StartsWith("Speed:1", Forms.VlcText.Label1.Text)
+    End Sub
+
+    <Fact>
+    Public Sub DialogsOpen()
+        Dim f4 = OpenForm4()
+        f4.AdjustSubsToolStripMenuItem.PerformClick()
+        Assert.True(IsOpen(Of Form7)())
+        f4.ToolStripMenuItem4.PerformClick()
+        Assert.True(IsOpen(Of Dialog1)())
+        f4.ToolStripMenuItem4.PerformClick()
+        Assert.False(IsOpen(Of Dialog1)())
+        f4.ToolStripMenuItem6.PerformClick()
+        Assert.StartsWith("Τι είναι;", Forms.Form2.TextBox1.Text)
+        f4.ToolStripMenuItem5.PerformClick()
+        Assert.StartsWith("Πολλοί μεταφραστές", Forms.Form2.TextBox1.Text)
+        Forms.Form2.Close()
+        f4.ToolStripMenuItem7.PerformClick()
+        Assert.True(IsOpen(Of Form2)())
+        f4.ΠερίToolStripMenuItem.PerformClick()
+        Assert.True(IsOpen(Of AboutBox1)())
+        f4.ΣυσκευήΕξόδουΤωνWindowsToolStripMenuItem.PerformClick()
+        Assert.True(IsOpen(Of Form5)())
+        For Each f In {GetType(Form7), GetType(Form2), GetType(AboutBox1), GetType(Form5)}
+            Application.OpenForms.Cast(Of Form).First(Function(x) x.GetType() Is f).Close()
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Form4's aspect/crop marks are Form1's: Form1 applies its own marks again on resize and saves
+    ''' them, so a choice made here must leave one mark per menu, the same one, on both forms.
+    ''' </summary>
+    <Fact>
+    Public Sub AspectAndCropMarksMirrorForm1()
+        Dim f4 = OpenForm4()
+        Dim aspect4 = {f4.ToolStripMenuItem10, f4.ToolStripMenuItem11, f4.ToolStripMenuItem12, f4.ToolStripMenuItem13, f4.ToolStripMenuItem14, f4.ToolStripMenuItem15}
+        Dim aspect1 = {F1.ToolStripMenuItem10, F1.ToolStripMenuItem11, F1.ToolStripMenuItem12, F1.ToolStripMenuItem13, F1.ToolStripMenuItem14, F1.ToolStripMenuItem15}
+        Dim crop4 = {f4.NoneToolStripMenuItem, f4.ToolStripMenuItem16, f4.ToolStripMenuItem17, f4.ToolStripMenuItem18, f4.ToolStripMenuItem19, f4.ToolStripMenuItem20, f4.ToolStripMenuItem21}
+        Dim crop1 = {F1.NoneToolStripMenuItem, F1.ToolStripMenuItem16, F1.ToolStripMenuItem17, F1.ToolStripMenuItem18, F1.ToolStripMenuItem19, F1.ToolStripMenuItem20, F1.ToolStripMenuItem21}
+        For Each group In {(aspect4, aspect1), (crop4, crop1)}
+            For i = 0 To group.Item1.Length - 1
+                group.Item1(i).PerformClick()
+                For j = 0 To group.Item1.Length - 1
+                    Assert.Equal(i = j, group.Item1(j).Checked)
+                    Assert.Equal(i = j, group.Item2(j).Checked)
+                Next
+            Next
+        Next
+    End Sub
+
+End Class
