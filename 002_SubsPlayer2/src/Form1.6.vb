@@ -11,6 +11,10 @@ Partial Public Class Form1
     ''' player settings and window size, then opens a file given on the command line.
     ''' </summary>
     Private Sub Form1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        ' Mono raises Load again when the handle is made anew (ShowInTaskbar changes on entering or
+        ' leaving the 2nd screen); startup runs once, as on Windows.
+        Static started As Boolean
+        If started Then Exit Sub Else started = True
         Try
 
             ' Kept in a variable because it is passed to the native call together with its size;

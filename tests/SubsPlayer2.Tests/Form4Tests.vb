@@ -295,4 +295,24 @@ Public Class Form4Tests
         Next
     End Sub
 
+    ''' <summary>
+    ''' Entering and leaving second-screen mode make Form1's window anew; its startup (which opens
+    ''' the command-line file and sets the saved aspect mark) must not run again: the file and the
+    ''' mark chosen here stay, and a Form4 opened later shows that mark.
+    ''' </summary>
+    <Fact>
+    Public Sub SecondScreenModeKeepsFileAndMarks()
+        Dim file = Video("b.mp4")
+        Dim f4 = PlayThroughForm4(file)
+        f4.ToolStripMenuItem13.PerformClick()
+        f4.Button13.PerformClick()
+        Pump()
+        Dim aspect1 = {F1.ToolStripMenuItem10, F1.ToolStripMenuItem11, F1.ToolStripMenuItem12, F1.ToolStripMenuItem13, F1.ToolStripMenuItem14, F1.ToolStripMenuItem15}
+        Assert.Equal({False, False, False, True, False, False}, aspect1.Select(Function(x) x.Checked))
+        Assert.Equal(file, F1.TextBox5.Text)
+        Dim again = OpenForm4()
+        Assert.True(again.ToolStripMenuItem13.Checked)
+        Assert.Equal(file, F1.TextBox5.Text)
+    End Sub
+
 End Class
