@@ -611,13 +611,13 @@ Partial Public Class MusicPlayer
         ' The deck is chosen by exact string match with SongA. Any other path, including one that
         ' differs only in letter case, is drawn for deck B.
         If keyword = SongA Then
-            tmp_im = pictureBoxTop.Image
+            tmp_im = If(pictureBoxTop.Image, New Bitmap(pictureBoxTop.Width, pictureBoxTop.Height))
         Else
-            tmp_im = pictureBoxTop2.Image
+            tmp_im = If(pictureBoxTop2.Image, New Bitmap(pictureBoxTop2.Width, pictureBoxTop2.Height))
         End If
 
-        ' The picture box must already hold an image. Its size fixes the overview's width and
-        ' height, and its pixels are cleared below.
+        ' The picture box's image (or, before the first load, a blank one of its size) fixes the
+        ' overview's width and height; its pixels are cleared below.
         Dim waveformBitmap As New Bitmap(tmp_im)
         Dim waveformBitmap2 As Bitmap
 
