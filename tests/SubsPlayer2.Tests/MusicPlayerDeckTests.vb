@@ -90,4 +90,41 @@ Public Class MusicPlayerDeckTests
         Assert.NotNull(Field(mp, "_extwaveformBitmapA"))
     End Sub
 
+    Private Shared Function Key(k As Keys) As KeyEventArgs
+        Return New KeyEventArgs(k)
+    End Function
+
+    ''' <summary>A short track on each deck, dropped from the playlist as "path^title^bpm" (no detection).</summary>
+    Private Shared Sub LoadShort(mp As MusicPlayer, a As String, b As String)
+        Eject(mp)
+        Raise(mp, "Label1_DragDrop", mp.Label1, Drop(New DataObject(DataFormats.StringFormat, a & "^A^120.00")))
+        PumpUntil(Function() mp.Button5.Enabled AndAlso mp.SongA = a)
+        Raise(mp, "Label2_DragDrop", mp.Label2, Drop(New DataObject(DataFormats.StringFormat, b & "^B^120.00")))
+        PumpUntil(Function() mp.Button8.Enabled AndAlso mp.SongB = b)
+    End Sub
+
+    <Fact>
+    Public Sub Job2_PlayPauseStopAndEndOfTrack()
+        Dim mp = Mixer()
+        LoadShort(mp, Track(120, 3), Track(120, 5))
+        ' Deck A: button, NumPad1 to pause, button to resume; it runs to its end and closes itself.
+        mp.Button5.PerformClick()
+        PumpUntil(Function() mp.LblTime.Text.StartsWith("00:00:01/00:00:03"), 3000, Function() mp.LblTime.Text)
+        Raise(mp, "MusicPlayer_KeyDown", mp, Key(Keys.NumPad1))
+        Assert.Equal(PlaybackState.Paused, mp._soundOutA.PlaybackState)
+        mp.Button5.PerformClick()
+        Assert.Equal(PlaybackState.Playing, mp._soundOutA.PlaybackState)
+        PumpUntil(Function() mp._soundOutA Is Nothing, 4000)
+        Assert.Equal("00:00:00/00:00:00", mp.LblTime.Text)
+        ' Deck B: NumPad2 starts it, the button pauses it, Ctrl+NumPad2 stops it.
+        Raise(mp, "MusicPlayer_KeyDown", mp, Key(Keys.NumPad2))
+        PumpUntil(Function() mp.LblTime2.Text.StartsWith("00:00:01/00:00:05"), 3000, Function() mp.LblTime2.Text)
+        mp.Button8.PerformClick()
+        Assert.Equal(PlaybackState.Paused, mp._soundOutB.PlaybackState)
+        Raise(mp, "MusicPlayer_KeyDown", mp, Key(Keys.Control Or Keys.NumPad2))
+        Pump(300)
+        Assert.Null(mp._soundOutB)
+        Assert.Equal("00:00:00/00:00:00", mp.LblTime2.Text)
+    End Sub
+
 End Class
