@@ -740,14 +740,14 @@ Partial Public Class MusicPlayer
         If Not _soundOutA Is Nothing Then
             ' "-" in either label means no BPM is known, and no match is attempted.
             If LBpm1.Text <> "-" And LBpm2.Text <> "-" Then
-                ' The BPM difference is used directly as a percent. For B at 128 and A's base at
-                ' 120, the difference is 8, giving TempoA 1.08 and PitchA 108. LBpm2.Text is
-                ' converted implicitly, so any text other than "-" must parse as a number.
+                ' The tempo is the ratio of the BPMs. For B at 128 and A's base at 120, TempoA is
+                ' 1.0667 and PitchA 107. LBpm2.Text is converted implicitly, so any text other
+                ' than "-" must parse as a number.
                 Dim semitonesChange As Double = LBpm2.Text - ChangeBpmA
                 ' Differences of 50 or more are ignored, which keeps the result between 0.5 and
                 ' 1.5.
                 If Math.Abs(semitonesChange) < 50 Then
-                    TempoA = (100 + semitonesChange) / 100
+                    TempoA = CDbl(LBpm2.Text) / ChangeBpmA
                     ' Setting the slider raises PitchA_ValueChanged, which applies the tempo to
                     ' _pitchShifterA when it exists.
                     PitchA.Value = CInt(TempoA * 100)
@@ -766,7 +766,7 @@ Partial Public Class MusicPlayer
             If LBpm1.Text <> "-" And LBpm2.Text <> "-" Then
                 Dim semitonesChange As Double = LBpm2.Text - ChangeBpmA
                 If Math.Abs(semitonesChange) < 50 Then
-                    TempoA = (100 + semitonesChange) / 100
+                    TempoA = CDbl(LBpm2.Text) / ChangeBpmA
                     PitchA.Value = CInt(TempoA * 100)
                     ToolTip1.SetToolTip(PitchA, $"{Convert.ToSingle(PitchA.Value) / 100 - 1:F2}")
                     LBpm1.Text = String.Format("{0:F2}", CDbl(LBpm2.Text))

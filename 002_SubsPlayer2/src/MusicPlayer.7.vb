@@ -8,13 +8,12 @@ Partial Public Class MusicPlayer
         If _soundOutA IsNot Nothing And _soundOutB IsNot Nothing Then
             If Not LBpm1.Text = "-" And Not LBpm2.Text = "-" Then
                 ' Manual sync of deck B to deck A's BPM. Example: deck A shows 128 and ChangeBpmB
-                ' is 120, so the difference is 8, TempoB becomes 1.08, PitchB becomes 108 and the
-                ' tooltip reads 0.08.
+                ' is 120, so TempoB becomes 128 / 120 = 1.0667, PitchB 107 and the tooltip 0.07.
                 Dim bpmareach As Double = LBpm1.Text - ChangeBpmB
                 ' A difference of 50 or more is ignored. This keeps TempoB between 0.5 and 1.5,
                 ' the same 50..150 range the pitch shortcuts allow.
                 If Math.Abs(bpmareach) < 50 Then
-                    TempoB = (100 + bpmareach) / 100
+                    TempoB = CDbl(LBpm1.Text) / ChangeBpmB
                     PitchB.Value = CInt(TempoB * 100)
                     ToolTip1.SetToolTip(PitchB, String.Format("{0:F2}", Convert.ToSingle(PitchB.Value) / 100 - 1))
                     ' After syncing, deck B's label shows deck A's BPM, not the stored ChangeBpmB.
@@ -30,7 +29,7 @@ Partial Public Class MusicPlayer
             If Not LBpm1.Text = "-" And Not LBpm2.Text = "-" Then
                 Dim bpmareach As Double = LBpm1.Text - ChangeBpmB
                 If Math.Abs(bpmareach) < 50 Then
-                    TempoB = (100 + bpmareach) / 100
+                    TempoB = CDbl(LBpm1.Text) / ChangeBpmB
                     PitchB.Value = CInt(TempoB * 100)
                     ToolTip1.SetToolTip(PitchB, String.Format("{0:F2}", Convert.ToSingle(PitchB.Value) / 100 - 1))
                     LBpm2.Text = String.Format("{0:F2}", CDbl(LBpm1.Text))

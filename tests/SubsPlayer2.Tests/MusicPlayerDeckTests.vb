@@ -49,12 +49,27 @@ Public Class MusicPlayerDeckTests
     End Function
 
     Private Shared Sub PumpUntil(condition As Func(Of Boolean), Optional ms As Integer = 20000, Optional state As Func(Of String) = Nothing)
-        Dim until = Date.Now.AddMilliseconds(ms)
-        While Not condition() AndAlso Date.Now < until
-            Pump(20)
-        End While
+        Wait(condition, ms)
         Assert.True(condition(), "timed out; messages: " & String.Join("|", Messages) & " " & state?.Invoke())
     End Sub
+
+    Private Shared Sub Wait(condition As Func(Of Boolean), ms As Integer)
+        ' A modal loop takes one message at a time, so it ends even while the decks' timers keep
+        ' the queue full (Mono's DoEvents returns only once the queue is empty).
+        Dim until = Date.Now.AddMilliseconds(ms)
+        Using waiter As New Form With {.ShowInTaskbar = False, .StartPosition = FormStartPosition.Manual, .Location = New Point(-2000, -2000), .Size = New Size(1, 1)},
+              check As New Timer With {.Interval = 20}
+            AddHandler check.Tick, Sub()
+                                       If condition() OrElse Date.Now > until Then check.Stop() : waiter.DialogResult = DialogResult.OK
+                                   End Sub
+            check.Start()
+            If Not condition() Then waiter.ShowDialog()
+        End Using
+    End Sub
+
+    Private Shared Function Playing(output As ISoundOut) As Boolean
+        Return output IsNot Nothing AndAlso output.PlaybackState = PlaybackState.Playing
+    End Function
 
     Private Shared Function Drop(data As IDataObject) As DragEventArgs
         Return New DragEventArgs(data, 0, 0, 0, DragDropEffects.All, DragDropEffects.Copy)
@@ -64,7 +79,7 @@ Public Class MusicPlayerDeckTests
     Private Shared Sub Eject(mp As MusicPlayer)
         mp.Button6.PerformClick()
         mp.Button7.PerformClick()
-        Pump(100)
+        Wait(Function() False, 100)
     End Sub
 
     ''' <summary>Deck A from the playlist (drop files in, double-click the row), deck B by a drop on its label.</summary>
@@ -94,13 +109,18 @@ Public Class MusicPlayerDeckTests
         Return New KeyEventArgs(k)
     End Function
 
+    ''' <summary>A BPM as the playlist column shows it (two decimals, the user's culture).</summary>
+    Private Shared Function Bpm(value As Double) As String
+        Return String.Format("{0:F2}", value)
+    End Function
+
     ''' <summary>A short track on each deck, dropped from the playlist as "path^title^bpm" (no detection).</summary>
     Private Shared Sub LoadShort(mp As MusicPlayer, a As String, b As String)
         Eject(mp)
-        Raise(mp, "Label1_DragDrop", mp.Label1, Drop(New DataObject(DataFormats.StringFormat, a & "^A^120.00")))
-        PumpUntil(Function() mp.Button5.Enabled AndAlso mp.SongA = a)
-        Raise(mp, "Label2_DragDrop", mp.Label2, Drop(New DataObject(DataFormats.StringFormat, b & "^B^120.00")))
-        PumpUntil(Function() mp.Button8.Enabled AndAlso mp.SongB = b)
+        Raise(mp, "Label1_DragDrop", mp.Label1, Drop(New DataObject(DataFormats.StringFormat, a & "^A^" & Bpm(120))))
+        PumpUntil(Function() mp.Button5.Enabled AndAlso mp.SongA = a, 20000, Function() $"A {mp.SongA} {mp.Button5.Enabled} {mp.ButtonEnabled}")
+        Raise(mp, "Label2_DragDrop", mp.Label2, Drop(New DataObject(DataFormats.StringFormat, b & "^B^" & Bpm(100))))
+        PumpUntil(Function() mp.Button8.Enabled AndAlso mp.SongB = b, 20000, Function() $"B {mp.SongB} {mp.Button8.Enabled} {mp.ButtonEnabled}")
     End Sub
 
     <Fact>
@@ -116,15 +136,141 @@ Public Class MusicPlayerDeckTests
         Assert.Equal(PlaybackState.Playing, mp._soundOutA.PlaybackState)
         PumpUntil(Function() mp._soundOutA Is Nothing, 4000)
         Assert.Equal("00:00:00/00:00:00", mp.LblTime.Text)
+        ' Played again after its end, deck A shows its time again.
+        mp.Button5.PerformClick()
+        PumpUntil(Function() mp.LblTime.Text.StartsWith("00:00:01/00:00:03"), 3000, Function() mp.LblTime.Text)
+        mp.Button6.PerformClick()
         ' Deck B: NumPad2 starts it, the button pauses it, Ctrl+NumPad2 stops it.
         Raise(mp, "MusicPlayer_KeyDown", mp, Key(Keys.NumPad2))
         PumpUntil(Function() mp.LblTime2.Text.StartsWith("00:00:01/00:00:05"), 3000, Function() mp.LblTime2.Text)
         mp.Button8.PerformClick()
         Assert.Equal(PlaybackState.Paused, mp._soundOutB.PlaybackState)
         Raise(mp, "MusicPlayer_KeyDown", mp, Key(Keys.Control Or Keys.NumPad2))
-        Pump(300)
+        Wait(Function() mp._soundOutB Is Nothing, 1000)
         Assert.Null(mp._soundOutB)
         Assert.Equal("00:00:00/00:00:00", mp.LblTime2.Text)
+    End Sub
+
+    Private Shared Function Scroll() As ScrollEventArgs
+        Return New ScrollEventArgs(ScrollEventType.ThumbPosition, 0)
+    End Function
+
+    <Fact>
+    Public Sub Job3_VolumesCrossfaderEqualizerAndHeadphoneOutput()
+        Dim mp = Mixer()
+        Dim settings = Global.Subs_Player_2.My.MySettings.Default
+        settings.Djheadphones = "Speakers"
+        Try
+            LoadShort(mp, Track(120, 24), Track(100, 24))
+            ' Deck B is started and paused: its output stays (Mono's DoEvents does not return while
+            ' both decks' 13 ms render timers run, so the tests keep one deck playing at a time).
+            mp.Button8.PerformClick()
+            PumpUntil(Function() Playing(mp._soundOutB), 20000, Function() "B " & mp._soundOutB?.PlaybackState.ToString())
+            mp.Button8.PerformClick()
+            mp.Button5.PerformClick()
+            Dim head As ISoundOut = Nothing
+            PumpUntil(Function()
+                          head = CType(Field(mp, "_soundOutAH"), ISoundOut)
+                          Return Playing(mp._soundOutA) AndAlso Playing(head) AndAlso mp.LblTime.Text.EndsWith("/00:00:24")
+                      End Function, 20000, Function() $"A {mp._soundOutA?.PlaybackState} {head?.PlaybackState}")
+            ' Volumes, then the crossfader: +50 halves deck A, -50 halves deck B.
+            mp.ColorSlider1.Value = 60
+            Raise(mp, "ColorSlider1_Scroll", mp.ColorSlider1, Scroll())
+            mp.ColorSlider2.Value = 80
+            Raise(mp, "ColorSlider2_Scroll", mp.ColorSlider2, Scroll())
+            Assert.Equal(0.6F, mp._soundOutA.Volume, 3)
+            Assert.Equal(0.6F, head.Volume, 3)
+            Assert.Equal(0.8F, mp._soundOutB.Volume, 3)
+            mp.ColorSlider3.Value = 50
+            Assert.Equal(0.3F, mp._soundOutA.Volume, 3)
+            Assert.Equal(0.8F, mp._soundOutB.Volume, 3)
+            mp.ColorSlider3.Value = -50
+            Assert.Equal(0.6F, mp._soundOutA.Volume, 3)
+            Assert.Equal(0.4F, mp._soundOutB.Volume, 3)
+            ' Headphone mute toggles the cue output only.
+            mp.Button2.PerformClick()
+            Assert.Equal(0F, head.Volume)
+            mp.Button2.PerformClick()
+            Assert.Equal(0.6F, head.Volume, 3)
+            ' EQ: bass up on A, treble down on B reach the decks' equalizers.
+            Raise(mp, "Label20_Click", mp.Label20, EventArgs.Empty)
+            Raise(mp, "Label34_Click", mp.Label34, EventArgs.Empty)
+            Assert.Equal("1", mp.Label19.Text)
+            Assert.Equal("-1", mp.Label35.Text)
+            Assert.True(Module1._equalizerA.SampleFilters(0).AverageGainDB > 0)
+            Assert.True(Module1._equalizerB.SampleFilters(11).AverageGainDB < 0)
+        Finally
+            settings.Djheadphones = "Default"
+            mp.ColorSlider3.Value = 0
+            Eject(mp)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Job4_TempoKeyShiftManualSyncAndBpmDoubling()
+        Dim mp = Mixer()
+        LoadShort(mp, Track(120, 24), Track(100, 24))
+        mp.Button5.PerformClick()
+        PumpUntil(Function() Playing(mp._soundOutA))
+        Dim stA = CType(Field(mp, "_pitchShifterA"), SoundTouchWrapper.SoundTouchSampleSource)
+        mp.PitchA.Value = 110
+        Assert.Equal(1.1F, stA.Tempo, 3)
+        Assert.Equal(Bpm(132), mp.LBpm1.Text)
+        mp.APitch.Value = 12
+        Assert.Equal(2.0F, stA.Pitch, 3)
+        ' Deck A speeds up: its source runs 1.1 times as fast as real time.
+        Dim p0 = stA.Position, t0 = Date.Now
+        Wait(Function() False, 1000)
+        Dim rate = (stA.Position - p0) / 2 / 48030 / (Date.Now - t0).TotalSeconds
+        Assert.InRange(rate, 0.95, 1.25)
+        ' SyncA brings deck A to deck B's 100 BPM.
+        mp.Button10.PerformClick()
+        Assert.Equal(100.0 / 120, stA.Tempo, 2)
+        ' x2 and /2 on deck B's label and base.
+        Raise(mp, "BX2_Click", mp.BX2, EventArgs.Empty)
+        Assert.Equal(200.0, CDbl(mp.LBpm2.Text))
+        Raise(mp, "Bdia2_Click", mp.Bdia2, EventArgs.Empty)
+        Assert.Equal(100.0, CDbl(mp.LBpm2.Text))
+        Eject(mp)
+    End Sub
+
+    <Fact>
+    Public Sub Job5_AnalyzeKeyAndBpmFromThePlaylistMenu()
+        Dim mp = Mixer()
+        Eject(mp)
+        mp.ListView2.Items.Clear()
+        Raise(mp, "ListView2_DragDrop", mp.ListView2, Drop(New DataObject(DataFormats.FileDrop, {Track(120)})))
+        mp.ListView2.Items(0).Selected = True
+        mp.DetectBpmTool.PerformClick()
+        PumpUntil(Function() mp.ListView2.Items(0).SubItems(2).Text <> "")
+        Assert.InRange(CDbl(mp.ListView2.Items(0).SubItems(2).Text), 118, 122)
+        Assert.Equal("Analyze Bpm", mp.DetectBpmTool.Text)
+        mp.DetectKeyTool.PerformClick()
+        PumpUntil(Function() mp.ListView2.Items(0).SubItems(3).Text <> "")
+        Assert.Matches("^\d{1,2}[ABC]$", mp.ListView2.Items(0).SubItems(3).Text)
+        Assert.Equal("Analyze Key", mp.DetectKeyTool.Text)
+    End Sub
+
+    ''' <summary>Manual sync sets the tempo to the ratio of the BPMs, so both decks then beat alike.</summary>
+    <Fact>
+    Public Sub SyncMakesTheTempoTheRatioOfTheBpms()
+        Dim mp = Mixer()
+        Dim a = Track(120, 5), b = Track(100, 5)
+        Eject(mp)
+        Raise(mp, "Label1_DragDrop", mp.Label1, Drop(New DataObject(DataFormats.StringFormat, a & "^A^" & Bpm(90))))
+        PumpUntil(Function() mp.Button5.Enabled AndAlso mp.SongA = a)
+        Raise(mp, "Label2_DragDrop", mp.Label2, Drop(New DataObject(DataFormats.StringFormat, b & "^B^" & Bpm(120))))
+        PumpUntil(Function() mp.Button8.Enabled AndAlso mp.SongB = b)
+        ' B (120) to A (90): tempo 0.75, so deck B beats at 90.
+        mp.Button11.PerformClick()
+        Assert.Equal(75, mp.PitchB.Value)
+        Assert.Equal(90.0, 120 * Program.TempoB, 1)
+        ' And back: A (90) to B's shown 90 stays at 1; after B is reset, A (90) to B (120) is 1.33.
+        mp.Button10.PerformClick()
+        Assert.Equal(100, mp.PitchA.Value)
+        Raise(mp, "PitchB_DoubleClick", mp.PitchB, EventArgs.Empty)
+        mp.Button10.PerformClick()
+        Assert.Equal(133, mp.PitchA.Value)
     End Sub
 
 End Class
