@@ -48,19 +48,24 @@ Public Class MusicPlayerDeckTests
         Return GetType(MusicPlayer).GetField(name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).GetValue(mp)
     End Function
 
-    Private Shared Sub PumpUntil(condition As Func(Of Boolean), Optional ms As Integer = 20000, Optional state As Func(Of String) = Nothing)
-        Wait(condition, ms)
+    Private Shared Sub PumpUntil(condition As Func(Of Boolean), Optional ms As Integer = 20000, Optional state As Func(Of String) = Nothing, Optional modal As Boolean = False)
+        Dim until = Date.Now.AddMilliseconds(ms)
+        If modal Then Wait(condition, ms)
+        While Not condition() AndAlso Date.Now < until
+            Pump(20)
+        End While
         Assert.True(condition(), "timed out; messages: " & String.Join("|", Messages) & " " & state?.Invoke())
     End Sub
 
     Private Shared Sub Wait(condition As Func(Of Boolean), ms As Integer)
-        ' A modal loop takes one message at a time, so it ends even while the decks' timers keep
-        ' the queue full (Mono's DoEvents returns only once the queue is empty).
+        ' A modal loop takes one message at a time, so it ends even while both decks' timers keep
+        ' the queue full (Mono's DoEvents returns only once the queue is empty); it is slower for
+        ' the rest, so only waits with both decks open use it.
         Dim until = Date.Now.AddMilliseconds(ms)
         Using waiter As New Form With {.ShowInTaskbar = False, .StartPosition = FormStartPosition.Manual, .Location = New Point(-2000, -2000), .Size = New Size(1, 1)},
               check As New Timer With {.Interval = 20}
             AddHandler check.Tick, Sub()
-                                       If condition() OrElse Date.Now > until Then check.Stop() : waiter.DialogResult = DialogResult.OK
+                                       If condition() OrElse Date.Now > until Then check.Stop() : waiter.Close()
                                    End Sub
             check.Start()
             If Not condition() Then waiter.ShowDialog()
@@ -79,7 +84,7 @@ Public Class MusicPlayerDeckTests
     Private Shared Sub Eject(mp As MusicPlayer)
         mp.Button6.PerformClick()
         mp.Button7.PerformClick()
-        Wait(Function() False, 100)
+        Pump(100)
     End Sub
 
     ''' <summary>Deck A from the playlist (drop files in, double-click the row), deck B by a drop on its label.</summary>
@@ -146,7 +151,7 @@ Public Class MusicPlayerDeckTests
         mp.Button8.PerformClick()
         Assert.Equal(PlaybackState.Paused, mp._soundOutB.PlaybackState)
         Raise(mp, "MusicPlayer_KeyDown", mp, Key(Keys.Control Or Keys.NumPad2))
-        Wait(Function() mp._soundOutB Is Nothing, 1000)
+        PumpUntil(Function() mp._soundOutB Is Nothing, 1000)
         Assert.Null(mp._soundOutB)
         Assert.Equal("00:00:00/00:00:00", mp.LblTime2.Text)
     End Sub
@@ -172,7 +177,7 @@ Public Class MusicPlayerDeckTests
             PumpUntil(Function()
                           head = CType(Field(mp, "_soundOutAH"), ISoundOut)
                           Return Playing(mp._soundOutA) AndAlso Playing(head) AndAlso mp.LblTime.Text.EndsWith("/00:00:24")
-                      End Function, 20000, Function() $"A {mp._soundOutA?.PlaybackState} {head?.PlaybackState}")
+                      End Function, 20000, Function() $"A {mp._soundOutA?.PlaybackState} {head?.PlaybackState} {Field(mp, "_timer").Enabled} {mp.LblTime.Text}", modal:=True)
             ' Volumes, then the crossfader: +50 halves deck A, -50 halves deck B.
             mp.ColorSlider1.Value = 60
             Raise(mp, "ColorSlider1_Scroll", mp.ColorSlider1, Scroll())
@@ -220,7 +225,7 @@ Public Class MusicPlayerDeckTests
         Assert.Equal(2.0F, stA.Pitch, 3)
         ' Deck A speeds up: its source runs 1.1 times as fast as real time.
         Dim p0 = stA.Position, t0 = Date.Now
-        Wait(Function() False, 1000)
+        Pump(1000)
         Dim rate = (stA.Position - p0) / 2 / 48030 / (Date.Now - t0).TotalSeconds
         Assert.InRange(rate, 0.95, 1.25)
         ' SyncA brings deck A to deck B's 100 BPM.
