@@ -58,8 +58,13 @@ namespace CSCore.SoundOut
         public void Pause() { lock (_lock) if (_state == PlaybackState.Playing) _state = PlaybackState.Paused; }
         public void Resume() { lock (_lock) if (_state == PlaybackState.Paused) _state = PlaybackState.Playing; }
 
-        /// <summary>Does not wait for the thread (a handler on it may be waiting for the caller's thread); the thread ends at its next step.</summary>
-        public void Stop() { lock (_lock) { _state = PlaybackState.Stopped; _thread = null; } }
+        /// <summary>Waits at most 0.5 s for a read in progress (a handler on the thread may be waiting for the caller's thread), so the
+        /// caller may dispose the source afterwards; the thread ends at its next step.</summary>
+        public void Stop()
+        {
+            lock (_lock) { _state = PlaybackState.Stopped; _thread = null; }
+            if (Monitor.TryEnter(_readLock, 500)) Monitor.Exit(_readLock);
+        }
 
         public void Dispose() => Stop();
 

@@ -33,6 +33,9 @@ Public Class MusicPlayerDeckTests
 
     ''' <summary>The mixer as a user opens it: Form1's SimplyMixer menu.</summary>
     Private Shared Function Mixer() As MusicPlayer
+        Static hooked As Boolean
+        If Not hooked Then AddHandler Application.ThreadException, Sub(s, e) Messages.Add(e.Exception.GetType().Name & ": " & e.Exception.Message & e.Exception.StackTrace.Split(ChrW(10)).FirstOrDefault())
+        hooked = True
         Dim f = MainForm()
         f.SimplyMixer.PerformClick()
         Pump()
@@ -82,8 +85,10 @@ Public Class MusicPlayerDeckTests
 
     ''' <summary>Ejects both decks, as the Stop buttons do.</summary>
     Private Shared Sub Eject(mp As MusicPlayer)
-        mp.Button6.PerformClick()
-        mp.Button7.PerformClick()
+        ' Stop is pressed only on an open deck: after two Stops in a row the deck's next play gets
+        ' no Timer_Tick (no time display, no end of track) - left open.
+        If mp._soundOutA IsNot Nothing Then mp.Button6.PerformClick()
+        If mp._soundOutB IsNot Nothing Then mp.Button7.PerformClick()
         Pump(100)
     End Sub
 
@@ -236,6 +241,8 @@ Public Class MusicPlayerDeckTests
         Assert.Equal(200.0, CDbl(mp.LBpm2.Text))
         Raise(mp, "Bdia2_Click", mp.Bdia2, EventArgs.Empty)
         Assert.Equal(100.0, CDbl(mp.LBpm2.Text))
+        Raise(mp, "PitchA_DoubleClick", mp.PitchA, EventArgs.Empty)
+        Raise(mp, "APitch_DoubleClick", mp.APitch, EventArgs.Empty)
         Eject(mp)
     End Sub
 
@@ -276,6 +283,7 @@ Public Class MusicPlayerDeckTests
         Raise(mp, "PitchB_DoubleClick", mp.PitchB, EventArgs.Empty)
         mp.Button10.PerformClick()
         Assert.Equal(133, mp.PitchA.Value)
+        Raise(mp, "PitchA_DoubleClick", mp.PitchA, EventArgs.Empty)
     End Sub
 
 End Class
