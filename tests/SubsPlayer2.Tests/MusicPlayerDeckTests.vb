@@ -33,10 +33,10 @@ Public Class MusicPlayerDeckTests
 
     ''' <summary>The mixer as a user opens it: Form1's SimplyMixer menu.</summary>
     Private Shared Function Mixer() As MusicPlayer
-        Static hooked As Boolean
-        If Not hooked Then AddHandler Application.ThreadException, Sub(s, e) Messages.Add(e.Exception.GetType().Name & ": " & e.Exception.Message & e.Exception.StackTrace.Split(ChrW(10)).FirstOrDefault())
-        hooked = True
         Dim f = MainForm()
+        ' Each test may run on another thread than the last one, and a form's timers tick on the
+        ' thread that pumps it: the mixer is closed and reopened from this test's thread.
+        If IsOpen(Of MusicPlayer)() Then Global.Subs_Player_2.My.MyProject.Forms.MusicPlayer.Close()
         f.SimplyMixer.PerformClick()
         Pump()
         Return Global.Subs_Player_2.My.MyProject.Forms.MusicPlayer
@@ -85,8 +85,7 @@ Public Class MusicPlayerDeckTests
 
     ''' <summary>Ejects both decks, as the Stop buttons do.</summary>
     Private Shared Sub Eject(mp As MusicPlayer)
-        ' Stop is pressed only on an open deck: after two Stops in a row the deck's next play gets
-        ' no Timer_Tick (no time display, no end of track) - left open.
+        ' Stop is pressed only on an open deck.
         If mp._soundOutA IsNot Nothing Then mp.Button6.PerformClick()
         If mp._soundOutB IsNot Nothing Then mp.Button7.PerformClick()
         Pump(100)
@@ -172,8 +171,8 @@ Public Class MusicPlayerDeckTests
         settings.Djheadphones = "Speakers"
         Try
             LoadShort(mp, Track(120, 24), Track(100, 24))
-            ' Deck B is started and paused: its output stays (Mono's DoEvents does not return while
-            ' both decks' 13 ms render timers run, so the tests keep one deck playing at a time).
+            ' Deck B is started and paused: its output stays (with both decks playing, DoEvents was
+            ' seen not to return for seconds, so the tests keep one deck playing at a time).
             mp.Button8.PerformClick()
             PumpUntil(Function() Playing(mp._soundOutB), 20000, Function() "B " & mp._soundOutB?.PlaybackState.ToString())
             mp.Button8.PerformClick()
