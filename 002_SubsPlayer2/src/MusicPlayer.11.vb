@@ -616,9 +616,9 @@ Partial Public Class MusicPlayer
             tmp_im = pictureBoxTop2.Image
         End If
 
-        ' The picture box must already hold an image. Its size fixes the overview's width and
-        ' height, and its pixels are cleared below.
-        Dim waveformBitmap As New Bitmap(tmp_im)
+        ' The picture box's image, or before the first track a blank of the box's size, fixes the
+        ' overview's width and height; its pixels are cleared below.
+        Dim waveformBitmap As New Bitmap(If(tmp_im, New Bitmap(pictureBoxTop.Width, pictureBoxTop.Height)))
         Dim waveformBitmap2 As Bitmap
 
         ' Me.Invoke runs this whole block on the UI thread, including decoding and reading the

@@ -157,7 +157,7 @@ Partial Public Class MusicPlayer
 
                         Await Task.Run(
                         Sub()
-                            _soundOutBH.Play()
+                            _soundOutBH?.Play()
                         End Sub)
 
                     Else
@@ -165,7 +165,7 @@ Partial Public Class MusicPlayer
                         Await Task.Run(
                         Sub()
                             _soundOutB.Play()
-                            _soundOutBH.Play()
+                            _soundOutBH?.Play()
                         End Sub)
 
                     End If
@@ -175,7 +175,7 @@ Partial Public Class MusicPlayer
                     Await Task.Run(
                     Sub()
                         _soundOutB.Play()
-                        _soundOutBH.Play()
+                        _soundOutBH?.Play()
                     End Sub)
 
                 End If
@@ -185,7 +185,7 @@ Partial Public Class MusicPlayer
                 Await Task.Run(
                 Sub()
                     _soundOutB.Play()
-                    _soundOutBH.Play()
+                    _soundOutBH?.Play()
                 End Sub)
 
             End If

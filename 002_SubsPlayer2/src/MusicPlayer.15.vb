@@ -31,7 +31,9 @@ Partial Public Class MusicPlayer
         Try
             If _soundOutA Is Nothing Then
                 Dim DropString As String
-                DropString = e.Data.GetData(GetType(String))
+                ' The file browser (ListView1_ItemDrag) drags its paths as a String(): its first path is taken.
+                Dim dropData = e.Data.GetData(GetType(String))
+                DropString = If(TypeOf dropData Is String(), CType(dropData, String())(0), dropData)
                 If DropString IsNot Nothing Then
                     Dim s As String
                     Dim g As String
@@ -219,7 +221,9 @@ Partial Public Class MusicPlayer
         Try
             If _soundOutB Is Nothing Then
                 Dim DropString As String
-                DropString = e.Data.GetData(GetType(String))
+                ' The file browser (ListView1_ItemDrag) drags its paths as a String(): its first path is taken.
+                Dim dropData = e.Data.GetData(GetType(String))
+                DropString = If(TypeOf dropData Is String(), CType(dropData, String())(0), dropData)
                 If DropString IsNot Nothing Then
                     Dim s As String
                     Dim g As String

@@ -51,7 +51,7 @@ Partial Public Class MusicPlayer
         longPressTimer.Stop()
         isLongPress = True
         Button5_Click(sender, e)
-        _soundOutAH.Play()
+        _soundOutAH?.Play()
     End Sub
 
     Private Sub CueA_Down()

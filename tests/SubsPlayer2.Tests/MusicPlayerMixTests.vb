@@ -1,0 +1,339 @@
+Imports System.Reflection
+Imports CSCore
+Imports CSCore.SoundOut
+Imports Subs_Player_2
+
+''' <summary>
+''' Issue 9, jobs 6-10 of the mixer (MusicPlayer, opened from Form1's SimplyMixer menu): loops, cue,
+''' markers, auto-mix, playlist, devices and meters, waveform seeking and the file browser, through
+''' MusicPlayer's own handlers on click tracks the tests write.
+''' </summary>
+Public Class MusicPlayerMixTests
+
+    Private Shared ReadOnly Dir As String = Path.Combine(Path.GetTempPath(), "subsplayer2-mix")
+
+    ''' <summary>40 s stereo 16-bit WAV at 44100 Hz: a short 1 kHz click on every beat.</summary>
+    Private Shared Function Track(name As String, bpm As Double) As String
+        IO.Directory.CreateDirectory(Dir)
+        Dim file = Path.Combine(Dir, name)
+        Const rate = 44100
+        Dim n = 40 * rate, beat = CInt(rate * 60 / bpm)
+        Using w As New BinaryWriter(IO.File.Create(file))
+            w.Write("RIFF".ToCharArray()) : w.Write(36 + n * 4) : w.Write("WAVEfmt ".ToCharArray())
+            w.Write(16) : w.Write(CShort(1)) : w.Write(CShort(2)) : w.Write(rate)
+            w.Write(rate * 4) : w.Write(CShort(4)) : w.Write(CShort(16))
+            w.Write("data".ToCharArray()) : w.Write(n * 4)
+            For i = 0 To n - 1
+                Dim k = i Mod beat
+                Dim s = If(k < 2000, CShort(20000 * Math.Exp(-k / 400.0) * Math.Sin(2 * Math.PI * 1000 * k / rate)), 0S)
+                w.Write(s) : w.Write(s)
+            Next
+        End Using
+        Return file
+    End Function
+
+    Private Shared Function Mixer() As MusicPlayer
+        Dim f = MainForm()
+        If Not IsOpen(Of MusicPlayer)() Then f.SimplyMixer.PerformClick()
+        Pump()
+        Dim mp = Global.Subs_Player_2.My.MyProject.Forms.MusicPlayer
+        Eject(mp)
+        Return mp
+    End Function
+
+    ''' <summary>Raises a control's event as WinForms does (its protected On... method).</summary>
+    Private Shared Sub Raise(c As Object, method As String, args As EventArgs)
+        c.GetType().GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {args.GetType()}, Nothing).Invoke(c, {args})
+    End Sub
+
+    Private Shared Function Field(mp As MusicPlayer, name As String) As Object
+        Return GetType(MusicPlayer).GetField(name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).GetValue(mp)
+    End Function
+
+    Private Shared Sub Until(cond As Func(Of Boolean), Optional ms As Integer = 8000)
+        Dim t = Date.Now.AddMilliseconds(ms)
+        While Not cond() AndAlso Date.Now < t
+            Pump(20)
+        End While
+    End Sub
+
+    Private Shared Function Drop(data As Object) As DragEventArgs
+        Return New DragEventArgs(New DataObject(DataFormats.StringFormat, data), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy)
+    End Function
+
+    ''' <summary>Loads a track (playlist-style "path^title^bpm" drop) on deck A or B and plays it.</summary>
+    Private Shared Sub LoadAndPlay(mp As MusicPlayer, deckB As Boolean, file As String, bpm As String)
+        Raise(If(deckB, mp.Label2, mp.Label1), "OnDragDrop", Drop(file & "^" & Path.GetFileName(file) & "^" & bpm))
+        Dim play = If(deckB, mp.Button8, mp.Button5)
+        Until(Function() play.Enabled)
+        play.PerformClick()
+        Until(Function() If(deckB, mp._soundOutB, mp._soundOutA) IsNot Nothing AndAlso If(deckB, mp._soundOutB, mp._soundOutA).PlaybackState = PlaybackState.Playing)
+    End Sub
+
+    Private Shared Sub Eject(mp As MusicPlayer)
+        mp.Button6.PerformClick() : mp.Button7.PerformClick()
+        mp.ColorSlider3.Value = 1 : mp.ColorSlider3.Value = 0
+        Pump(500)
+    End Sub
+
+    Private Shared Function PosMs(o As ISoundOut) As Double
+        Return o.WaveSource.GetPosition().TotalMilliseconds
+    End Function
+
+    <Fact>
+    Public Sub Job6_LoopLengthsCueAndMarkersInThePlaylist()
+        Dim mp = Mixer()
+        Dim file = Track("loop.wav", 120)
+        Raise(mp.ListView2, "OnDragDrop", New DragEventArgs(New DataObject(DataFormats.FileDrop, {file}), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
+        LoadAndPlay(mp, False, file, (120).ToString("F2"))
+        mp.Button14.PerformClick()
+        Assert.Equal("Loop 8", mp.Loop1.Text)
+        mp.Button15.PerformClick() : mp.Button15.PerformClick()
+        Assert.Equal("Loop 2", mp.Loop1.Text)
+        mp.Loop1.PerformClick()
+        Assert.Equal(Color.Red, mp.Loop1.BackColor)
+        mp.Loop1.PerformClick()
+        ' Start marker: the first click captures the position, "Set Start" stores it in the row.
+        Pump(300)
+        mp.StartA.PerformClick()
+        Assert.True(mp.NumericUpDown1.Value > 0, $"start {mp.NumericUpDown1.Value} {Program.StartA1}")
+        mp.StartA.PerformClick()
+        Assert.Equal(Color.Crimson, mp.StartA.BackColor)
+        Raise(mp.Label5, "OnClick", EventArgs.Empty)
+        Dim row = mp.ListView2.Items.Cast(Of ListViewItem).First(Function(r) r.Tag.ToString() = file)
+        Assert.Equal(String.Format("{0:mm\:ss\.ff}", TimeSpan.FromSeconds(mp.NumericUpDown1.Value)), row.SubItems(4).Text)
+        ' Cue: holding plays, releasing pauses and goes back to the cue point.
+        mp._soundOutA.Pause()
+        Dim cue = PosMs(mp._soundOutA)
+        Raise(mp.Button12, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
+        Until(Function() mp._soundOutA.PlaybackState = PlaybackState.Playing)
+        Pump(500)
+        Assert.True(PosMs(mp._soundOutA) > cue + 200, $"cue {cue} {PosMs(mp._soundOutA)}")
+        Raise(mp.Button12, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
+        Assert.Equal(PlaybackState.Paused, mp._soundOutA.PlaybackState)
+        Assert.InRange(PosMs(mp._soundOutA), cue - 50, cue + 50)
+        Eject(mp)
+        mp.StartA.PerformClick()
+    End Sub
+
+    <Fact>
+    Public Sub LoopStaysWithinItsBeats()
+        Dim mp = Mixer()
+        LoadAndPlay(mp, False, Track("loopbounds.wav", 120), (120).ToString("F2"))
+        mp.Button15.PerformClick()    ' Loop 4 -> Loop 2: two beats at 120 BPM = 1000 ms
+        Pump(300)
+        mp.Loop1.PerformClick()
+        Dim start = Program.Loop1Start
+        Dim seen As New List(Of Double)
+        Dim t = Date.Now.AddMilliseconds(2500)
+        While Date.Now < t
+            Pump(20)
+            seen.Add(PosMs(mp._soundOutA))
+        End While
+        Dim dbg = $"{Program.Loop1Enabled} {mp.Loop1.Text} {Program.ChangeBpmA} {Program.LoopA1} {CType(Field(mp, "_timer"), Timer).Enabled}"
+        mp.Loop1.PerformClick()
+        mp.Button14.PerformClick()
+        Eject(mp)
+        Assert.True(seen.Min() >= start - 50, $"{seen.Min()} < {start}")
+        ' The tick (16 ms) jumps back once the length is passed; the output reads ahead by its latency.
+        Assert.True(seen.Max() <= start + 1000 + 250, $"{seen.Max()} > {start} + 1000 {dbg}")
+        Assert.Contains(seen, Function(p) p < seen.Max() - 500)
+    End Sub
+
+    <Fact>
+    Public Sub Job7_AutoMixBothWaysAutoSyncBeatsAndProOnly()
+        Dim mp = Mixer()
+        Messages.Clear()
+        mp.Button20.PerformClick()
+        Assert.Contains("Only Pro users can use this function", Messages)
+        mp.AutoMixMode.Text = "AutoMix Mode:" & vbCrLf & "Immediate"
+        Raise(mp.AutoMixMode, "OnClick", EventArgs.Empty)
+        Assert.Equal("AutoMix Mode:" & vbCrLf & "Extend", mp.AutoMixMode.Text)
+        mp.AutoMixMode.Text = "AutoMix Mode:" & vbCrLf & "Hard"
+        LoadAndPlay(mp, False, Track("mixA.wav", 120), (120).ToString("F2"))
+        ' Beat indicator: the notification stream feeds OnSingleBlockRead, the beat index walks.
+        Until(Function() CInt(Field(mp, "beatIndexA")) >= 0)
+        Assert.True(CInt(Field(mp, "beatIndexA")) >= 0)
+        Raise(mp.Label2, "OnDragDrop", Drop(Track("mixB.wav", 126) & "^B^" & (126).ToString("F2")))
+        Until(Function() mp.Button8.Enabled)
+        mp.AutoSync.Checked = True
+        mp.AutoMix2.PerformClick()
+        Until(Function() mp._soundOutA Is Nothing, 10000)
+        Assert.Null(mp._soundOutA)
+        Assert.Equal(PlaybackState.Playing, mp._soundOutB.PlaybackState)
+        Assert.Equal((120).ToString("F2"), mp.LBpm2.Text)
+        ' Back from B to A.
+        Raise(mp.Label1, "OnDragDrop", Drop(Track("mixA2.wav", 120) & "^A^" & (120).ToString("F2")))
+        Until(Function() mp.Button5.Enabled)
+        mp.AutoSync.Checked = False
+        mp.AutoMix1.PerformClick()
+        Until(Function() mp._soundOutB Is Nothing, 10000)
+        Assert.Null(mp._soundOutB)
+        Assert.Equal(PlaybackState.Playing, mp._soundOutA.PlaybackState)
+        Eject(mp)
+    End Sub
+
+    <Fact>
+    Public Sub AutoMixPaceFollowsTheModeAndEndsTheOldDeck()
+        Dim mp = Mixer()
+        For Each m In {"SpeedUp", "Immediate"}
+            mp.AutoMixMode.Text = "AutoMix Mode:" & vbCrLf & m
+            LoadAndPlay(mp, False, Track("paceA.wav", 120), (120).ToString("F2"))
+            Raise(mp.Label2, "OnDragDrop", Drop(Track("paceB.wav", 120) & "^B^" & (120).ToString("F2")))
+            Until(Function() mp.Button8.Enabled)
+            mp.AutoMix2.PerformClick()
+            Until(Function() mp._soundOutB IsNot Nothing AndAlso mp._soundOutB.PlaybackState = PlaybackState.Playing)
+            Dim timer = CType(Field(mp, "_TimerMixA"), Timer)
+            Assert.Equal(If(m = "SpeedUp", 50, 80), timer.Interval)
+            If m = "SpeedUp" Then
+                Pump(600)
+                Assert.InRange(CInt(mp.ColorSlider3.Value), -90, 98)
+                Assert.Equal(0, (CInt(mp.ColorSlider3.Value) + 100) Mod 2)
+            End If
+            Until(Function() mp._soundOutA Is Nothing, 10000)
+            Assert.Null(mp._soundOutA)
+            Assert.False(timer.Enabled)
+            Eject(mp)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub Job8_PlaylistDragInReorderRemoveSaveLoadAndRestart()
+        Dim mp = Mixer()
+        mp.ListView2.Items.Clear()
+        Dim files = {Track("p1.wav", 120), Track("p2.wav", 124), Track("p3.wav", 128), Track("p4.wav", 132)}
+        Raise(mp.ListView2, "OnDragDrop", New DragEventArgs(New DataObject(DataFormats.FileDrop, files), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
+        Assert.Equal(4, mp.ListView2.Items.Count)
+        ' Reorder: the selected last row dropped on the first.
+        mp.ListView2.Items(3).Selected = True
+        Dim target = mp.ListView2.PointToScreen(mp.ListView2.Items(0).Bounds.Location + New Size(5, 3))
+        Raise(mp.ListView2, "OnDragDrop", New DragEventArgs(New DataObject("System.Windows.Forms.ListViewItem()", mp.ListView2.Items(3)), 0, target.X, target.Y, DragDropEffects.Move, DragDropEffects.Move))
+        Assert.Equal(files(3), mp.ListView2.Items(0).Tag)
+        mp.ListView2.SelectedItems.Clear()
+        mp.ListView2.Items(1).Selected = True
+        mp.RemoveFromPlaylist.PerformClick()
+        Assert.Equal({files(3), files(1), files(2)}, mp.ListView2.Items.Cast(Of ListViewItem).Select(Function(r) r.Tag.ToString()))
+        ' Kept across restarts: closing stores the list, the next opening restores it.
+        mp.BtnClose.PerformClick()
+        Pump()
+        Assert.False(IsOpen(Of MusicPlayer)())
+        mp = Mixer()
+        Assert.Equal({files(3), files(1), files(2)}, mp.ListView2.Items.Cast(Of ListViewItem).Select(Function(r) r.Tag.ToString()))
+    End Sub
+
+    <Fact>
+    Public Sub PlaylistSaveAndLoadRoundTrip()
+        Dim mp = Mixer()
+        mp.ListView2.Items.Clear()
+        Dim files = {Track("r1.wav", 120), Track("r2.wav", 124), Track("r3.wav", 128), Track("r4.wav", 132)}
+        Raise(mp.ListView2, "OnDragDrop", New DragEventArgs(New DataObject(DataFormats.FileDrop, files), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
+        mp.ListView2.Items(2).SubItems(9).Text = "Hard"
+        Dim before = mp.ListView2.Items.Cast(Of ListViewItem).Select(Function(r) r.Tag.ToString() & "|" & String.Join("|", r.SubItems.Cast(Of ListViewItem.ListViewSubItem).Skip(1).Select(Function(s) s.Text.Trim))).ToList()
+        Dim list = Path.Combine(Dir, "round.smpl")
+        IO.File.Delete(list)
+        Messages.Clear()
+        AnswerFileDialog(list)
+        mp.Button18.PerformClick()
+        Assert.Contains("Playlist Saved", Messages)
+        mp.ListView2.Items.Clear()
+        AnswerFileDialog(list)
+        mp.Button19.PerformClick()
+        Dim after = mp.ListView2.Items.Cast(Of ListViewItem).Select(Function(r) r.Tag.ToString() & "|" & String.Join("|", r.SubItems.Cast(Of ListViewItem.ListViewSubItem).Skip(1).Select(Function(s) s.Text.Trim))).ToList()
+        Assert.Equal(before, after)
+        mp.ListView2.Items.Clear()
+    End Sub
+
+    ''' <summary>Types the path into the next file dialog that opens and presses its OK button, as a user does.</summary>
+    Private Shared Sub AnswerFileDialog(file As String)
+        Dim t As New Timer With {.Interval = 100}
+        AddHandler t.Tick,
+            Sub()
+                Dim dlg = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(x) x.GetType().Name.Contains("FileDialog"))
+                If dlg Is Nothing Then Return
+                t.Stop()
+                Dim all = Descendants(dlg).ToList()
+                Dim box = all.OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown AndAlso c.Visible AndAlso c.Enabled AndAlso c.Parent Is dlg)
+                box.Text = file
+                dlg.AcceptButton.PerformClick()
+            End Sub
+        t.Start()
+    End Sub
+
+    Private Shared Iterator Function Descendants(c As Control) As IEnumerable(Of Control)
+        For Each x As Control In c.Controls
+            Yield x
+            For Each y In Descendants(x)
+                Yield y
+            Next
+        Next
+    End Function
+
+    <Fact>
+    Public Sub Job9_DeviceMenusMicAndVuMeters()
+        Dim mp = Mixer()
+        For Each menu In {mp.PlaybackOutput, mp.HeadphonesOutput, mp.MicrophoneInput}
+            menu.ShowDropDown()
+            Pump(50)
+            Assert.True(menu.DropDownItems.Count > 0, menu.Name)
+            menu.DropDownItems(0).PerformClick()
+            menu.HideDropDown()
+        Next
+        Assert.NotEqual("Default", Global.Subs_Player_2.My.MySettings.Default.Djplayback)
+        Assert.NotEqual("Default", Global.Subs_Player_2.My.MySettings.Default.Djmic)
+        ' With a headphone device chosen (the same stand-in as the output) deck A plays; meters move.
+        LoadAndPlay(mp, False, Track("vu.wav", 120), (120).ToString("F2"))
+        Until(Function() mp.VerticalBar.Image IsNot Nothing)
+        Assert.NotNull(mp.VerticalBar.Image)
+        Eject(mp)
+        mp.Button1.PerformClick()
+        Dim timerMic = CType(Field(mp, "_timerMic"), Timer)
+        Dim meter = mp.PictureBox1.Image
+        Assert.True(timerMic.Enabled Or Not CType(Field(mp, "micVolume"), Object).IsMuted)
+        mp.Button1.PerformClick()
+        Assert.False(timerMic.Enabled)
+        Global.Subs_Player_2.My.MySettings.Default.Djplayback = "Default" : Global.Subs_Player_2.My.MySettings.Default.Djheadphones = "Default" : Global.Subs_Player_2.My.MySettings.Default.Djmic = "Default"
+    End Sub
+
+    <Fact>
+    Public Sub Job10_SeekScrubBrowserHelpAndWindowButtons()
+        Dim mp = Mixer()
+        Dim file = Track("seek.wav", 120)
+        ' File browser: a path dragged out of ListView1 arrives at the deck as a String().
+        mp.ListView1.Items.Add(New ListViewItem(Path.GetFileName(file)) With {.Tag = file})
+        Raise(mp.Label1, "OnDragDrop", Drop({file}))
+        Until(Function() mp.Button5.Enabled)
+        Assert.Equal(file, mp.SongA)
+        mp.Button5.PerformClick()
+        Until(Function() mp._soundOutA IsNot Nothing AndAlso mp._soundOutA.PlaybackState = PlaybackState.Playing)
+        ' Overview click at three quarters seeks to three quarters of the track (40 s -> 30 s).
+        Raise(mp.pictureBoxTop, "OnMouseClick", New MouseEventArgs(MouseButtons.Left, 1, mp.pictureBoxTop.Width * 3 \ 4, 10, 0))
+        Assert.InRange(PosMs(mp._soundOutA), 29000, 31500)
+        ' Drag on the beat strip moves the position.
+        Dim before = PosMs(mp._soundOutA)
+        Raise(mp.PictureBox4, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 400, 20, 0))
+        Raise(mp.PictureBox4, "OnMouseMove", New MouseEventArgs(MouseButtons.Left, 0, 300, 20, 0))
+        Raise(mp.PictureBox4, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 300, 20, 0))
+        Assert.True(Math.Abs(PosMs(mp._soundOutA) - before) > 100)
+        Eject(mp)
+        ' Keyboard help opens Form2 with the key list.
+        Dim help As String = Nothing
+        Dim t As New Timer With {.Interval = 100}
+        AddHandler t.Tick, Sub()
+                               Dim f2 = Application.OpenForms.OfType(Of Form2).FirstOrDefault()
+                               If f2 Is Nothing Then Return
+                               t.Stop() : help = f2.TextBox1.Text : f2.Close()
+                           End Sub
+        t.Start()
+        mp.KeyboardTool.PerformClick()
+        Assert.Contains("NumPad1 = Play A", help)
+        ' Window buttons.
+        Dim top = mp.TopMost
+        mp.OnTop.PerformClick()
+        Assert.NotEqual(top, mp.TopMost)
+        mp.OnTop.PerformClick()
+        mp.BtnMinimize.PerformClick()
+        Assert.Equal(FormWindowState.Minimized, mp.WindowState)
+        mp.WindowState = FormWindowState.Normal
+    End Sub
+
+End Class
