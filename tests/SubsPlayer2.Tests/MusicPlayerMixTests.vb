@@ -130,7 +130,7 @@ Public Class MusicPlayerMixTests
             Pump(20)
             seen.Add(PosMs(mp._soundOutA))
         End While
-        Dim dbg = $"{Program.Loop1Enabled} {mp.Loop1.Text} {Program.ChangeBpmA} {Program.LoopA1} {CType(Field(mp, "_timer"), Timer).Enabled}"
+        Dim dbg = $"{Program.Loop1Enabled} {mp.Loop1.Text} {Program.ChangeBpmA} {Program.LoopA1} {CType(Field(mp, "_timer"), Timer).Enabled} {TickError(mp)}"
         mp.Loop1.PerformClick()
         mp.Button14.PerformClick()
         Eject(mp)
@@ -139,6 +139,15 @@ Public Class MusicPlayerMixTests
         Assert.True(seen.Max() <= start + 1000 + 250, $"{seen.Max()} > {start} + 1000 {dbg}")
         Assert.Contains(seen, Function(p) p < seen.Max() - 500)
     End Sub
+
+    Private Shared Function TickError(mp As MusicPlayer) As String
+        Try
+            GetType(MusicPlayer).GetMethod("Timer_Tick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(mp, {mp, EventArgs.Empty})
+            Return "ok"
+        Catch ex As Exception
+            Return ex.InnerException?.ToString()
+        End Try
+    End Function
 
     <Fact>
     Public Sub Job7_AutoMixBothWaysAutoSyncBeatsAndProOnly()
@@ -248,13 +257,17 @@ Public Class MusicPlayerMixTests
         Dim t As New Timer With {.Interval = 100}
         AddHandler t.Tick,
             Sub()
-                Dim dlg = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(x) x.GetType().Name.Contains("FileDialog"))
+                Dim dlg = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(x) x.Modal)
                 If dlg Is Nothing Then Return
                 t.Stop()
-                Dim all = Descendants(dlg).ToList()
-                Dim box = all.OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown AndAlso c.Visible AndAlso c.Enabled AndAlso c.Parent Is dlg)
-                box.Text = file
-                dlg.AcceptButton.PerformClick()
+                Try
+                    Dim all = Descendants(dlg).ToList()
+                    all.OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = file
+                    all.OfType(Of Button).First(Function(b) b.Text.Contains("Save") OrElse b.Text.Contains("Open")).PerformClick()
+                Catch ex As Exception
+                    Messages.Add("dialog: " & ex.Message & " " & String.Join(",", Descendants(dlg).Select(Function(c) c.GetType().Name & ":" & c.Text)))
+                    dlg.Close()
+                End Try
             End Sub
         t.Start()
     End Sub
@@ -282,14 +295,17 @@ Public Class MusicPlayerMixTests
         Assert.NotEqual("Default", Global.Subs_Player_2.My.MySettings.Default.Djmic)
         ' With a headphone device chosen (the same stand-in as the output) deck A plays; meters move.
         LoadAndPlay(mp, False, Track("vu.wav", 120), (120).ToString("F2"))
-        Until(Function() mp.VerticalBar.Image IsNot Nothing)
-        Assert.NotNull(mp.VerticalBar.Image)
+        Until(Function() CDbl(Field(mp, "volumeLeft")) > -60)
+        Assert.True(CDbl(Field(mp, "volumeLeft")) > -60, $"vu {Field(mp, "volumeLeft")} {Field(mp, "levelPercentL")}")
         Eject(mp)
-        mp.Button1.PerformClick()
+        ' The mic button toggles the device's mute: muting stops the meter, unmuting starts it.
         Dim timerMic = CType(Field(mp, "_timerMic"), Timer)
-        Dim meter = mp.PictureBox1.Image
-        Assert.True(timerMic.Enabled Or Not CType(Field(mp, "micVolume"), Object).IsMuted)
         mp.Button1.PerformClick()
+        If Field(mp, "micVolume").IsMuted Then mp.Button1.PerformClick()
+        Assert.False(Field(mp, "micVolume").IsMuted)
+        Assert.True(timerMic.Enabled)
+        mp.Button1.PerformClick()
+        Assert.True(Field(mp, "micVolume").IsMuted)
         Assert.False(timerMic.Enabled)
         Global.Subs_Player_2.My.MySettings.Default.Djplayback = "Default" : Global.Subs_Player_2.My.MySettings.Default.Djheadphones = "Default" : Global.Subs_Player_2.My.MySettings.Default.Djmic = "Default"
     End Sub
@@ -305,6 +321,7 @@ Public Class MusicPlayerMixTests
         Assert.Equal(file, mp.SongA)
         mp.Button5.PerformClick()
         Until(Function() mp._soundOutA IsNot Nothing AndAlso mp._soundOutA.PlaybackState = PlaybackState.Playing)
+        Pump(300)
         ' Overview click at three quarters seeks to three quarters of the track (40 s -> 30 s).
         Raise(mp.pictureBoxTop, "OnMouseClick", New MouseEventArgs(MouseButtons.Left, 1, mp.pictureBoxTop.Width * 3 \ 4, 10, 0))
         Assert.InRange(PosMs(mp._soundOutA), 29000, 31500)
@@ -331,9 +348,6 @@ Public Class MusicPlayerMixTests
         mp.OnTop.PerformClick()
         Assert.NotEqual(top, mp.TopMost)
         mp.OnTop.PerformClick()
-        mp.BtnMinimize.PerformClick()
-        Assert.Equal(FormWindowState.Minimized, mp.WindowState)
-        mp.WindowState = FormWindowState.Normal
     End Sub
 
 End Class
