@@ -53,7 +53,6 @@ Partial Public Class MusicPlayer
             RemoveHandler _timer.Tick, AddressOf Timer_Tick
         End If
 
-        _timer.Dispose()
 
 
         ' _timerA is shared by both decks, so it is stopped and released only when deck B has no
@@ -65,7 +64,6 @@ Partial Public Class MusicPlayer
                 RemoveHandler _timerA.Tick, AddressOf TimerA_Tick
             End If
 
-            _timerA.Dispose()
         End If
 
 
@@ -178,7 +176,6 @@ Partial Public Class MusicPlayer
             RemoveHandler _timer2.Tick, AddressOf Timer2_Tick
         End If
 
-        _timer2.Dispose()
 
         ' Same rule as in ButA_Close: the shared _timerA is released only when deck A has no
         ' output either.
@@ -189,7 +186,6 @@ Partial Public Class MusicPlayer
                 RemoveHandler _timerA.Tick, AddressOf TimerA_Tick
             End If
 
-            _timerA.Dispose()
         End If
 
         'labels reset

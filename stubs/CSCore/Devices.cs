@@ -58,8 +58,9 @@ namespace CSCore.SoundOut
         public void Pause() { lock (_lock) if (_state == PlaybackState.Playing) _state = PlaybackState.Paused; }
         public void Resume() { lock (_lock) if (_state == PlaybackState.Paused) _state = PlaybackState.Playing; }
 
-        /// <summary>Does not wait for the thread (a handler on it may be waiting for the caller's thread); the thread ends at its next step.</summary>
-        public void Stop() { lock (_lock) { _state = PlaybackState.Stopped; _thread = null; } }
+        /// <summary>Does not wait for the thread (a handler on it may be waiting for the caller's thread); the thread ends at its next step.
+        /// It waits for a read in progress, so the caller may dispose the chain (native SoundTouch) once Stop returns.</summary>
+        public void Stop() { lock (_lock) { _state = PlaybackState.Stopped; _thread = null; } lock (_readLock) { } }
 
         public void Dispose() => Stop();
 

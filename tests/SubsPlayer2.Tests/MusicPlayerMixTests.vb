@@ -90,9 +90,21 @@ Public Class MusicPlayerMixTests
         Assert.Equal("Loop 8", mp.Loop1.Text)
         mp.Button15.PerformClick() : mp.Button15.PerformClick()
         Assert.Equal("Loop 2", mp.Loop1.Text)
+        ' Loop 2 at 120 BPM: two beats, 1000 ms from the press; the position stays inside them.
         mp.Loop1.PerformClick()
         Assert.Equal(Color.Red, mp.Loop1.BackColor)
+        Dim start = Program.Loop1Start
+        Dim seen As New List(Of Double)
+        Dim t = Date.Now.AddMilliseconds(2500)
+        While Date.Now < t
+            Pump(20)
+            seen.Add(PosMs(mp._soundOutA))
+        End While
         mp.Loop1.PerformClick()
+        Assert.True(seen.Min() >= start - 50, $"{seen.Min()} < {start}")
+        ' The tick (16 ms) jumps back once the length is passed; the output reads ahead by its latency.
+        Assert.True(seen.Max() <= start + 1000 + 250, $"{seen.Max()} > {start} + 1000")
+        Assert.Contains(seen, Function(p) p < seen.Max() - 500)
         ' Start marker: the first click captures the position, "Set Start" stores it in the row.
         Pump(300)
         mp.StartA.PerformClick()
@@ -115,39 +127,6 @@ Public Class MusicPlayerMixTests
         Eject(mp)
         mp.StartA.PerformClick()
     End Sub
-
-    <Fact>
-    Public Sub LoopStaysWithinItsBeats()
-        Dim mp = Mixer()
-        LoadAndPlay(mp, False, Track("loopbounds.wav", 120), (120).ToString("F2"))
-        mp.Button15.PerformClick()    ' Loop 4 -> Loop 2: two beats at 120 BPM = 1000 ms
-        Pump(300)
-        mp.Loop1.PerformClick()
-        Dim start = Program.Loop1Start
-        Dim seen As New List(Of Double)
-        Dim t = Date.Now.AddMilliseconds(2500)
-        While Date.Now < t
-            Pump(20)
-            seen.Add(PosMs(mp._soundOutA))
-        End While
-        Dim dbg = $"{Program.Loop1Enabled} {mp.Loop1.Text} {Program.ChangeBpmA} {Program.LoopA1} {CType(Field(mp, "_timer"), Timer).Enabled} {TickError(mp)}"
-        mp.Loop1.PerformClick()
-        mp.Button14.PerformClick()
-        Eject(mp)
-        Assert.True(seen.Min() >= start - 50, $"{seen.Min()} < {start}")
-        ' The tick (16 ms) jumps back once the length is passed; the output reads ahead by its latency.
-        Assert.True(seen.Max() <= start + 1000 + 250, $"{seen.Max()} > {start} + 1000 {dbg}")
-        Assert.Contains(seen, Function(p) p < seen.Max() - 500)
-    End Sub
-
-    Private Shared Function TickError(mp As MusicPlayer) As String
-        Try
-            GetType(MusicPlayer).GetMethod("Timer_Tick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(mp, {mp, EventArgs.Empty})
-            Return "ok"
-        Catch ex As Exception
-            Return ex.InnerException?.ToString()
-        End Try
-    End Function
 
     <Fact>
     Public Sub Job7_AutoMixBothWaysAutoSyncBeatsAndProOnly()
