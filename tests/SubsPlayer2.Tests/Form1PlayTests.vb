@@ -6,6 +6,7 @@ Imports Sets = Subs_Player_2.My.MySettings
 ''' handlers on media the tests make with ffmpeg, then the rules they rest on.
 ''' </summary>
 Public Class Form1PlayTests
+    Implements IDisposable
 
     Private Shared ReadOnly Dir As String = Path.Combine(Path.GetTempPath(), "subsplayer2-play")
 
@@ -65,6 +66,14 @@ Public Class Form1PlayTests
         Return f
     End Function
 
+    Private ReadOnly Title As String = MainForm().LabelTitle.Text
+
+    ''' <summary>Each test ends with Form1 stopped and its title as found.</summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Dim f = Fresh()
+        f.Text = Title : f.LabelTitle.Text = Title
+    End Sub
+
     <Fact>
     Public Sub Job1_OpensVideoWithEncodedSubtitleMusicAndIptvList()
         Dim f = Fresh()
@@ -106,6 +115,7 @@ Public Class Form1PlayTests
         Assert.True(Until(Function() Messages.Contains(".m3u list saved")), String.Join("|", Messages))
         Dim sptv = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), "SubsPlayer", "livetv", "Κανάλια.sptv")
         Assert.Contains("example.invalid/one.m3u8", IO.File.ReadAllText(sptv))
+        IO.File.Delete(sptv)
 
         ' A second start of the program hands its file to this one.
         Dim app = Global.Subs_Player_2.My.MyProject.Application

@@ -6,6 +6,7 @@ Imports Subs_Player_2
 ''' update and Pro) through Form1's own handlers on media the tests make, then the rules they rest on.
 ''' </summary>
 Public Class Form1ViewTests
+    Implements IDisposable
 
     Private Shared ReadOnly Dir As String = Path.Combine(Path.GetTempPath(), "subsplayer2-form1view")
     Private Shared ReadOnly Property Forms As Global.Subs_Player_2.My.MyProject.MyForms = Global.Subs_Player_2.My.MyProject.Forms
@@ -81,6 +82,16 @@ Public Class Form1ViewTests
         System.IO.File.WriteAllText(file, sb.ToString())
         Return file
     End Function
+
+    Private ReadOnly Title As String = MainForm().LabelTitle.Text
+
+    ''' <summary>Each test ends with Form1 stopped, its list closed and its title as found.</summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Dim f = MainForm()
+        If f.ListToolStripMenuItem.Checked Then f.ListToolStripMenuItem.PerformClick() : Pump()
+        f.Button3.PerformClick()
+        f.Text = Title : f.LabelTitle.Text = Title
+    End Sub
 
     <Fact>
     Public Sub Job4_Subtitles()

@@ -6,6 +6,7 @@ Imports Subs_Player_2
 ''' through Form4's own controls and handlers, playing through Form1's player.
 ''' </summary>
 Public Class Form4Tests
+    Implements IDisposable
 
     Private Shared ReadOnly TestDir As String = Path.Combine(Path.GetTempPath(), "subsplayer2-form4")
 
@@ -71,6 +72,16 @@ Public Class Form4Tests
 
     Private Shared Sub Raise(target As Object, method As String, e As EventArgs)
         target.GetType().GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, {e})
+    End Sub
+
+    Private ReadOnly Title As String = MainForm().LabelTitle.Text
+
+    ''' <summary>Each test ends with Form1 out of second-screen mode, its list closed, stopped, its title as found.</summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If IsOpen(Of Form4)() Then F4().Button13.PerformClick() : Pump()
+        If F1.ListToolStripMenuItem.Checked Then F1.ListToolStripMenuItem.PerformClick() : Pump()
+        F1.Button3.PerformClick()
+        F1.Text = Title : F1.LabelTitle.Text = Title
     End Sub
 
     <Fact>
