@@ -33,6 +33,12 @@ Public Class MusicPlayerMixTests
     End Function
 
     Private Shared Function Mixer() As MusicPlayer
+        ' xUnit gives each test its own sync context; only a test that builds a control gets the
+        ' WinForms one the program's UI thread has. Without it the Await continuations of Button5/8
+        ' run on pool threads, and Mono ticks a Forms.Timer only on the thread that started it.
+        If Not TypeOf Threading.SynchronizationContext.Current Is WindowsFormsSynchronizationContext Then
+            Threading.SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
+        End If
         Dim f = MainForm()
         If Not IsOpen(Of MusicPlayer)() Then f.SimplyMixer.PerformClick()
         Pump()
@@ -86,6 +92,7 @@ Public Class MusicPlayerMixTests
         Dim file = Track("loop.wav", 120)
         Raise(mp.ListView2, "OnDragDrop", New DragEventArgs(New DataObject(DataFormats.FileDrop, {file}), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
         LoadAndPlay(mp, False, file, (120).ToString("F2"))
+        mp.Loop1.Text = "Loop 4"
         mp.Button14.PerformClick()
         Assert.Equal("Loop 8", mp.Loop1.Text)
         mp.Button15.PerformClick() : mp.Button15.PerformClick()
@@ -116,9 +123,7 @@ Public Class MusicPlayerMixTests
         mp.StartA.PerformClick()
     End Sub
 
-    ' Open: after AutoMixPaceFollowsTheModeAndEndsTheOldDeck has run in the same process, deck A's loop
-    ' never jumps back (Timer_Tick does not reach the loop step); alone, or after the other tests, it passes.
-    <Fact(Skip:="open: fails after an auto-mix handover ran earlier in the process (see report)")>
+    <Fact>
     Public Sub LoopStaysWithinItsBeats()
         Dim mp = Mixer()
         LoadAndPlay(mp, False, Track("loopbounds.wav", 120), (120).ToString("F2"))
