@@ -11,13 +11,6 @@ Public Class ExplorerTests
     Private Shared ReadOnly Hls As String = Path.Combine(Path.GetTempPath(), "explorer_live.m3u8")
     Private Const NBSP As Char = ChrW(160)
 
-    Private Shared Sub Until(cond As Func(Of Boolean), Optional ms As Integer = 8000)
-        Dim t = Date.Now.AddMilliseconds(ms)
-        Do While Not cond() AndAlso Date.Now < t
-            Pump(50)
-        Loop
-    End Sub
-
     ''' <summary>Raises a control event the way a mouse does (OnDoubleClick, OnClick).</summary>
     Private Shared Sub Raise(c As Control, name As String, Optional args As EventArgs = Nothing)
         GetType(Control).GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {If(args, EventArgs.Empty)})
@@ -36,7 +29,7 @@ Public Class ExplorerTests
         Messages.Clear()
         f.Button9.PerformClick()
         Dim x = Application.OpenForms.OfType(Of Explorer1).First
-        Until(Function() x.TreeView.Nodes.Count = 7 AndAlso x.TreeView.Nodes("Key6").Nodes.Count > 0)
+        PumpUntil(Function() x.TreeView.Nodes.Count = 7 AndAlso x.TreeView.Nodes("Key6").Nodes.Count > 0, 8)
         Return x
     End Function
 
@@ -134,7 +127,7 @@ Public Class ExplorerTests
         x.TreeView.SelectedNode = TitleNode(x)
         x.ProsthToolStripMenuItem.PerformClick()
         Assert.Equal("5Test TV" & NBSP, Global.Subs_Player_2.My.MySettings.Default.FavorT)
-        Until(Function() x.TreeView.Nodes.Count = 7 AndAlso x.TreeView.Nodes("Key0").Nodes.Count > 0)
+        PumpUntil(Function() x.TreeView.Nodes.Count = 7 AndAlso x.TreeView.Nodes("Key0").Nodes.Count > 0, 8)
         x.TreeView.SelectedNode = TitleNode(x)
         x.ProsthToolStripMenuItem.PerformClick()
         Assert.Equal("Υπάρχει ήδη στα Αγαπημένα.", Messages.Last)
@@ -171,7 +164,7 @@ Public Class ExplorerTests
         Choose(Entries(x), "Local One")
         Assert.True(x.Button2.Enabled)
         x.Button2.PerformClick()
-        Until(Function() f.VlcControl1.IsPlaying)
+        PumpUntil(Function() f.VlcControl1.IsPlaying, 8)
         Assert.True(f.VlcControl1.IsPlaying, String.Join("|", Messages))
         Assert.True(iptv)
         Assert.Equal("Subs Player Explorer - Local One", x.LabelTitle.Text)
@@ -231,7 +224,7 @@ Public Class ExplorerTests
         x.ToolStripMenuItem2.PerformClick()
         Assert.Equal("5Test TV" & NBSP, favs.FavorT)
         Pump(300)
-        Until(Function() x.TreeView.Nodes.Count = 7 AndAlso x.TreeView.Nodes("Key6").Nodes.Count = 2)
+        PumpUntil(Function() x.TreeView.Nodes.Count = 7 AndAlso x.TreeView.Nodes("Key6").Nodes.Count = 2, 8)
         favs.FavorT = "5Test" & NBSP & "5Test TV" & NBSP
         x.TreeView.SelectedNode = x.TreeView.Nodes("Key6").Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "Test")
         x.NoProsthToolStripMenuItem.PerformClick()
@@ -255,7 +248,7 @@ Public Class ExplorerTests
         Dim before = Messages.Count
         Choose(lv, "Fresh*")
         x.Button2.PerformClick()
-        Until(Function() f.VlcControl1.IsPlaying)
+        PumpUntil(Function() f.VlcControl1.IsPlaying, 8)
         Assert.True(f.VlcControl1.IsPlaying)
         Assert.Equal(before, Messages.Count)
         f.VlcControl1.Stop()

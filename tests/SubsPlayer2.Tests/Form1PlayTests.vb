@@ -26,14 +26,6 @@ Public Class Form1PlayTests
         Return Media(name, "-f lavfi -i testsrc=size=320x240:rate=25 -f lavfi -i sine=frequency=440 -t 20 -c:v libx264 -pix_fmt yuv420p -c:a aac -shortest")
     End Function
 
-    Private Shared Function Until(condition As Func(Of Boolean), Optional seconds As Double = 10) As Boolean
-        Dim limit = Date.Now.AddSeconds(seconds)
-        Do Until condition() OrElse Date.Now > limit
-            Pump(50)
-        Loop
-        Return condition()
-    End Function
-
     ''' <summary>Answers the dialog's next showing with a path, as a user types it and presses Open.</summary>
     Private Shared Sub AnswerFileDialog(dialog As FileDialog, file As String)
         Dim field = Function(name As String) GetType(FileDialog).GetField(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(dialog)
@@ -90,7 +82,7 @@ Public Class Form1PlayTests
         Dim film = Video("film_encoded.mp4")
         AnswerFileDialog(f.OpenFileDialog1, film)
         f.ToolStripMenuItem2.PerformClick()
-        Assert.True(Until(Function() f.VlcControl1.IsPlaying AndAlso f.VlcControl1.SubTitles.Count > 0), f.VlcControl1.IsPlaying & f.VlcControl1.SubTitles.Count & f.TextBox5.Text & String.Join("|", Messages))
+        Assert.True(PumpUntil(Function() f.VlcControl1.IsPlaying AndAlso f.VlcControl1.SubTitles.Count > 0), f.VlcControl1.IsPlaying & f.VlcControl1.SubTitles.Count & f.TextBox5.Text & String.Join("|", Messages))
         Assert.Equal("Καλωσόρισμα", f.VlcControl1.Video.Marquee.Text)
         Assert.Contains("Res:320x240", f.LabelTitle.Text)
         Assert.DoesNotContain("Error 2", Messages)
@@ -101,7 +93,7 @@ Public Class Form1PlayTests
         Dim song = Media("song.mp3", $"-f lavfi -i sine=frequency=330 -t 8 -i ""{cover}"" -map 0 -map 1 -c:v png -id3v2_version 3 -metadata artist=Καλλιτέχνης -metadata title=Τραγούδι -disposition:v attached_pic")
         Dim drop As New DataObject(DataFormats.FileDrop, New String() {song})
         Handler(f, "VlcControl1_DragDrop", New DragEventArgs(drop, 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
-        Assert.True(Until(Function() _soundOut IsNot Nothing AndAlso _soundOut.PlaybackState = CSCore.SoundOut.PlaybackState.Playing), String.Join("|", Messages))
+        Assert.True(PumpUntil(Function() _soundOut IsNot Nothing AndAlso _soundOut.PlaybackState = CSCore.SoundOut.PlaybackState.Playing), String.Join("|", Messages))
         Assert.NotNull(_equalizer)
         Assert.Contains("Καλλιτέχνης", f.Label5.Text)
         Assert.Contains("Τραγούδι", f.Label5.Text)
@@ -112,7 +104,7 @@ Public Class Form1PlayTests
         IO.File.WriteAllText(m3u, "#EXTM3U" & vbLf & "#EXTINF:-1,Ένα" & vbLf & "http://example.invalid/one.m3u8" & vbLf)
         f.TextBox4.Text = m3u
         f.Button5.PerformClick()
-        Assert.True(Until(Function() Messages.Contains(".m3u list saved")), String.Join("|", Messages))
+        Assert.True(PumpUntil(Function() Messages.Contains(".m3u list saved")), String.Join("|", Messages))
         Dim sptv = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), "SubsPlayer", "livetv", "Κανάλια.sptv")
         Assert.Contains("example.invalid/one.m3u8", IO.File.ReadAllText(sptv))
         IO.File.Delete(sptv)
@@ -121,7 +113,7 @@ Public Class Form1PlayTests
         Dim app = Global.Subs_Player_2.My.MyProject.Application
         app.GetType().GetMethod("MyApplication_StartupNextInstance", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(app,
             {app, New Microsoft.VisualBasic.ApplicationServices.StartupNextInstanceEventArgs(New ObjectModel.ReadOnlyCollection(Of String)({film}), True)})
-        Assert.True(Until(Function() f.VlcControl1.IsPlaying AndAlso _soundOut Is Nothing), String.Join("|", Messages))
+        Assert.True(PumpUntil(Function() f.VlcControl1.IsPlaying AndAlso _soundOut Is Nothing), String.Join("|", Messages))
         Assert.Equal(film, f.TextBox5.Text)
         f.Button3.PerformClick()
     End Sub
@@ -133,14 +125,14 @@ Public Class Form1PlayTests
         Sets.Default.PlayPos = ""
         f.TextBox4.Text = film
         f.Button5.PerformClick()
-        Assert.True(Until(Function() f.VlcControl1.IsPlaying AndAlso f.VlcControl1.Time > 3500), String.Join("|", Messages))
+        Assert.True(PumpUntil(Function() f.VlcControl1.IsPlaying AndAlso f.VlcControl1.Time > 3500), String.Join("|", Messages))
         f.Button1.PerformClick()
-        Assert.True(Until(Function() Not f.VlcControl1.IsPlaying), "pause")
+        Assert.True(PumpUntil(Function() Not f.VlcControl1.IsPlaying), "pause")
         f.Button1.PerformClick()
-        Assert.True(Until(Function() f.VlcControl1.IsPlaying), "play")
+        Assert.True(PumpUntil(Function() f.VlcControl1.IsPlaying), "play")
         f.Button12.PerformClick()
         Assert.InRange(f.VlcControl1.Time, 13000, 16000)
-        Assert.True(Until(Function() f.Label7.Text.StartsWith("00:00:1") AndAlso f.Label3.Text.EndsWith(" / 00:00:20") AndAlso f.TrackBar1.Value >= 13), $"{f.Label7.Text}|{f.Label3.Text}|{f.TrackBar1.Value}|{f.Timer2.Enabled}")
+        Assert.True(PumpUntil(Function() f.Label7.Text.StartsWith("00:00:1") AndAlso f.Label3.Text.EndsWith(" / 00:00:20") AndAlso f.TrackBar1.Value >= 13), $"{f.Label7.Text}|{f.Label3.Text}|{f.TrackBar1.Value}|{f.Timer2.Enabled}")
         f.Button11.PerformClick()
         Assert.InRange(f.VlcControl1.Time, 3000, 6000)
         f.Button12.PerformClick()
@@ -151,7 +143,7 @@ Public Class Form1PlayTests
         Assert.Matches(Text.RegularExpressions.Regex.Escape(film) & "\^1[3-6]\d{3}" & ChrW(160), Sets.Default.PlayPos)
         f.TextBox4.Text = film
         f.Button5.PerformClick()
-        Assert.True(Until(Function() f.VlcControl1.IsPlaying), "again")
+        Assert.True(PumpUntil(Function() f.VlcControl1.IsPlaying), "again")
         Assert.InRange(f.VlcControl1.Time, at - 1000, at + 3000)
         f.Button3.PerformClick()
         Assert.Null(f.VlcControl1.GetCurrentMedia())
@@ -160,7 +152,7 @@ Public Class Form1PlayTests
         Assert.Equal(0, f.Button1.ImageIndex)
         f.MemplayToolStripMenuItem.PerformClick()
         Assert.Equal("", Sets.Default.PlayPos)
-        Assert.True(Until(Function() Messages.Count = 1), "cleared")
+        Assert.True(PumpUntil(Function() Messages.Count = 1), "cleared")
     End Sub
 
     <Fact>
@@ -169,7 +161,7 @@ Public Class Form1PlayTests
         Dim film = Media("twolang.mkv", "-f lavfi -i testsrc=size=320x240:rate=25 -f lavfi -i sine=frequency=440 -f lavfi -i sine=frequency=660 -t 10 -map 0 -map 1 -map 2 -c:v libx264 -pix_fmt yuv420p -c:a aac -shortest")
         f.TextBox4.Text = film
         f.Button5.PerformClick()
-        Assert.True(Until(Function() f.VlcControl1.IsPlaying), String.Join("|", Messages))
+        Assert.True(PumpUntil(Function() f.VlcControl1.IsPlaying), String.Join("|", Messages))
         f.TrackBar2.Value = 60
         Handler(f, "TrackBar2_Scroll", New ScrollEventArgs(ScrollEventType.ThumbPosition, 60))
         Assert.Equal(60, f.VlcControl1.Audio.Volume)
@@ -196,12 +188,12 @@ Public Class Form1PlayTests
         Dim tone = Media("tone.wav", "-f lavfi -i sine=frequency=440 -t 6")
         f.TextBox4.Text = tone
         f.Button5.PerformClick()
-        Assert.True(Until(Function() _soundOut IsNot Nothing), String.Join("|", Messages))
+        Assert.True(PumpUntil(Function() _soundOut IsNot Nothing), String.Join("|", Messages))
         Assert.IsType(Of CSCore.SoundOut.DirectSoundOut)(_soundOut)
         f.WasapiToolStripMenuItem.PerformClick()
         f.TextBox4.Text = tone
         f.Button5.PerformClick()
-        Assert.True(Until(Function() TypeOf _soundOut Is CSCore.SoundOut.WasapiOut))
+        Assert.True(PumpUntil(Function() TypeOf _soundOut Is CSCore.SoundOut.WasapiOut))
         f.Button3.PerformClick()
 
         ' The Windows default output device: Form5 from the Sound menu, through the endpoints.
@@ -225,7 +217,7 @@ Public Class Form1PlayTests
         ' No playlist: the track stops.
         f.TextBox4.Text = a
         f.Button5.PerformClick()
-        Assert.True(Until(Function() f.VlcControl1.GetCurrentMedia() Is Nothing AndAlso f.Label7.Text = ""), $"{f.VlcControl1.Time}|{f.VlcControl1.Length}|{f.VlcControl1.State}|{f.Label3.Text}|{f.Label7.Text}|{f.Timer2.Enabled}")
+        Assert.True(PumpUntil(Function() f.VlcControl1.GetCurrentMedia() Is Nothing AndAlso f.Label7.Text = ""), $"{f.VlcControl1.Time}|{f.VlcControl1.Length}|{f.VlcControl1.State}|{f.Label3.Text}|{f.Label7.Text}|{f.Timer2.Enabled}")
         ' The playlist with two items and "next" on: the second one follows the first.
         Sets.Default.CList = True
         Sets.Default.LstLoop = False
@@ -238,13 +230,13 @@ Public Class Form1PlayTests
         f.TextBox4.Text = b
         f.Button5.PerformClick()
         f.Button6.PerformClick()
-        Assert.True(Until(Function() f.TextBox5.Text = a AndAlso f.VlcControl1.IsPlaying), "previous")
+        Assert.True(PumpUntil(Function() f.TextBox5.Text = a AndAlso f.VlcControl1.IsPlaying), "previous")
         Assert.Equal(2, list.Items.Count)
-        Assert.True(Until(Function() f.TextBox5.Text = b AndAlso f.VlcControl1.IsPlaying), $"next {f.TextBox5.Text}|{f.VlcControl1.Time}|{f.VlcControl1.State}|{f.Label3.Text}|{f.Timer2.Enabled}|{list.SelectedItems.Count}|{list.Items(0).ForeColor}|{list.Items(1).ForeColor}")
+        Assert.True(PumpUntil(Function() f.TextBox5.Text = b AndAlso f.VlcControl1.IsPlaying), $"next {f.TextBox5.Text}|{f.VlcControl1.Time}|{f.VlcControl1.State}|{f.Label3.Text}|{f.Timer2.Enabled}|{list.SelectedItems.Count}|{list.Items(0).ForeColor}|{list.Items(1).ForeColor}")
         Assert.Equal(Color.Blue, list.Items(1).ForeColor)
         ' Loop on: the same item plays again.
         Sets.Default.LstLoop = True
-        Assert.True(Until(Function() f.TextBox5.Text = b AndAlso f.VlcControl1.IsPlaying AndAlso f.VlcControl1.Time < 1000, 8), $"loop {f.TextBox5.Text}|{f.VlcControl1.Time}|{f.VlcControl1.State}|{f.Label3.Text}|{f.Timer2.Enabled}")
+        Assert.True(PumpUntil(Function() f.TextBox5.Text = b AndAlso f.VlcControl1.IsPlaying AndAlso f.VlcControl1.Time < 1000, 8), $"loop {f.TextBox5.Text}|{f.VlcControl1.Time}|{f.VlcControl1.State}|{f.Label3.Text}|{f.Timer2.Enabled}")
         Sets.Default.LstLoop = False
         Sets.Default.CList = False
         f.ListToolStripMenuItem.PerformClick()
@@ -259,7 +251,7 @@ Public Class Form1PlayTests
         Sets.Default.PlayPos = older
         f.TextBox4.Text = film
         f.Button5.PerformClick()
-        Assert.True(Until(Function() f.VlcControl1.Time > 1000), String.Join("|", Messages))
+        Assert.True(PumpUntil(Function() f.VlcControl1.Time > 1000), String.Join("|", Messages))
         f.TextBox4.Text = Video("other.mp4")
         f.Button5.PerformClick()
         Dim entries = Sets.Default.PlayPos.Split(ChrW(160))
@@ -269,7 +261,7 @@ Public Class Form1PlayTests
         ' The same file again replaces its own entry instead of adding one.
         f.TextBox4.Text = film
         f.Button5.PerformClick()
-        Assert.True(Until(Function() f.VlcControl1.IsPlaying AndAlso f.TextBox5.Text = film))
+        Assert.True(PumpUntil(Function() f.VlcControl1.IsPlaying AndAlso f.TextBox5.Text = film))
         Pump(500)
         f.TextBox4.Text = Video("other.mp4")
         f.Button5.PerformClick()

@@ -26,21 +26,13 @@ Public Class Form1ViewTests
         Return mp4
     End Function
 
-    Private Shared Function WaitFor(condition As Func(Of Boolean), Optional seconds As Double = 10) As Boolean
-        Dim until = Date.Now.AddSeconds(seconds)
-        Do Until condition() OrElse Date.Now > until
-            Pump(50)
-        Loop
-        Return condition()
-    End Function
-
     ''' <summary>Opens a file as Button5 does with a path given, and waits until VLC plays it.</summary>
     Private Shared Function Play(file As String) As Form1
         Dim f = MainForm()
         Messages.Clear()
         f.TextBox4.Text = file
         f.Button5.PerformClick()
-        Assert.True(WaitFor(Function() f.VlcControl1.IsPlaying OrElse Messages.Count > 0), "not playing")
+        Assert.True(PumpUntil(Function() f.VlcControl1.IsPlaying OrElse Messages.Count > 0), "not playing")
         Assert.True(f.VlcControl1.IsPlaying, "not playing: " & String.Join("|", Messages))
         Return f
     End Function
@@ -97,7 +89,7 @@ Public Class Form1ViewTests
     Public Sub Job4_Subtitles()
         Dim f = Play(Video("clip"))
         ' The .srt beside the video is loaded and listed; the "off" item switches to track 0.
-        Assert.True(WaitFor(Function() f.VlcControl1.SubTitles.Count > 1), "subs " & f.VlcControl1.SubTitles.Count)
+        Assert.True(PumpUntil(Function() f.VlcControl1.SubTitles.Count > 1), "subs " & f.VlcControl1.SubTitles.Count)
         Assert.Contains(f.Subs1ToolStripMenuItem.DropDownItems.OfType(Of ToolStripMenuItem), Function(i) i.Text.StartsWith("1. "))
         Item(f.Subs1ToolStripMenuItem, MgItem16).PerformClick()
         Assert.Equal(-1, f.VlcControl1.SubTitles.Current.ID)
@@ -124,7 +116,7 @@ Public Class Form1ViewTests
         System.IO.File.Copy(Video("clip"), Path.ChangeExtension(encoded, ".mp4"), True)
         f = Play(Path.ChangeExtension(encoded, ".mp4"))
         Assert.Equal("Καλώς" & ChrW(160) & "ήρθατε", f.VlcControl1.Video.Marquee.Text)
-        Assert.True(WaitFor(Function() f.VlcControl1.SubTitles.Count > 1), "encoded subs " & f.VlcControl1.SubTitles.Count)
+        Assert.True(PumpUntil(Function() f.VlcControl1.SubTitles.Count > 1), "encoded subs " & f.VlcControl1.SubTitles.Count)
     End Sub
 
     <Fact>
@@ -144,7 +136,7 @@ Public Class Form1ViewTests
         Directory.CreateDirectory(desk)
         Dim before = Directory.GetFiles(desk, "subs_player_snap_*.jpg").Length
         f.SnapshotToolStripMenuItem.PerformClick()
-        Assert.True(WaitFor(Function() Directory.GetFiles(desk, "subs_player_snap_*.jpg").Length > before, 5))
+        Assert.True(PumpUntil(Function() Directory.GetFiles(desk, "subs_player_snap_*.jpg").Length > before, 5))
         ' Speed +0.1 and back to normal; the OSD tells it.
         f.PlusToolStripMenuItem.PerformClick()
         Assert.Equal(1.1F, f.VlcControl1.Rate, 2)
@@ -159,11 +151,11 @@ Public Class Form1ViewTests
         Assert.True(Forms.ControlBar.Visible)
         Raise(f.VlcControl1, "OnMouseMove", New MouseEventArgs(MouseButtons.None, 0, 40, 40, 0))
         Raise(f.VlcControl1, "OnMouseMove", New MouseEventArgs(MouseButtons.None, 0, 50, 50, 0))
-        Assert.True(WaitFor(Function() Not Is_CursorVisible_1, 8), "cursor still shown")
+        Assert.True(PumpUntil(Function() Not Is_CursorVisible_1, 8), "cursor still shown")
         f.FullScToolStripMenuItem.PerformClick()
         Pump()
         Assert.True(Not f.FullScreenSt And f.Panel1.Visible)
-        Assert.True(WaitFor(Function() Is_CursorVisible_1, 5))
+        Assert.True(PumpUntil(Function() Is_CursorVisible_1, 5))
         ' Second screen: Form4 shows and the window moves to the last screen; a second click comes back.
         f.MenuToolStripMenuItem.PerformClick()
         Pump()
@@ -198,8 +190,8 @@ Public Class Form1ViewTests
         Dim playing = Function() Forms.FormList.ListView1.Items.Cast(Of ListViewItem).FirstOrDefault(Function(i) i.ForeColor = Color.Blue)?.SubItems(1).Text & ""
         ' Previous, then auto-next at the end of the track.
         f.Button6.PerformClick()
-        Assert.True(WaitFor(Function() playing() IsNot Nothing AndAlso playing().Contains("short1")), "previous: " & playing())
-        Assert.True(WaitFor(Function() playing().Contains("short2"), 8), "auto-next: " & playing())
+        Assert.True(PumpUntil(Function() playing() IsNot Nothing AndAlso playing().Contains("short1")), "previous: " & playing())
+        Assert.True(PumpUntil(Function() playing().Contains("short2"), 8), "auto-next: " & playing())
         f.Button3.PerformClick()
         ' Each toggle starts closed, whatever an earlier test left open.
         For Each other In Application.OpenForms.Cast(Of Form).Where(Function(x) x IsNot f).ToList()
@@ -248,7 +240,7 @@ Public Class Form1ViewTests
         f.Button5.PerformClick()
         Assert.True(f.Label1.Visible)
         Dim exported = Path.Combine(usb, "SubsPlayerVideo")
-        Assert.True(WaitFor(Function() Directory.Exists(exported) AndAlso Directory.GetFiles(exported, "short1.mp4", SearchOption.AllDirectories).Any(Function(x) New FileInfo(x).Length > 0), 10))
+        Assert.True(PumpUntil(Function() Directory.Exists(exported) AndAlso Directory.GetFiles(exported, "short1.mp4", SearchOption.AllDirectories).Any(Function(x) New FileInfo(x).Length > 0), 10))
         f.Button3.PerformClick()
         Messages.Clear()
         Answer(f.FolderBrowserDialog1, exported)

@@ -40,13 +40,6 @@ Public Class Form4Tests
         Return F4()
     End Function
 
-    Private Shared Sub PumpUntil(cond As Func(Of Boolean), Optional ms As Integer = 8000)
-        Dim until = Date.Now.AddMilliseconds(ms)
-        Do Until cond() OrElse Date.Now > until
-            Pump(50)
-        Loop
-    End Sub
-
     ''' <summary>Answers the open dialog as a user does: types the file name and presses Open.</summary>
     Private Shared Sub AnswerDialog(dialog As OpenFileDialog, file As String)
         Dim t As New Timer With {.Interval = 100}
@@ -65,7 +58,7 @@ Public Class Form4Tests
         Dim f4 = OpenForm4()
         AnswerDialog(f4.OpenFileDialog1, file)
         f4.Button7.PerformClick()
-        PumpUntil(Function() F1.VlcControl1.IsPlaying AndAlso F1.VlcControl1.Time > 300)
+        PumpUntil(Function() F1.VlcControl1.IsPlaying AndAlso F1.VlcControl1.Time > 300, 8)
         Assert.True(F1.VlcControl1.IsPlaying, "not playing " & String.Join("|", Messages))
         Return f4
     End Function
@@ -115,9 +108,9 @@ Public Class Form4Tests
         ' Opening again replaces the two menus.
         AnswerDialog(f4.OpenFileDialog1, file)
         f4.Button7.PerformClick()
-        PumpUntil(Function() F1.VlcControl1.IsPlaying)
+        PumpUntil(Function() F1.VlcControl1.IsPlaying, 8)
         Assert.Equal(8, f4.ΒίντεοToolStripMenuItem.DropDownItems.Count)
-        PumpUntil(Function() f4.TrackBar1.Maximum > 100, 3000)
+        PumpUntil(Function() f4.TrackBar1.Maximum > 100, 3)
         Assert.InRange(f4.TrackBar1.Maximum, 29, 31)
         Assert.Contains("/", f4.Label3.Text)
     End Sub
@@ -128,7 +121,7 @@ Public Class Form4Tests
         Dim f4 = OpenForm4()
         Dim data As New DataObject(DataFormats.FileDrop, {file})
         Raise(f4.PictureBox1, "OnDragDrop", New DragEventArgs(data, 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
-        PumpUntil(Function() F1.VlcControl1.IsPlaying)
+        PumpUntil(Function() F1.VlcControl1.IsPlaying, 8)
         Assert.True(F1.VlcControl1.IsPlaying, String.Join("|", Messages))
         Assert.Equal(file, F1.TextBox5.Text)
     End Sub
@@ -137,19 +130,19 @@ Public Class Form4Tests
     Public Sub PlayPauseStopAndSeek()
         Dim f4 = PlayThroughForm4(Video("a.mp4"))
         f4.Button1.PerformClick()
-        PumpUntil(Function() Not F1.VlcControl1.IsPlaying, 3000)
+        PumpUntil(Function() Not F1.VlcControl1.IsPlaying, 3)
         Assert.False(F1.VlcControl1.IsPlaying)
         Assert.Equal(0, f4.Button1.ImageIndex Mod 2)
         f4.Button1.PerformClick()
-        PumpUntil(Function() F1.VlcControl1.IsPlaying, 3000)
+        PumpUntil(Function() F1.VlcControl1.IsPlaying, 3)
         Assert.Equal(1, f4.Button1.ImageIndex Mod 2)
         ' Seek: the bar has the focus while the user drags it; 20 means 20 s.
-        PumpUntil(Function() f4.TrackBar1.Maximum > 100, 3000)
+        PumpUntil(Function() f4.TrackBar1.Maximum > 100, 3)
         f4.Activate()
         f4.TrackBar1.Focus()
         Pump(100)
         Raise(f4.TrackBar1, "OnKeyDown", New KeyEventArgs(Keys.End))
-        PumpUntil(Function() F1.VlcControl1.Time > 25000, 3000)
+        PumpUntil(Function() F1.VlcControl1.Time > 25000, 3)
         Assert.True(F1.VlcControl1.Time > 25000, "time " & F1.VlcControl1.Time)
         f4.Button3.Focus()
         f4.Button3.PerformClick()
@@ -175,7 +168,7 @@ Public Class Form4Tests
         Raise(f4.TrackBar2, "OnKeyDown", New KeyEventArgs(Keys.End))
         Assert.Equal(125, F1.TrackBar2.Value)
         Assert.Equal(10, f4.Button4.ImageIndex)
-        PumpUntil(Function() F1.VlcControl1.Audio.Volume = 125, 2000)
+        PumpUntil(Function() F1.VlcControl1.Audio.Volume = 125, 2)
         Assert.Equal(125, F1.VlcControl1.Audio.Volume)
     End Sub
 
@@ -194,11 +187,11 @@ Public Class Form4Tests
         Next
         Forms.FormList.ListView1.Items(0).ForeColor = Color.Blue
         f4.Button9.PerformClick()
-        PumpUntil(Function() F1.VlcControl1.IsPlaying)
+        PumpUntil(Function() F1.VlcControl1.IsPlaying, 8)
         Assert.Equal(b, F1.TextBox5.Text)
         Assert.Equal(Color.Blue, Forms.FormList.ListView1.Items(1).ForeColor)
         f4.Button8.PerformClick()
-        PumpUntil(Function() F1.TextBox5.Text = a)
+        PumpUntil(Function() F1.TextBox5.Text = a, 8)
         Assert.Equal(a, F1.TextBox5.Text)
         Assert.Equal(Color.Blue, Forms.FormList.ListView1.Items(0).ForeColor)
         f4.Button10.PerformClick()

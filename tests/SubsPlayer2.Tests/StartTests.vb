@@ -41,6 +41,15 @@ Public Module App
         Loop While Date.Now < until
     End Sub
 
+    ''' <summary>Runs the message loop until the condition holds or the seconds are up; returns the condition.</summary>
+    Public Function PumpUntil(condition As Func(Of Boolean), Optional seconds As Double = 10) As Boolean
+        Dim limit = Date.Now.AddSeconds(seconds)
+        Do Until condition() OrElse Date.Now > limit
+            Pump(50)
+        Loop
+        Return condition()
+    End Function
+
     Public Function IsOpen(Of T As Form)() As Boolean
         Return Application.OpenForms().OfType(Of T).Any
     End Function
