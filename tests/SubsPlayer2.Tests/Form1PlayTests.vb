@@ -90,7 +90,7 @@ Public Class Form1PlayTests
         ' An MP3 dropped on the picture, with the equalizer on: CSCore with the equalizer, tags and cover.
         Sets.Default.EqOn = True
         Dim cover = Media("cover.png", "-f lavfi -i color=c=red:s=64x64 -frames:v 1")
-        Dim song = Media("song.mp3", $"-f lavfi -i sine=frequency=330 -t 8 -i ""{cover}"" -map 0 -map 1 -c:v png -id3v2_version 3 -metadata artist=Καλλιτέχνης -metadata title=Τραγούδι -disposition:v attached_pic")
+        Dim song = Media("song.mp3", $"-f lavfi -i sine=frequency=330:duration=8 -i ""{cover}"" -map 0 -map 1 -c:v png -id3v2_version 3 -metadata artist=Καλλιτέχνης -metadata title=Τραγούδι -disposition:v attached_pic")
         Dim drop As New DataObject(DataFormats.FileDrop, New String() {song})
         Handler(f, "VlcControl1_DragDrop", New DragEventArgs(drop, 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
         Assert.True(PumpUntil(Function() _soundOut IsNot Nothing AndAlso _soundOut.PlaybackState = CSCore.SoundOut.PlaybackState.Playing), String.Join("|", Messages))
