@@ -903,7 +903,7 @@ Partial Public Class Form1
                     Dim tim4 As DateTime = DateTime.Now.AddSeconds(10)
                     Do
 
-                        IO.File.WriteAllText(str_Temp_Mpouki, " ", System.Text.Encoding.UTF8)
+                        IO.File.WriteAllText(str_Temp_Mpouki, Pigi2, System.Text.Encoding.UTF8)
                         If DateTime.Now > tim4 Then
                             MsgBox(MgItem2, MsgBoxStyle.OkOnly, "Subs Player")
                             ShowInTaskbar = True
@@ -1046,8 +1046,8 @@ Partial Public Class Form1
                     End If
                     VlcControl1.Audio.Channel = My.Settings.ChanVlc
                     VlcControl1.Play()
-                    ' The decoded subtitle text goes into the temp file only after Play() is
-                    ' called. Until then the file holds a single space.
+                    ' The decoded subtitle text is already in the temp file, since libvlc may read
+                    ' it as soon as Play() is called; it is written again here.
                     If My.Computer.FileSystem.FileExists(Environment.GetFolderPath(Dir_Path) + "\Temp\Mpouki\" + fol + fo_ + "") = True Then
                         IO.File.WriteAllText(Environment.GetFolderPath(Dir_Path) + "\Temp\Mpouki\" + fol + fo_ + "", Pigi2, System.Text.Encoding.UTF8)
                         IntTemp = Environment.GetFolderPath(Dir_Path) + "\Temp\Mpouki\" + fol + fo_
@@ -1138,7 +1138,7 @@ Partial Public Class Form1
                     Dim str_Temp_Mpo As String = Environment.GetFolderPath(Dir_Path) + "\Temp\Mpouki\"
                     If My.Computer.FileSystem.DirectoryExists(str_Temp_Mpo) = True Then
                         ' The temp file is set back to a single space here. The decoded text stays
-                        ' on disk only between Play() and this point. The Deny rule on the fol
+                        ' on disk only while the video starts. The Deny rule on the fol
                         ' folder is removed after this overwrite.
                         IO.File.WriteAllText(Environment.GetFolderPath(Dir_Path) + "\Temp\Mpouki\" + fol + fo_ + "", " ", System.Text.Encoding.UTF8)
                         t2_ = DateTime.Now.AddSeconds(0.05)
