@@ -137,6 +137,13 @@ Partial Public Class Form1
                     FormList.ListView1.SelectedItems(0).ForeColor = Color.Blue
                 End If
 
+                ' A web address is opened in VLC as the end of a track opens one, named after its
+                ' last part.
+                If TextBox4.Text.Contains("http") And Not My.Computer.FileSystem.FileExists(TextBox4.Text) Then
+                    PlayLink(TextBox4.Text, Mid(TextBox4.Text, InStrRev(TextBox4.Text, "/") + 1))
+                    Exit Sub
+                End If
+
                 ' The extension is compared in lower case. Anything not listed, including unknown
                 ' extensions, goes to the video branch.
                 If Str_DirWithout.ToLower = ".mp3" Or Str_DirWithout.ToLower = ".opus" Or Str_DirWithout.ToLower = ".flac" Or Str_DirWithout.ToLower = ".m4a" Or Str_DirWithout.ToLower = ".wav" Or Str_DirWithout.ToLower = ".ogg" Or Str_DirWithout.ToLower = ".wma" Then

@@ -259,83 +259,7 @@ Partial Public Class Form1
                             TextBox4.Text = FormList.ListView1.SelectedItems(0).SubItems(2).Text
                             Button5_Click(sender, e)
                         ElseIf FormList.ListView1.SelectedItems(0).SubItems(2).Text.Contains("http") Then
-                            TextBox4.Text = FormList.ListView1.Items(thj + 1).SubItems(2).Text
-                            Timer2.Dispose()
-                            TrackBar1.Value = 0
-                            If _soundOut IsNot Nothing Then
-                                _soundOut.Stop()
-                                _soundOut.Dispose()
-                                _soundOut = Nothing
-                                If _equalizer IsNot Nothing Then
-                                    _equalizer.Dispose()
-                                    _equalizer = Nothing
-                                End If
-                            End If
-                            ' The old media is released, then the message loop runs for 100 ms
-                            ' before the new media is set.
-                            VlcControl1.ResetMedia()
-                            Dim t As Date = DateTime.Now.AddSeconds(0.1)
-                            Do While DateTime.Now <= t
-                                Application.DoEvents()
-                            Loop
-                            Label5.Visible = False
-                            ' The path is made URL-safe for VLC. Backslashes become slashes and
-                            ' "?" is removed rather than encoded. For example, "a b\c(1)" becomes
-                            ' "a%20b/c%281%29".
-                            Dim wings As String = FormList.ListView1.SelectedItems(0).SubItems(2).Text.Replace(" ", "%20").Replace("`", "%60").Replace("\", "/").Replace("|", "%7C").Replace("?", "").Replace("’", "%27").Replace("[", "%5B").Replace("]", "%5D").Replace("(", "%28").Replace(")", "%29")
-                            VlcControl1.SetMedia(wings)
-                            VlcControl1.Play()
-                            VlcControl1.Audio.Volume = Convert.ToInt32(TrackBar2.Value)
-                            VlcControl1.Video.IsMouseInputEnabled = True
-                            VlcControl1.Video.IsKeyInputEnabled = True
-                            Label7.Text = ""
-                            Label3.Text = VlcControl1.State.ToString
-                            Dim timey As Date = DateTime.Now.AddSeconds(15)
-                            ' Each pass rewrites Label3 as "hh:mm:ss / total", so the wait ends
-                            ' once VLC reports a nonzero Time or Length. The only text that keeps
-                            ' it waiting is "00:00:00 / 00:00:00". After 15 s it gives up with a
-                            ' message, and Timer2 is left stopped.
-                            Do Until Label3.Text <> "00:00:00 / 00:00:00" And Label3.Text <> "Opening" And Label3.Text <> "NothingSpecial" And Label3.Text <> "" And Label3.Text <> "Subs Player Explorer" And Label3.Text <> " " And Label3.Text <> "Stopped" And Label3.Text <> "Playing"
-                                If DateTime.Now >= timey Then
-                                    MsgBox("Long Delay. Try again.", MsgBoxStyle.OkOnly, "Subs Player")
-                                    Button1.ImageIndex = 0
-                                    Exit Sub
-                                End If
-                                Dim cpos2 As TimeSpan = TimeSpan.FromMilliseconds(VlcControl1.Time)
-                                Dim total2 As TimeSpan = TimeSpan.FromMilliseconds(VlcControl1.Length)
-                                TrackBar1.Maximum = total2.TotalSeconds
-                                TimeTr = String.Format("{0:D2}:{1:D2}:{2:D2}", total2.Hours, total2.Minutes, total2.Seconds)
-                                Label3.Text = String.Format("{0:D2}:{1:D2}:{2:D2} / " & TimeTr & "", cpos2.Hours, cpos2.Minutes, cpos2.Seconds)
-                                Application.DoEvents()
-                            Loop
-                            ' The timer restarts only after VLC has reported a time or length.
-                            Timer2.Start()
-                            Button1.ImageIndex = 1
-                            Text7.Visible = False
-                            Dim endfn As String = FormList.ListView1.SelectedItems(0).SubItems(2).Text
-                            If endfn Is Nothing Then endfn = ""
-                            Dim substring2 As Integer = InStrRev(endfn, "/")
-                            ' Mid with start 1 keeps the whole text of the name column.
-                            Dim mediaName As String = Mid(FormList.ListView1.SelectedItems(0).SubItems(1).Text, 1)
-                            Me.Text = "Subs Player - " + mediaName + " "
-                            LabelTitle.Text = Me.Text
-                            Dim COUNC6 As Integer = 0
-                            Dim SAMPLERATE6 As Integer = 0
-                            Dim kindofAudio6 As String = ""
-                            ' If there are several audio tracks, the last one sets the channel
-                            ' count and rate.
-                            For Each app2 As MediaTrack In VlcControl1.GetCurrentMedia.Tracks
-                                If app2.Type = MediaTrackTypes.Audio Then
-                                    Dim audio1 As AudioTrack = DirectCast(app2.TrackInfo, AudioTrack)
-                                    COUNC6 = audio1.Channels
-                                    SAMPLERATE6 = audio1.Rate
-                                End If
-                            Next
-                            ' Any channel count other than 2, including 1, is labelled "Joint
-                            ' Stereo".
-                            If COUNC6 = 2 Then kindofAudio6 = "Stereo" Else kindofAudio6 = "Joint Stereo"
-                            Label5.Text = mediaName & vbNewLine & SAMPLERATE6 & " Hz" & "  " & kindofAudio6
-                            Label5.Visible = True
+                            PlayLink(FormList.ListView1.SelectedItems(0).SubItems(2).Text, FormList.ListView1.SelectedItems(0).SubItems(1).Text)
                         Else
                             MsgBox(PlayTxt2, MsgBoxStyle.OkOnly, "Subs Player")
                         End If
@@ -411,68 +335,7 @@ Partial Public Class Form1
                         Next
                         FormList.ListView1.SelectedItems(0).ForeColor = Color.Blue
                     ElseIf FormList.ListView1.SelectedItems(0).SubItems(2).Text.Contains("http") Then
-                        TextBox4.Text = FormList.ListView1.Items(thj + 1).SubItems(2).Text
-                        Timer2.Dispose()
-                        TrackBar1.Value = 0
-                        If _soundOut IsNot Nothing Then
-                            _soundOut.Stop()
-                            _soundOut.Dispose()
-                            _soundOut = Nothing
-                            If _equalizer IsNot Nothing Then
-                                _equalizer.Dispose()
-                                _equalizer = Nothing
-                            End If
-                        End If
-                        VlcControl1.ResetMedia()
-                        Dim t As Date = DateTime.Now.AddSeconds(0.1)
-                        Do While DateTime.Now <= t
-                            Application.DoEvents()
-                        Loop
-                        Label5.Visible = False
-                        Dim wings As String = FormList.ListView1.SelectedItems(0).SubItems(2).Text.Replace(" ", "%20").Replace("`", "%60").Replace("\", "/").Replace("|", "%7C").Replace("?", "").Replace("’", "%27").Replace("[", "%5B").Replace("]", "%5D").Replace("(", "%28").Replace(")", "%29")
-                        VlcControl1.SetMedia(wings)
-                        VlcControl1.Play()
-                        VlcControl1.Audio.Volume = Convert.ToInt32(TrackBar2.Value)
-                        VlcControl1.Video.IsMouseInputEnabled = True
-                        VlcControl1.Video.IsKeyInputEnabled = True
-                        Label7.Text = ""
-                        Label3.Text = VlcControl1.State.ToString
-                        Dim timey As Date = DateTime.Now.AddSeconds(15)
-                        Do Until Label3.Text <> "00:00:00 / 00:00:00" And Label3.Text <> "Opening" And Label3.Text <> "NothingSpecial" And Label3.Text <> "" And Label3.Text <> "Subs Player Explorer" And Label3.Text <> " " And Label3.Text <> "Stopped" And Label3.Text <> "Playing"
-                            If DateTime.Now >= timey Then
-                                MsgBox("Long Delay. Try again.", MsgBoxStyle.OkOnly, "Subs Player")
-                                Button1.ImageIndex = 0
-                                Exit Sub
-                            End If
-                            Dim cpos2 As TimeSpan = TimeSpan.FromMilliseconds(VlcControl1.Time)
-                            Dim total2 As TimeSpan = TimeSpan.FromMilliseconds(VlcControl1.Length)
-                            TrackBar1.Maximum = total2.TotalSeconds
-                            TimeTr = String.Format("{0:D2}:{1:D2}:{2:D2}", total2.Hours, total2.Minutes, total2.Seconds)
-                            Label3.Text = String.Format("{0:D2}:{1:D2}:{2:D2} / " & TimeTr & "", cpos2.Hours, cpos2.Minutes, cpos2.Seconds)
-                            Application.DoEvents()
-                        Loop
-                        Timer2.Start()
-                        Button1.ImageIndex = 1
-                        Text7.Visible = False
-                        Dim endfn As String = FormList.ListView1.SelectedItems(0).SubItems(2).Text
-                        If endfn Is Nothing Then endfn = ""
-                        Dim substring2 As Integer = InStrRev(endfn, "/")
-                        Dim mediaName As String = Mid(FormList.ListView1.SelectedItems(0).SubItems(1).Text, 1)
-                        Me.Text = "Subs Player - " + mediaName + " "
-                        LabelTitle.Text = Me.Text
-                        Dim COUNC6 As Integer = 0
-                        Dim SAMPLERATE6 As Integer = 0
-                        Dim kindofAudio6 As String = ""
-                        For Each app2 As MediaTrack In VlcControl1.GetCurrentMedia.Tracks
-                            If app2.Type = MediaTrackTypes.Audio Then
-                                Dim audio1 As AudioTrack = DirectCast(app2.TrackInfo, AudioTrack)
-                                COUNC6 = audio1.Channels
-                                SAMPLERATE6 = audio1.Rate
-                            End If
-                        Next
-                        If COUNC6 = 2 Then kindofAudio6 = "Stereo" Else kindofAudio6 = "Joint Stereo"
-                        Label5.Text = mediaName & vbNewLine & SAMPLERATE6 & " Hz" & "  " & kindofAudio6
-                        Label5.Visible = True
+                        PlayLink(FormList.ListView1.SelectedItems(0).SubItems(2).Text, FormList.ListView1.SelectedItems(0).SubItems(1).Text)
 
                         For cin = 0 To FormList.ListView1.Items.Count - 1
                             FormList.ListView1.Items(cin).ForeColor = Color.Black
@@ -529,6 +392,90 @@ Partial Public Class Form1
             If Application.OpenForms().OfType(Of Form4).Any Then Form4.Button1.ImageIndex = 0
             If Application.OpenForms().OfType(Of ControlBar).Any Then ControlBar.Button1.ImageIndex = 0
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' Opens a web address in VLC and waits until it reports a time or length; mediaName names it
+    ''' in the title and info label. The address becomes the last played (TextBox5), as a file
+    ''' does in Button5_Click.
+    ''' </summary>
+    Private Sub PlayLink(link As String, mediaName As String)
+        TextBox5.Text = link
+        TextBox4.Text = ""
+        Timer2.Dispose()
+        TrackBar1.Value = 0
+        If _soundOut IsNot Nothing Then
+            _soundOut.Stop()
+            _soundOut.Dispose()
+            _soundOut = Nothing
+            If _equalizer IsNot Nothing Then
+                _equalizer.Dispose()
+                _equalizer = Nothing
+            End If
+        End If
+        ' The old media is released, then the message loop runs for 100 ms
+        ' before the new media is set.
+        VlcControl1.ResetMedia()
+        Dim t As Date = DateTime.Now.AddSeconds(0.1)
+        Do While DateTime.Now <= t
+            Application.DoEvents()
+        Loop
+        Label5.Visible = False
+        ' The path is made URL-safe for VLC. Backslashes become slashes and
+        ' "?" is removed rather than encoded. For example, "a b\c(1)" becomes
+        ' "a%20b/c%281%29".
+        Dim wings As String = link.Replace(" ", "%20").Replace("`", "%60").Replace("\", "/").Replace("|", "%7C").Replace("?", "").Replace("’", "%27").Replace("[", "%5B").Replace("]", "%5D").Replace("(", "%28").Replace(")", "%29")
+        VlcControl1.SetMedia(wings)
+        VlcControl1.Play()
+        VlcControl1.Audio.Volume = Convert.ToInt32(TrackBar2.Value)
+        VlcControl1.Video.IsMouseInputEnabled = True
+        VlcControl1.Video.IsKeyInputEnabled = True
+        Label7.Text = ""
+        Label3.Text = VlcControl1.State.ToString
+        Dim timey As Date = DateTime.Now.AddSeconds(15)
+        ' Each pass rewrites Label3 as "hh:mm:ss / total", so the wait ends
+        ' once VLC reports a nonzero Time or Length. The only text that keeps
+        ' it waiting is "00:00:00 / 00:00:00". After 15 s it gives up with a
+        ' message, and Timer2 is left stopped.
+        Do Until Label3.Text <> "00:00:00 / 00:00:00" And Label3.Text <> "Opening" And Label3.Text <> "NothingSpecial" And Label3.Text <> "" And Label3.Text <> "Subs Player Explorer" And Label3.Text <> " " And Label3.Text <> "Stopped" And Label3.Text <> "Playing"
+            If DateTime.Now >= timey Then
+                MsgBox("Long Delay. Try again.", MsgBoxStyle.OkOnly, "Subs Player")
+                Button1.ImageIndex = 0
+                Exit Sub
+            End If
+            Dim cpos2 As TimeSpan = TimeSpan.FromMilliseconds(VlcControl1.Time)
+            Dim total2 As TimeSpan = TimeSpan.FromMilliseconds(VlcControl1.Length)
+            TrackBar1.Maximum = total2.TotalSeconds
+            TimeTr = String.Format("{0:D2}:{1:D2}:{2:D2}", total2.Hours, total2.Minutes, total2.Seconds)
+            Label3.Text = String.Format("{0:D2}:{1:D2}:{2:D2} / " & TimeTr & "", cpos2.Hours, cpos2.Minutes, cpos2.Seconds)
+            Application.DoEvents()
+        Loop
+        ' The timer restarts only after VLC has reported a time or length.
+        Timer2.Start()
+        Button1.ImageIndex = 1
+        Text7.Visible = False
+        Dim endfn As String = link
+        If endfn Is Nothing Then endfn = ""
+        Dim substring2 As Integer = InStrRev(endfn, "/")
+        Me.Text = "Subs Player - " + mediaName + " "
+        LabelTitle.Text = Me.Text
+        Dim COUNC6 As Integer = 0
+        Dim SAMPLERATE6 As Integer = 0
+        Dim kindofAudio6 As String = ""
+        ' If there are several audio tracks, the last one sets the channel
+        ' count and rate.
+        For Each app2 As MediaTrack In VlcControl1.GetCurrentMedia.Tracks
+            If app2.Type = MediaTrackTypes.Audio Then
+                Dim audio1 As AudioTrack = DirectCast(app2.TrackInfo, AudioTrack)
+                COUNC6 = audio1.Channels
+                SAMPLERATE6 = audio1.Rate
+            End If
+        Next
+        ' Any channel count other than 2, including 1, is labelled "Joint
+        ' Stereo".
+        If COUNC6 = 2 Then kindofAudio6 = "Stereo" Else kindofAudio6 = "Joint Stereo"
+        Label5.Text = mediaName & vbNewLine & SAMPLERATE6 & " Hz" & "  " & kindofAudio6
+        Label5.Visible = True
     End Sub
 
 End Class

@@ -173,6 +173,34 @@ Public Class ExplorerTests
     End Sub
 
     <Fact>
+    Public Sub WatchOnlinePlaysAWebEntryInForm1()
+        ' The entry is an address this test serves on a free local port (its temporary folder's files).
+        Dim probe As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        probe.Start()
+        Dim link = "http://127.0.0.1:" & CType(probe.LocalEndpoint, Net.IPEndPoint).Port & "/"
+        probe.Stop()
+        Using web As New Net.HttpListener()
+            web.Prefixes.Add(link)
+            web.Start()
+            Task.Run(Sub()
+                         Do
+                             Dim c = web.GetContext()
+                             c.Response.Close(File.ReadAllBytes(Path.Combine(Path.GetTempPath(), c.Request.Url.Segments.Last())), False)
+                         Loop
+                     End Sub)
+            link &= Path.GetFileName(Hls)
+            Dim x = OpenExplorer("Web One," & link & vbCrLf)
+            Dim f = MainForm()
+            Choose(Entries(x), "Web One")
+            x.Button2.PerformClick()
+            Assert.True(PumpUntil(Function() f.VlcControl1.Time > 0, 15), String.Join("|", Messages))
+            Assert.Equal(link, f.VlcControl1.GetCurrentMedia.Mrl)
+            Assert.Equal("Subs Player Explorer - Web One", x.LabelTitle.Text)
+            f.VlcControl1.Stop()
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub PosterInfoTmdbAndImdbRunUpToTheNetworkAndEndQuietly()
         ' No browser here; BROWSER keeps the opener from trying a text browser on a real host.
         Environment.SetEnvironmentVariable("BROWSER", "false")
