@@ -30,9 +30,9 @@ Partial Public Class Form1
             Dim ListII As New ListViewItem()
             ' The row number is one past the current count, e.g. 4 for a list of three rows.
             Dim iin As Integer = FormList.ListView1.Items.Count + 1
-            Dim tr As Integer = InStrRev("" & TextBox5.Text, "\")
-            ' Takes the file name after the last backslash and drops its last four characters, a
-            ' dot and a three-letter extension: "C:\a\song.mp3" gives "song". Without a backslash
+            Dim tr As Integer = InStrRev("" & TextBox5.Text, IO.Path.DirectorySeparatorChar)
+            ' Takes the file name after the last path separator and drops its last four characters,
+            ' a dot and a three-letter extension: "C:\a\song.mp3" gives "song". Without a separator
             ' InStrRev returns 0 and the name starts at the first character.
             Dim nameCor1 As String = Mid(TextBox5.Text, tr + 1, TextBox5.Text.Length - tr - 4)
             ' Only hours, minutes and seconds are shown. The days in total are left out, so 1 day
