@@ -80,7 +80,23 @@ namespace Vlc.DotNet.Forms
         protected override void OnHandleCreated(EventArgs e)
         {
             base.OnHandleCreated(e);
-            if (player != null) SetWindow();
+            if (player == null) return;
+            // libvlc takes the window only when playing starts, and Mono makes a form's windows anew
+            // (e.g. when ShowInTaskbar changes): open media starts again, at its time, in the new one.
+            var state = player.State;
+            long time = player.Time;
+            bool open = state == VLCState.Playing || state == VLCState.Paused;
+            if (open) player.Stop();
+            SetWindow();
+            if (!open) return;
+            // Paused media pauses again once it plays, on the UI thread (libvlc's event thread must not
+            // call libvlc), unless it is stopped first.
+            bool stopped = false;
+            EventHandler<EventArgs> pause = null, stop = (s, a) => stopped = true;
+            pause = (s, a) => BeginInvoke((Action)(() => { player.Playing -= pause; player.Stopped -= stop; if (!stopped) { player.SetPause(true); player.Time = time; } }));
+            if (state == VLCState.Paused) { player.Playing += pause; player.Stopped += stop; }
+            player.Play();
+            player.Time = time;
         }
 
         protected override void Dispose(bool disposing)

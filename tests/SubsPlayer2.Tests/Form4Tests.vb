@@ -89,6 +89,30 @@ Public Class Form4Tests
         Assert.True(F1.PanelTitleBar.Visible)
     End Sub
 
+    ''' <summary>
+    ''' Leaving second-screen mode makes Form1's windows anew (its ShowInTaskbar changes): the video
+    ''' playing must show in Form1's video area, not go on into the window that no longer exists.
+    ''' </summary>
+    <Fact>
+    Public Sub ExitSecondScreenKeepsThePictureInForm1()
+        Dim f4 = PlayThroughForm4(Video("a.mp4"))
+        f4.Button13.PerformClick()
+        Pump(2000)
+        Assert.True(PumpUntil(Function() Lit(F1.VlcControl1) > 0.3, 10), "lit " & Lit(F1.VlcControl1))
+    End Sub
+
+    ''' <summary>The share of a control's area on the screen that is not black (a point every 8 px).</summary>
+    Private Shared Function Lit(control As Control) As Double
+        Dim area = control.RectangleToScreen(control.ClientRectangle)
+        Using shot As New Bitmap(area.Width, area.Height)
+            Using g = Graphics.FromImage(shot)
+                g.CopyFromScreen(area.Location, Point.Empty, area.Size)
+            End Using
+            Dim points = (From x In Enumerable.Range(0, area.Width \ 8) From y In Enumerable.Range(0, area.Height \ 8) Select shot.GetPixel(x * 8, y * 8)).ToArray()
+            Return points.Count(Function(c) c.GetBrightness() > 0.1) / points.Length
+        End Using
+    End Function
+
     <Fact>
     Public Sub OpenFileBuildsTheTrackMenusAndFollowsThePlayer()
         Dim file = Video("a.mp4")
