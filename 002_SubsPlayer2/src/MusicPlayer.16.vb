@@ -136,8 +136,8 @@ Partial Public Class MusicPlayer
                 If IsVisibleFolder(dirInfo) Then
 
                     Dim newNode As New TreeNode(dirInfo.Name)
-                    ' A trailing backslash keeps the Tag a folder path for later listings.
-                    newNode.Tag = dirInfo.FullName & "\"
+                    ' A trailing separator keeps the Tag a folder path for later listings.
+                    newNode.Tag = dirInfo.FullName & IO.Path.DirectorySeparatorChar
 
                     ' The placeholder is added only when a visible subfolder exists, so empty
                     ' folders show no expand sign.
@@ -227,15 +227,16 @@ Partial Public Class MusicPlayer
         Catch ex As OperationCanceledException
             ' Ignorar: fue cancelado, no se refresca UI
         Finally
+            ' EndUpdate sits in Finally so it always pairs with BeginUpdate, even on cancellation
+            ' or error. It comes before LoadStars: re-enabling repaints the list, which must by
+            ' then be laid out with its new rows.
+            ListView1.EndUpdate()
+
             ' LoadStars runs only for a load that was not superseded or cancelled.
             If Not ct.IsCancellationRequested Then
                 ' Solo refrescar si no fue cancelado
                 ListView1.Invoke(Sub() LoadStars())
             End If
-
-            ' EndUpdate sits in Finally so it always pairs with BeginUpdate, even on cancellation
-            ' or error.
-            ListView1.EndUpdate()
         End Try
     End Sub
 

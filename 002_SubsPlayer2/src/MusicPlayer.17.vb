@@ -86,8 +86,8 @@ Partial Public Class MusicPlayer
 
                 Dim lvi As New ListViewItem(dinfo.Name)
                 lvi.SubItems.Add("Folder")
-                ' The trailing backslash marks the Tag as a directory path.
-                lvi.Tag = dinfo.FullName & "\"
+                ' The trailing separator marks the Tag as a directory path.
+                lvi.Tag = dinfo.FullName & IO.Path.DirectorySeparatorChar
                 Me.Invoke(Sub()
                               ListView1.Items.Add(lvi)
                           End Sub)

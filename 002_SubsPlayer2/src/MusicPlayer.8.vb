@@ -345,12 +345,14 @@ Partial Public Class MusicPlayer
         TreeView1.Enabled = False
         Try
             ' For example, "C:\Music\Rock\" is split into "C:", "Music" and "Rock", and the path
-            ' is rebuilt as "C:\", then "C:\Music\", and so on.
-            Dim folders As String() = path.TrimEnd("\"c).Split("\"c)
+            ' is rebuilt as "C:\", then "C:\Music\", and so on, at the platform's separator:
+            ' "/home/music/" gives "", "home" and "music", rebuilt as "/", then "/home/".
+            Dim separator As Char = IO.Path.DirectorySeparatorChar
+            Dim folders As String() = path.TrimEnd(separator).Split(separator)
             Dim nodes As TreeNodeCollection = TreeView1.Nodes(0).Nodes
             Dim currentPath As String = ""
             For Each folder In folders
-                currentPath = If(currentPath = "", folder & "\", currentPath & folder & "\")
+                currentPath = If(currentPath = "", folder & separator, currentPath & folder & separator)
                 Dim node As TreeNode = FindNodeByPath(nodes, currentPath)
                 ' The walk stops at the first folder not in the tree, leaving the deepest match
                 ' selected.
@@ -362,11 +364,11 @@ Partial Public Class MusicPlayer
             Next
             ' PreviusPathFind becomes the parent of the deepest matched path, so "C:\Music\Rock\"
             ' gives "C:\Music\". When only a drive matched it stays Nothing.
-            Dim particles As String() = currentPath.TrimEnd("\"c).Split("\"c)
+            Dim particles As String() = currentPath.TrimEnd(separator).Split(separator)
             PreviusPathFind = Nothing
             CurrentPathFind = Nothing
             For i As Integer = 0 To particles.Count - 2
-                PreviusPathFind += particles(i) & "\"
+                PreviusPathFind += particles(i) & separator
             Next
             ' This holds the requested path even when only part of it was found.
             CurrentPathFind = path

@@ -346,4 +346,61 @@ Public Class MusicPlayerMixTests
         mp.OnTop.PerformClick()
     End Sub
 
+    ''' <summary>A folder under the browse folder, with the files (empty) it is given.</summary>
+    Private Shared Function Folder(name As String, files As Integer) As String
+        Dim d = Path.Combine(Dir, "browse", name)
+        IO.Directory.CreateDirectory(d)
+        For i = 1 To files
+            IO.File.WriteAllText(Path.Combine(d, $"{i:000}.wav"), "")
+        Next
+        Return d
+    End Function
+
+    ''' <summary>Double-clicks the file browser's row of a folder and waits until its listing is done.</summary>
+    Private Shared Sub OpenFolder(mp As MusicPlayer, folder As String)
+        mp.ListView1.SelectedItems.Clear()
+        mp.ListView1.Items.Cast(Of ListViewItem).First(Function(r) r.Text = Path.GetFileName(folder)).Selected = True
+        Raise(mp.ListView1, "OnDoubleClick", EventArgs.Empty)
+        Until(Function() mp.ListView1.Enabled, 20000)
+    End Sub
+
+    ''' <summary>Issue 16: a folder of 300 files, opened after one of 5 entries, lists and paints with nothing thrown.</summary>
+    <Fact>
+    Public Sub FileBrowserListsABigFolderAfterASmallOne()
+        Dim mp = Mixer()
+        Dim small = Folder("small", 4), big = Folder(Path.Combine("small", "big"), 300)
+        ' Mono hands an exception thrown while a control paints to Application.ThreadException.
+        Dim thrown As New List(Of Exception)
+        Dim record As Threading.ThreadExceptionEventHandler = Sub(s, e) thrown.Add(e.Exception)
+        AddHandler Application.ThreadException, record
+        Try
+            ' The folder's row as the listing of its parent shows it.
+            mp.ListView1.Items.Add(New ListViewItem({"small", "Folder"}) With {.Tag = small & Path.DirectorySeparatorChar})
+            OpenFolder(mp, small)
+            Assert.Equal(5, mp.ListView1.Items.Count)
+            OpenFolder(mp, big)
+            ' Painted with the layout of the 5 rows, the list threw IndexOutOfRangeException.
+            mp.ListView1.Refresh()
+            Pump()
+        Finally
+            RemoveHandler Application.ThreadException, record
+        End Try
+        Assert.Empty(thrown)
+        Assert.Equal(300, mp.ListView1.Items.Count)
+    End Sub
+
+    ''' <summary>Issue 16: Back lists the parent of the folder shown, with that folder selected.</summary>
+    <Fact>
+    Public Sub BackListsTheParentFolder()
+        Dim mp = Mixer()
+        Dim parent = Folder("parent", 2), child = Folder(Path.Combine("parent", "child"), 1)
+        mp.ListView1.Items.Add(New ListViewItem({"parent", "Folder"}) With {.Tag = parent & Path.DirectorySeparatorChar})
+        OpenFolder(mp, parent)
+        OpenFolder(mp, child)
+        Assert.Single(mp.ListView1.Items)
+        mp.BackTool.PerformClick()
+        Assert.Equal(3, mp.ListView1.Items.Count)
+        Assert.Equal("child", mp.ListView1.SelectedItems(0).Text)
+    End Sub
+
 End Class
