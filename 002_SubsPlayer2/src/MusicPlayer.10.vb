@@ -331,8 +331,8 @@ Partial Public Class MusicPlayer
     Private Sub Button18_Click(sender As Object, e As EventArgs) Handles Button18.Click
 
 
-        ' Saves only when there are four or more rows.
-        If ListView2.Items.Count > 3 Then
+        ' Saves only when there are three or more rows.
+        If ListView2.Items.Count >= 3 Then
             Try
 
                 Dim direc = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments) + "\SubsPlayer\lists\"

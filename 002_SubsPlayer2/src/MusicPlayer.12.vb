@@ -203,13 +203,13 @@ End Sub)
                     End If
                 End If
                 StartFFTBackgroundProcessing()
-                ' The target tempo is the BPM difference read as a percentage. For example, LBpm2
-                ' 128 and ChangeBpmA 124 give a difference of 4, a tempo of 1.04 and PitchA 104.
-                ' Differences of 50 or more are ignored.
+                ' The target tempo is the ratio of the BPMs. For example, LBpm2 100 and ChangeBpmA
+                ' 120 give a tempo of 100 / 120 = 0.833 and PitchA 83. Differences of 50 or more
+                ' are ignored.
                 If AutoSync.Checked AndAlso (LBpm1.Text <> "-" And LBpm2.Text <> "-") Then
                     Dim bpmDiff As Double = CDbl(LBpm2.Text) - Program.ChangeBpmA
                     If Math.Abs(bpmDiff) < 50 Then
-                        Program.TempoA = CSng((100 + bpmDiff) / 100)
+                        Program.TempoA = CSng(CDbl(LBpm2.Text) / Program.ChangeBpmA)
                         PitchA.Value = CInt(Program.TempoA * 100)
                         ToolTip1.SetToolTip(PitchA, String.Format("{0:F2}", CSng(PitchA.Value) / 100 - 1))
                         LBpm1.Text = String.Format("{0:F2}", CDbl(LBpm2.Text))

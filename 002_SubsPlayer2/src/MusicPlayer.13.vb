@@ -151,12 +151,20 @@ Partial Public Class MusicPlayer
 
                 If _soundOutA IsNot Nothing Then
 
-                    ' When deck A plays and the mode is not Immediate, only the headphones start;
-                    ' the main output is not started here.
+                    ' When deck A plays and the mode is not Immediate, deck B starts on deck A's
+                    ' next detected beat (at most 2 s), as deck A starts on deck B's
+                    ' (StartDeckAWithBeatSync), and TimerA_Tick keeps the two beats together.
                     If _soundOutA.PlaybackState = PlaybackState.Playing AndAlso AutoMixMode.Text <> "AutoMix Mode:" & vbNewLine & "Immediate" Then
 
+                        MixAB = True
                         Await Task.Run(
                         Sub()
+                            Dim beat As Integer = beatIndexA
+                            Dim waitBeat As Stopwatch = Stopwatch.StartNew()
+                            While beat = beatIndexA AndAlso waitBeat.ElapsedMilliseconds < 2000
+                                Thread.Sleep(1)
+                            End While
+                            _soundOutB.Play()
                             _soundOutBH?.Play()
                         End Sub)
 
@@ -221,14 +229,14 @@ Partial Public Class MusicPlayer
         If AutoSync.Checked Then
             If LBpm1.Text <> "-" And LBpm2.Text <> "-" Then
 
-                        ' The BPM difference is used as a percent: deck A 128 and ChangeBpmB 124
-                        ' give Diff 4 and TempoB 1.04.
+                        ' The tempo is the ratio of the BPMs: deck A 128 and ChangeBpmB 120 give
+                        ' TempoB 128 / 120 = 1.067.
                         Dim Diff As Double = CDbl(LBpm1.Text) - ChangeBpmB
 
                         ' A difference of 50 or more leaves the tempo unchanged.
                         If Math.Abs(Diff) < 50 Then
 
-                            TempoB = CSng((100 + Diff) / 100)
+                            TempoB = CSng(CDbl(LBpm1.Text) / ChangeBpmB)
 
                             PitchB.Value = CInt(TempoB * 100)
 

@@ -135,10 +135,10 @@ Partial Public Class MusicPlayer
                     If AutoSync.Checked Then
                         If Not LBpm1.Text = "-" And Not LBpm2.Text = "-" Then
                             ' Syncs deck A to deck B, using the same rule as Button11_Click with
-                            ' the decks swapped.
+                            ' the decks swapped: the tempo is the ratio of the BPMs.
                             Dim bpmareach As Double = LBpm2.Text - ChangeBpmA
                             If Math.Abs(bpmareach) < 50 Then
-                                TempoA = (100 + bpmareach) / 100
+                                TempoA = CDbl(LBpm2.Text) / ChangeBpmA
                                 PitchA.Value = CInt(TempoA * 100)
                                 ToolTip1.SetToolTip(PitchA, String.Format("{0:F2}", Convert.ToSingle(PitchA.Value) / 100 - 1))
                                 LBpm1.Text = String.Format("{0:F2}", CDbl(LBpm2.Text))
@@ -195,7 +195,7 @@ Partial Public Class MusicPlayer
                         If Not LBpm1.Text = "-" And Not LBpm2.Text = "-" Then
                             Dim bpmareach As Double = LBpm1.Text - ChangeBpmB
                             If Math.Abs(bpmareach) < 50 Then
-                                TempoB = (100 + bpmareach) / 100
+                                TempoB = CDbl(LBpm1.Text) / ChangeBpmB
                                 PitchB.Value = CInt(TempoB * 100)
                                 ToolTip1.SetToolTip(PitchB, String.Format("{0:F2}", Convert.ToSingle(PitchB.Value) / 100 - 1))
                                 LBpm2.Text = String.Format("{0:F2}", CDbl(LBpm1.Text))
@@ -338,8 +338,8 @@ Partial Public Class MusicPlayer
                 e.Handled = True
             End If
 
-            ' Pitch shortcuts step by 1 within 50..150. Shift acts on PitchA and APitch, Ctrl on
-            ' PitchB and BPitch.
+            ' Pitch shortcuts step by 1: tempo (D/C) within 50..150, key (F/V) within the key
+            ' sliders' own bounds. Shift acts on PitchA and APitch, Ctrl on PitchB and BPitch.
             If e.Shift Then
                 If e.KeyCode = Keys.D Then
                     If Not PitchA.Value + 1 > 150 Then
@@ -375,7 +375,7 @@ Partial Public Class MusicPlayer
 
             If e.Shift Then
                 If e.KeyCode = Keys.F Then
-                    If Not APitch.Value + 1 > 150 Then
+                    If Not APitch.Value + 1 > APitch.Maximum Then
                         APitch.Value += 1.0
                     End If
                     e.Handled = True
@@ -383,7 +383,7 @@ Partial Public Class MusicPlayer
             End If
             If e.Shift Then
                 If e.KeyCode = Keys.V Then
-                    If Not APitch.Value - 1 < 50 Then
+                    If Not APitch.Value - 1 < APitch.Minimum Then
                         APitch.Value -= 1.0
                     End If
                     e.Handled = True
@@ -391,7 +391,7 @@ Partial Public Class MusicPlayer
             End If
             If e.Control Then
                 If e.KeyCode = Keys.F Then
-                    If Not BPitch.Value + 1 > 150 Then
+                    If Not BPitch.Value + 1 > BPitch.Maximum Then
                         BPitch.Value += 1.0
                     End If
                     e.Handled = True
@@ -399,7 +399,7 @@ Partial Public Class MusicPlayer
             End If
             If e.Control Then
                 If e.KeyCode = Keys.V Then
-                    If Not BPitch.Value - 1 < 50 Then
+                    If Not BPitch.Value - 1 < BPitch.Minimum Then
                         BPitch.Value -= 1.0
                     End If
                     e.Handled = True

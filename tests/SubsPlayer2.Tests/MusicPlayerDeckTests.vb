@@ -285,4 +285,55 @@ Public Class MusicPlayerDeckTests
         Raise(mp, "PitchA_DoubleClick", mp.PitchA, EventArgs.Empty)
     End Sub
 
+    ''' <summary>Issue 17: Shift+V/F and Ctrl+V/F step the key of deck A and deck B down to -12 and up to +12 (the key sliders' bounds) and stop there.</summary>
+    <Fact>
+    Public Sub KeyShortcutsStopAtTheKeySlidersBounds()
+        Dim mp = Mixer()
+        For Each letter In {Keys.V, Keys.F}
+            For i = 1 To 25
+                Raise(mp, "MusicPlayer_KeyDown", mp, Key(Keys.Shift Or letter))
+                Raise(mp, "MusicPlayer_KeyDown", mp, Key(Keys.Control Or letter))
+            Next
+            Dim bound = If(letter = Keys.V, -12, 12)
+            Assert.Equal(bound, CInt(mp.APitch.Value))
+            Assert.Equal(bound, CInt(mp.BPitch.Value))
+        Next
+        Raise(mp, "APitch_DoubleClick", mp.APitch, EventArgs.Empty)
+        Raise(mp, "BPitch_DoubleClick", mp.BPitch, EventArgs.Empty)
+    End Sub
+
+    ''' <summary>Issue 17: auto-sync at deck A's start, from 120 to deck B's 100 BPM, sets the tempo to 100/120, so deck A beats at the 100 its label shows.</summary>
+    <Fact>
+    Public Sub AutoSyncAtStartMakesTheTempoTheRatioOfTheBpms()
+        Dim mp = Mixer()
+        LoadShort(mp, Track(120, 5), Track(100, 5))
+        mp.AutoSync.Checked = True
+        mp.Button5.PerformClick()
+        PumpUntil(Function() Playing(mp._soundOutA) AndAlso mp.LBpm1.Text = Bpm(100), 20000, Function() mp.LBpm1.Text)
+        Dim tempo = CType(Field(mp, "_pitchShifterA"), SoundTouchWrapper.SoundTouchSampleSource).Tempo
+        ' The base tempo carries over to the next start of deck A: it is reset before the check.
+        Raise(mp, "PitchA_DoubleClick", mp.PitchA, EventArgs.Empty)
+        Eject(mp)
+        Assert.InRange(120 * tempo, 99, 101)
+    End Sub
+
+    ''' <summary>Issue 17: with BeatSync on and deck A playing, Play B starts deck B (its time runs), and so does AutoMix &gt;&gt;&gt; B, which then ends deck A.</summary>
+    <Fact>
+    Public Sub BeatSyncStartsDeckBWhileDeckAPlays()
+        Dim mp = Mixer()
+        LoadShort(mp, Track(120, 24), Track(100, 24))
+        mp.AutoBeat.Checked = True
+        mp.Button5.PerformClick()
+        PumpUntil(Function() Playing(mp._soundOutA))
+        mp.Button8.PerformClick()
+        PumpUntil(Function() mp.LblTime2.Text.StartsWith("00:00:01"), 20000, Function() mp.LblTime2.Text, modal:=True)
+        ' Deck B stopped, AutoMix >>> B (Hard: a fade of about 3 s) starts it again and ends deck A.
+        mp.Button7.PerformClick()
+        mp.AutoMixMode.Text = "AutoMix Mode:" & vbCrLf & "Hard"
+        mp.AutoMix2.PerformClick()
+        PumpUntil(Function() mp._soundOutA Is Nothing, 20000, modal:=True)
+        Assert.True(Playing(mp._soundOutB))
+        Eject(mp)
+    End Sub
+
 End Class

@@ -226,11 +226,12 @@ Public Class MusicPlayerMixTests
         Assert.Equal({files(3), files(1), files(2)}, mp.ListView2.Items.Cast(Of ListViewItem).Select(Function(r) r.Tag.ToString()))
     End Sub
 
+    ''' <summary>Three songs, the fewest a saved playlist takes (issue 17), saved and loaded back alike.</summary>
     <Fact>
     Public Sub PlaylistSaveAndLoadRoundTrip()
         Dim mp = Mixer()
         mp.ListView2.Items.Clear()
-        Dim files = {Track("r1.wav", 120), Track("r2.wav", 124), Track("r3.wav", 128), Track("r4.wav", 132)}
+        Dim files = {Track("r1.wav", 120), Track("r2.wav", 124), Track("r3.wav", 128)}
         Raise(mp.ListView2, "OnDragDrop", New DragEventArgs(New DataObject(DataFormats.FileDrop, files), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
         mp.ListView2.Items(2).SubItems(9).Text = "Hard"
         Dim before = mp.ListView2.Items.Cast(Of ListViewItem).Select(Function(r) r.Tag.ToString() & "|" & String.Join("|", r.SubItems.Cast(Of ListViewItem.ListViewSubItem).Skip(1).Select(Function(s) s.Text.Trim))).ToList()
