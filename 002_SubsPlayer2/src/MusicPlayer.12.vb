@@ -51,13 +51,18 @@ Partial Public Class MusicPlayer
     ''' </summary>
     Private Sub StartDeckAAutoBeat()
         If _soundOutB IsNot Nothing AndAlso _soundOutB.PlaybackState = PlaybackState.Playing Then
-            Dim beat As Integer = beatIndexB
-            Dim waitBeat As Stopwatch = Stopwatch.StartNew()
-            While beat = beatIndexB AndAlso waitBeat.ElapsedMilliseconds < 2000
-                Threading.Thread.Sleep(1)
-            End While
+            WaitForNextBeat(Function() beatIndexB)
         End If
         StartDeckA()
+    End Sub
+
+    ''' <summary>Waits until the other deck's detected beat count moves on, at most 2 s.</summary>
+    Private Shared Sub WaitForNextBeat(beatIndex As Func(Of Integer))
+        Dim beat As Integer = beatIndex()
+        Dim waitBeat As Stopwatch = Stopwatch.StartNew()
+        While beat = beatIndex() AndAlso waitBeat.ElapsedMilliseconds < 2000
+            Threading.Thread.Sleep(1)
+        End While
     End Sub
 
     ''' <summary>

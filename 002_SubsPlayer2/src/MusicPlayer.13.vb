@@ -159,11 +159,7 @@ Partial Public Class MusicPlayer
                         MixAB = True
                         Await Task.Run(
                         Sub()
-                            Dim beat As Integer = beatIndexA
-                            Dim waitBeat As Stopwatch = Stopwatch.StartNew()
-                            While beat = beatIndexA AndAlso waitBeat.ElapsedMilliseconds < 2000
-                                Thread.Sleep(1)
-                            End While
+                            WaitForNextBeat(Function() beatIndexA)
                             _soundOutB.Play()
                             _soundOutBH?.Play()
                         End Sub)
