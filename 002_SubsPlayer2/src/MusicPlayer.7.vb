@@ -123,13 +123,14 @@ Partial Public Class MusicPlayer
         If Not SongA = "" And Not SongB = "" Then
             If Not _soundOutB Is Nothing Then
                 If _soundOutB.PlaybackState = PlaybackState.Playing Then
-                    If Not _soundOutA Is Nothing Then
+                    If Not _soundOutA Is Nothing AndAlso _soundOutA.PlaybackState <> PlaybackState.Paused Then
                         _soundOutA.Play()
                         If Not _soundOutAH Is Nothing Then
                             _soundOutAH.Play()
                         End If
                     Else
-                        ' Button5_Click runs when deck A has no output yet.
+                        ' Button5_Click runs when deck A has no output yet, and resumes a paused
+                        ' deck A as its Play/Pause does (the render clocks restart with it).
                         Call Button5_Click(sender, e)
                     End If
                     If AutoSync.Checked Then
@@ -183,7 +184,7 @@ Partial Public Class MusicPlayer
         If Not SongA = "" And Not SongB = "" Then
             If Not _soundOutA Is Nothing Then
                 If _soundOutA.PlaybackState = PlaybackState.Playing Then
-                    If Not _soundOutB Is Nothing Then
+                    If Not _soundOutB Is Nothing AndAlso _soundOutB.PlaybackState <> PlaybackState.Paused Then
                         _soundOutB.Play()
                         If Not _soundOutBH Is Nothing Then
                             _soundOutBH.Play()

@@ -309,8 +309,8 @@ Partial Public Class MusicPlayer
 
     Private Sub TreeView1_AfterSelect(sender As Object, e As TreeViewEventArgs) Handles TreeView1.AfterSelect
         ' The Focused check limits loading to selections the user makes. SyncTreeViewToPath
-        ' disables the tree while it selects nodes.
-        If TreeView1.Focused Then
+        ' disables the tree while it selects nodes, and Mono's tree stays Focused while disabled.
+        If TreeView1.Focused AndAlso TreeView1.Enabled Then
             ' Root nodes have no parent, so they never load a folder listing.
             If TreeView1.SelectedNode.Parent IsNot Nothing Then LoadListViewAsync(e.Node.Tag.ToString)
             If TreeView1.SelectedNode.Tag.ToString = "1" Then

@@ -17,21 +17,19 @@ Partial Public Class MusicPlayer
                 ' The row that moves is the first selected item, not the drag payload, and only
                 ' one row moves per drop.
                 Dim selectedItems As ListViewItem = sender.SelectedItems(0)
-                Dim selectedItemsclone As ListViewItem = selectedItems.Clone
                 ' Dropping outside any row leaves the order unchanged.
                 If targetItem IsNot Nothing Then
                     Dim selectedIndex As Integer = targetItem.Index
 
-                    ' The clone is inserted at the target's index before the original is removed.
-                    ' Selection is set on the clone object, so it holds when removing the original
-                    ' shifts indexes. Rows are renumbered in ListView2_ItemDrag once DoDragDrop
-                    ' returns.
-                    ListView2.Items.Insert(selectedIndex, selectedItemsclone)
+                    ' The row itself moves (Mono paints only the first column of a clone). A row
+                    ' dragged down lands one row above the target, an upward one at the target's
+                    ' index. Rows are renumbered in ListView2_ItemDrag once DoDragDrop returns.
+                    If selectedItems.Index < selectedIndex Then selectedIndex -= 1
+                    ListView2.Items.Remove(selectedItems)
+                    ListView2.Items.Insert(selectedIndex, selectedItems)
                     ListView2.Items(selectedIndex).Selected = True
                     ListView2.Items(selectedIndex).Focused = True
                     ListView2.Items(selectedIndex).EnsureVisible()
-
-                    ListView2.Items.Remove(selectedItems)
                 End If
                 Return
             End If
@@ -113,10 +111,10 @@ Partial Public Class MusicPlayer
                             End If
 
                             If filartist = " - " Then
-                                Dim dotpos2 As Integer = InStrRev(Filename, "\")
-                                ' Falls back to the name after the last backslash, minus its last
-                                ' four characters. Example: "C:\m\song.mp3" has length 13 and its
-                                ' last backslash at 5, so Mid(..., 6, 4) gives "song".
+                                Dim dotpos2 As Integer = InStrRev(Filename, IO.Path.DirectorySeparatorChar)
+                                ' Falls back to the name after the last path separator, minus its
+                                ' last four characters. Example: "C:\m\song.mp3" has length 13 and
+                                ' its last separator at 5, so Mid(..., 6, 4) gives "song".
                                 filartist = Mid(Filename, dotpos2 + 1, Filename.Length - dotpos2 - 4)
                             End If
                             ' Genre is read before Dispose, and the tag object is not read after
@@ -147,7 +145,7 @@ Partial Public Class MusicPlayer
                             Dim lvi2 As New ListViewItem
                             Dim LvDuration As String = Module1.GetDuration(Filename, 27)
                             Dim lvWAV As String
-                            Dim dotpos3 As Integer = InStrRev(If(Filename, ""), "\")
+                            Dim dotpos3 As Integer = InStrRev(If(Filename, ""), IO.Path.DirectorySeparatorChar)
                             lvWAV = Mid(Filename, dotpos3 + 1, Filename.Length - dotpos3 - 4)
                             lvi2.Text = CStr(lvCounts2)
                             lvi2.Tag = Filename
@@ -378,7 +376,7 @@ Partial Public Class MusicPlayer
                             Next
                         End If
                         If filartist = " - " Then
-                            Dim dotpos2 As Integer = InStrRev(Filename, "\")
+                            Dim dotpos2 As Integer = InStrRev(Filename, IO.Path.DirectorySeparatorChar)
                             filartist = Mid(Filename, dotpos2 + 1, Filename.Length - dotpos2 - 4)
                         End If
                         Dim fgenre As String = fil.Tag.FirstGenre
@@ -413,7 +411,7 @@ Partial Public Class MusicPlayer
                         Else
                             LvDuration = Module1.GetDuration(Filename, 27)
                             Dim lvWAV As String
-                            Dim dotpos3 As Integer = InStrRev(If(Filename, ""), "\")
+                            Dim dotpos3 As Integer = InStrRev(If(Filename, ""), IO.Path.DirectorySeparatorChar)
                             lvWAV = Mid(Filename, dotpos3 + 1, Filename.Length - dotpos3 - 4)
                             LvArtist = lvWAV
                         End If

@@ -336,4 +336,29 @@ Public Class MusicPlayerDeckTests
         Eject(mp)
     End Sub
 
+    ''' <summary>Issue 20: AutoMix onto a paused deck resumes it as its Play/Pause does, and the fade ends the other deck in its time; both ways.</summary>
+    <Fact>
+    Public Sub AutoMixResumesAPausedDeck()
+        Dim mp = Mixer()
+        mp.AutoBeat.Checked = False
+        mp.AutoMixMode.Text = "AutoMix Mode:" & vbCrLf & "Hard"
+        For Each deckB In {True, False}
+            LoadShort(mp, Track(120), Track(100))
+            mp.Button5.PerformClick()
+            PumpUntil(Function() Playing(mp._soundOutA))
+            mp.Button8.PerformClick()
+            PumpUntil(Function() mp.LblTime2.Text.StartsWith("00:00:01"), 20000, Function() mp.LblTime2.Text, modal:=True)
+            Call If(deckB, mp.Button8, mp.Button5).PerformClick()
+            Dim clock = Stopwatch.StartNew()
+            Call If(deckB, mp.AutoMix2, mp.AutoMix1).PerformClick()
+            ' Hard fades in 40 ticks of 80 ms; the frozen mixer slept seconds on each frame it drew.
+            PumpUntil(Function() If(deckB, mp._soundOutA, mp._soundOutB) Is Nothing, 20000, modal:=True)
+            Assert.InRange(clock.ElapsedMilliseconds, 0, 10000)
+            Assert.True(Playing(If(deckB, mp._soundOutB, mp._soundOutA)))
+            ' Its waveform moves on with it.
+            Assert.True(If(deckB, Program._visualClockB, Program._visualClockA).IsRunning)
+            Eject(mp)
+        Next
+    End Sub
+
 End Class

@@ -249,6 +249,27 @@ Public Class MusicPlayerMixTests
         mp.ListView2.Items.Clear()
     End Sub
 
+    ''' <summary>Issue 20: a song without tags, and one whose tags can't be read, are named by the file name without its folder, dropped in or added from the file browser.</summary>
+    <Fact>
+    Public Sub UntaggedSongsAreNamedByTheirFileName()
+        Dim mp = Mixer()
+        Dim unreadable = Path.Combine(Dir, "unreadable.mp3")
+        IO.File.WriteAllText(unreadable, "")
+        Dim files = {Track("untagged.wav", 120), unreadable}
+        For Each dropped In {True, False}
+            mp.ListView2.Items.Clear()
+            If dropped Then
+                Raise(mp.ListView2, "OnDragDrop", New DragEventArgs(New DataObject(DataFormats.FileDrop, files), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
+            Else
+                mp.ListView1.Items.Clear()
+                mp.ListView1.Items.AddRange(files.Select(Function(f) New ListViewItem(Path.GetFileName(f)) With {.Tag = f, .Selected = True}).ToArray())
+                mp.AddToPlaylistTool.PerformClick()
+            End If
+            Assert.Equal({"untagged", "unreadable"}, mp.ListView2.Items.Cast(Of ListViewItem).Select(Function(r) r.SubItems(1).Text))
+        Next
+        mp.ListView2.Items.Clear()
+    End Sub
+
     ''' <summary>Types the path into the next file dialog that opens and presses its OK button, as a user does.</summary>
     Private Shared Sub AnswerFileDialog(file As String)
         Dim t As New Timer With {.Interval = 100}
@@ -402,6 +423,26 @@ Public Class MusicPlayerMixTests
         mp.BackTool.PerformClick()
         Assert.Equal(3, mp.ListView1.Items.Count)
         Assert.Equal("child", mp.ListView1.SelectedItems(0).Text)
+    End Sub
+
+    ''' <summary>Issue 20: with the tree focused (a folder clicked in it), Back lists the folder it goes to and nothing else.</summary>
+    <Fact>
+    Public Sub BackFromTheTreeListsOnlyThatFolder()
+        Dim parent = Folder("treeparent", 2), child = Folder(Path.Combine("treeparent", "child"), 1)
+        ' The tree holds the folders that were there when the mixer opened.
+        Mixer().BtnClose.PerformClick()
+        Pump()
+        Dim mp = Mixer()
+        mp.ListView1.Items.Add(New ListViewItem({"treeparent", "Folder"}) With {.Tag = parent & Path.DirectorySeparatorChar})
+        OpenFolder(mp, parent)
+        OpenFolder(mp, child)
+        mp.TreeView1.Focus()
+        mp.TreeView1.SelectedNode = mp.TreeView1.SelectedNode.Parent
+        Until(Function() mp.ListView1.Enabled AndAlso mp.ListView1.Items.Count = 3)
+        Assert.True(mp.TreeView1.Focused)
+        mp.BackTool.PerformClick()
+        Pump(1000)
+        Assert.Equal({"001.wav", "002.wav", "child"}, mp.ListView1.Items.Cast(Of ListViewItem).Select(Function(r) r.Text).OrderBy(Function(t) t))
     End Sub
 
 End Class
