@@ -175,6 +175,8 @@ namespace SoundTouchWrapper
                 if (!_source.CanSeek) throw new InvalidOperationException("Source is not seekable.");
                 _source.Position = value;
                 _soundTouch.Clear();
+                _outputBufferPos = 0;
+                _outputBufferLen = 0;
                 _flushed = false;
             }
         }
