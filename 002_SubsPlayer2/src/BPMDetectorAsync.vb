@@ -20,11 +20,11 @@ Public Class BPMDetectorAsync
             Throw New System.IO.FileNotFoundException("Audio file not found.", filePath)
         End If
 
-        ' Resampling to 44100 fixes the rate, so every frame and lag figure below assumes 44100
-        ' samples per second.
-        _source = CodecFactory.Instance.GetCodec(New Uri(filePath)) _
+        ' Resampling to 44100 and mixing to mono fix the rate, so every frame and lag figure below
+        ' assumes 44100 samples per second.
+        _source = CodecFactory.Instance.GetCodec(New Uri(If(IO.File.Exists(filePath), IO.Path.GetFullPath(filePath), filePath))) _
                   .ChangeSampleRate(44100) _
-                  .ToSampleSource()
+                  .ToSampleSource().ToMono()
 
         _sampleRate = _source.WaveFormat.SampleRate
 
@@ -63,11 +63,11 @@ Public Class BPMDetectorAsync
         Dim allPeaks As New List(Of Double)()
         Dim PeaksMono1 As New List(Of Double)()
         Dim PeaksMono2 As New List(Of Double)()
-        ' One window holds 18 * 44100 = 793,800 values. With 18 s of audio or less the loop never
-        ' runs, allPeaks stays empty, and indexing the cluster list at the end throws.
+        ' One window holds 18 * 44100 = 793,800 values. With less than 18 s of audio the loop never
+        ' runs, allPeaks stays empty, and 0 is returned.
         Dim half As Integer = 18 * _sampleRate
         Dim buffer As Single() = DirectCast(_samples.Clone(), Single())
-        For i As Integer = 0 To buffer.Length - half - 1 Step half
+        For i As Integer = 0 To buffer.Length - half Step half
             Dim window As Single() = buffer.Skip(i).Take(half).ToArray()
             Dim bpm = AnalyzeWindow(window)
             ' Only estimates strictly between 53.5 and 160 are kept. Both peaks of every window go
@@ -83,6 +83,7 @@ Public Class BPMDetectorAsync
         Next
         ' Returns the average of the most populated cluster. A tie goes to the cluster created
         ' first.
+        If allPeaks.Count = 0 Then Return 0
         Return ClusterPeaks(allPeaks)(0)
     End Function
 
@@ -577,7 +578,7 @@ Public Class BPMDetectorAsync
         End If
 
         If bpm2BPM < 54.1 Then
-            If CInt(Math.Abs(bpm1Onset - bpm2BPM * 2) <> 0 OrElse Math.Abs(bpm1Onset - bpm2BPM * 4) <> 0) < 5 Then
+            If Math.Abs(bpm1Onset - bpm2BPM * 2) < 5 OrElse Math.Abs(bpm1Onset - bpm2BPM * 4) < 5 Then
                 bpm2BPM = bpm2BPM * 2
             End If
 
