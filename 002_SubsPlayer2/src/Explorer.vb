@@ -40,7 +40,7 @@ Partial Public Class Explorer1
                     Dim response As HttpResponseMessage = Await client.GetAsync(FileMainUrl0, HttpCompletionOption.ResponseHeadersRead, cts.Token)
                     response.EnsureSuccessStatusCode()
                     Dim contentType0 As HttpContent = response.Content
-                    mediatype = contentType0.Headers.ContentType.MediaType.ToLower
+                    If contentType0.Headers.ContentType IsNot Nothing Then mediatype = contentType0.Headers.ContentType.MediaType.ToLower
                     Dim contentType As HttpContent = response.Content
                     ' Set to 1 before reading the length so the Catch can tell "headers arrived
                     ' but no Content-Length" (Value throws) from a failed request.
@@ -130,17 +130,14 @@ Partial Public Class Explorer1
                     Dim Jsonmain As String = ""
                     Dim psth As String = FolderBrowserDialog1.SelectedPath
                     Dim stream As System.IO.Stream
-                    Dim client2 As HttpClient = New HttpClient()
-                    Dim response2 As HttpResponseMessage = Await client2.GetAsync(FileMainUrl, HttpCompletionOption.ResponseHeadersRead)
-                    stream = Await response2.Content.ReadAsStreamAsync
-                    Dim sr As New StreamReader(stream)
-                    Jsonmain = sr.ReadToEnd()
-                    sr.Close()
-                    stream.Close()
-                    sr.Dispose()
-                    stream.Dispose()
-                    response2.Dispose()
-                    client2.Dispose()
+                    Using client2 As HttpClient = New HttpClient()
+                        Using response2 As HttpResponseMessage = Await client2.GetAsync(FileMainUrl, HttpCompletionOption.ResponseHeadersRead)
+                            stream = Await response2.Content.ReadAsStreamAsync
+                            Using sr As New StreamReader(stream)
+                                Jsonmain = sr.ReadToEnd()
+                            End Using
+                        End Using
+                    End Using
                     ' The item title becomes a subfolder of the chosen folder; the loop ends once
                     ' no file occupies that path.
                     Do
@@ -172,6 +169,7 @@ Partial Public Class Explorer1
                                 Continue For
                             End If
                             FlePathDown0 = targetPath
+                            D0 = InStrRev(FlePathDown0, "\")
                             Label2.Text = FlePathDown0
                             ' Once Error_101 is set, every remaining entry is skipped, not just
                             ' the failing one.
