@@ -38,7 +38,7 @@ Partial Public Class Explorer1
                 End If
             ElseIf ListView.SelectedItems(0).Tag = 2 Then
                 ' This local hides the field of the same name and holds ListTeSel, the title
-                ' chosen in the tree. The season's episodes are looked up under that title.
+                ' chosen in the tree or the list. The season's episodes are looked up under that title.
                 Dim ListTeSel1 As String = ListTeSel
                 Dim iTe As String = ListView.SelectedItems(0).Text
 
@@ -176,6 +176,7 @@ Partial Public Class Explorer1
 
 
                 Dim iTe As String = ListView.SelectedItems(0).Text
+                ListTeSel = iTe
 
                 ListView.Items.Clear()
                 ListView.UseCompatibleStateImageBehavior = False
