@@ -107,6 +107,8 @@ Partial Public Class Explorer1
 
             Else
                 Dim AllStrLV1 As String = ""
+                Dim startLV1 As Integer = If(AllStr Is Nothing, -1, AllStr.IndexOf("Start" & vbCr & vbCr, StringComparison.Ordinal))
+                If startLV1 >= 0 Then AllStr = AllStr.Substring(0, startLV1)
                 Dim path1 As String = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments) & "\SubsPlayer\livetv"
                 If My.Computer.FileSystem.DirectoryExists(path1) Then
                     For Each foundFile As String In My.Computer.FileSystem.GetFiles(
@@ -126,9 +128,9 @@ Partial Public Class Explorer1
                                 Dim stExtLV As Integer = InStrRev(linesLV, ".")
                                 FileExtLV = Mid(linesLV, stExtLV)
                             End If
-                            ' Unlike the online branch, extensions here are compared with their
-                            ' case as written, and .mpd is not included.
-                            If FileExtLV = ".m3u8" Or FileExtLV = ".ts" Or FileExtLV = ".2ts" Or linesLV.Contains(".m3u8") Then
+                            ' As in the online branch, extensions here are compared in lower
+                            ' case, and .mpd is accepted.
+                            If FileExtLV.ToLower = ".m3u8" Or FileExtLV.ToLower = ".ts" Or FileExtLV.ToLower = ".2ts" Or FileExtLV.ToLower = ".mpd" Or linesLV.Contains(".m3u8") Then
                                 AllStrLV1 += linesLV1(linenL5m3u).Split(",")(0) + "^01/01/2024" + vbNewLine + "0" + vbNewLine + linesLV1(linenL5m3u).Split(",")(linesLV1(linenL5m3u).Split(",").Count - 1) + vbNewLine + "0" + vbNewLine + "0" + vbNewLine
                             End If
                         Next
