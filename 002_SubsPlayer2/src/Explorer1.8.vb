@@ -11,6 +11,8 @@ Partial Public Class Explorer1
     ''' then reloads the list. Only root selections return before the poster and summary lookup.
     ''' </summary>
     Private Async Sub TreeView_AfterSelect(sender As Object, e As TreeViewEventArgs) Handles TreeView.AfterSelect
+        ClickGen += 1
+        Dim myGen As Integer = ClickGen
 
         If TreeView.SelectedNode.Parent Is Nothing Then
             TreeTeSel = TreeView.SelectedNode.Text
@@ -37,8 +39,8 @@ Partial Public Class Explorer1
             End If
         End If
 
-        ' Any exception from here on ends the handler without a message, and Pic2 and LBl1 keep
-        ' what they last showed.
+        ' Any exception from here on ends the handler without a message and clears Pic2 and
+        ' LBl1.
         Try
 
             Dim aSt As String = ""
@@ -89,6 +91,7 @@ Partial Public Class Explorer1
                 Dim cts As CancellationTokenSource = New CancellationTokenSource()
 
                 Dim Mytxt = Await GetHttpString(aSt, cts)
+                If myGen <> ClickGen Then Exit Sub
                 Dim sLines = Mytxt.Split(vbLf)
                 cts = Nothing
 
@@ -145,7 +148,7 @@ Partial Public Class Explorer1
                         End If
                     End If
                 Next
-
+                LBl1.Text = "" : Pic2.Image = Nothing
 1:
                 GoTo 54
             End If
@@ -158,6 +161,7 @@ Partial Public Class Explorer1
                 Dim cts3 As CancellationTokenSource = New CancellationTokenSource()
                 GetHttpStream(tem1, Pic2, cts3)
                 LBl1.Text = ""
+                SMonieTv = ""
                 cts3 = Nothing
 
                 GoTo 54
@@ -196,8 +200,8 @@ Partial Public Class Explorer1
                             .Replace(" -", "").Replace("0", "")
 
 
-                ' Only spaces are percent-encoded; other characters enter the URL as they are.
-                STt = STt.Replace(" ", "%20")
+                ' The title is percent-encoded as a query value, spaces included.
+                STt = Uri.EscapeDataString(STt)
 
             End If
 
@@ -219,6 +223,7 @@ Partial Public Class Explorer1
             aSt = rr
 
             Dim Mytxt2 = Await GetHttpString(aSt, cts6)
+            If myGen <> ClickGen Then Exit Sub
 
             Dim sLines2 = Mytxt2.Split(vbLf)
             cts6 = Nothing
@@ -266,13 +271,14 @@ Partial Public Class Explorer1
             cts6 = New CancellationTokenSource()
 
             Dim Mytxt22 = Await GetHttpString(aSt, cts6)
+            If myGen <> ClickGen Then Exit Sub
 
             Dim sLines22 = Mytxt22.Split(vbLf)
             cts6 = Nothing
 
             SMonieTv = aSt
 
-            For i As Integer = 280 To 999
+            For i As Integer = 0 To sLines22.Length - 1
                 If sLines22(i) <> Nothing Then
                     If sLines22(i).Contains("<div class=" & """" & "image_content" & """" & ">") Then
 
@@ -313,6 +319,7 @@ Partial Public Class Explorer1
 
             Next
 
+            LBl1.Text = "" : Pic2.Image = Nothing
             GoTo 54
 
 2:
@@ -332,11 +339,12 @@ Partial Public Class Explorer1
             End If
             ' Music entries always get this caption, whichever image is shown.
             LBl1.Text = "Online Music For You!"
+            SMonieTv = ""
 
 54:
 
         Catch ex As Exception
-
+            LBl1.Text = "" : Pic2.Image = Nothing
         End Try
 
     End Sub
