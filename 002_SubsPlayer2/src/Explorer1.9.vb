@@ -3,6 +3,8 @@ Imports System.Threading
 
 Partial Public Class Explorer1
     Inherits System.Windows.Forms.Form
+
+    Private ClickGen As Integer
     Dim IO As Integer
 
     ''' <summary>
@@ -11,6 +13,8 @@ Partial Public Class Explorer1
     ''' a later click can start a second lookup while the first is still running.
     ''' </summary>
     Private Async Sub ListView_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ListView.Click, ListView.KeyUp
+        ClickGen += 1
+        Dim myGen As Integer = ClickGen
         If ListView.SelectedItems.Count > 0 Then
             ' Scrolls the selected row into view, which matters when the selection was moved
             ' with the keyboard.
@@ -54,8 +58,8 @@ Partial Public Class Explorer1
                         ListTeSel1 = ""
                     End If
                     ' Any exception in the lookup or the parsing ends the handler through the
-                    ' empty Catch. The poster and text from the previous selection then stay
-                    ' on screen.
+                    ' Catch, which clears the poster and text unless a newer selection has
+                    ' taken over.
                     Try
                         Dim SMonieTv As String = ""
                         ' A TreeSelCo of 4 skips the film lookup and takes the
@@ -83,9 +87,9 @@ Partial Public Class Explorer1
                                             ' apostrophes and " -" are dropped as well.
                                             FyI = FyI.Replace("1", "").Replace("2", "").Replace("3", "").Replace("4", "").Replace("5", "").Replace("6", "").Replace("7", "").Replace("8", "").Replace("9", "").Replace("S0E0", " ").Replace(")", "").Replace("(", "").Replace("α", "").Replace("β", "").Replace("γ", "").Replace("δ", "").Replace("ε", "").Replace("ζ", "").Replace("η", "").Replace("θ", "").Replace("ι", "").Replace("κ", "").Replace("λ", "").Replace("μ", "").Replace("ν", "").Replace("ξ", "").Replace("ο", "").Replace("π", "").Replace("ρ", "").Replace("σ", "").Replace("τ", "").Replace("υ", "").Replace("φ", "").Replace("χ", "").Replace("ψ", "").Replace("ω", "").Replace("Α", "").Replace("Β", "").Replace("Γ", "").Replace("Δ", "").Replace("Ε", "").Replace("Ζ", "").Replace("Η", "").Replace("Θ", "").Replace("Ι", "").Replace("Κ", "").Replace("Λ", "").Replace("Μ", "").Replace("Ν", "").Replace("Ξ", "").Replace("Ο", "").Replace("Π", "").Replace("Ρ", "").Replace("Σ", "").Replace("Τ", "").Replace("Υ", "").Replace("Φ", "").Replace("Χ", "").Replace("Ψ", "").Replace("Ω", "").Replace("ά", "").Replace("έ", "").Replace("ί", "").Replace("ό", "").Replace("ύ", "").Replace("ώ", "").Replace("ή", "").Replace("ϊ", "").Replace("ΐ", "").Replace("ς", "").Replace("SDH", "").Replace("sdh", "").Replace("'", "").Replace(" -", "").Replace("0", "")
 
-                                            ' Only spaces are encoded for the query, so the
+                                            ' Reserved characters are escaped for the query, so the
                                             ' example above is sent as "Lost+++".
-                                            FyI = FyI.Replace(" ", "+")
+                                            FyI = Uri.EscapeDataString(FyI).Replace("%20", "+")
                                         End If
                                         Dim XtvMov As String = "Αδημono"
                                         Dim XtvMov1 As String = "Αδημono"
@@ -106,6 +110,7 @@ Partial Public Class Explorer1
                                         SMonieTv = "https://www.themoviedb.org/search?query=" & (FyI)
                                         Dim cts As CancellationTokenSource = New CancellationTokenSource
                                         Dim stuff As String() = (Await GetHttpString(SMonieTv, cts)).Split(ControlChars.Lf)
+                                        If myGen <> ClickGen Then Exit Sub
                                         cts = Nothing
                                         ' The first 50 and last 49 lines of the search page
                                         ' are skipped. On a page under 100 lines the loop
@@ -229,9 +234,10 @@ Partial Public Class Explorer1
                                     ' cache, and the next click retries.
                                     Dim cts As CancellationTokenSource = New CancellationTokenSource
                                     Dim stuff As String() = (Await GetHttpString(SMonieTv, cts)).Split(ControlChars.Lf)
+                                    If myGen <> ClickGen Then Exit Sub
                                     cts = Nothing
                                     Module1.SMonieTv = SMonieTv
-                                    For IO = 280 To 999
+                                    For IO = 0 To stuff.Length - 1
                                         If stuff(IO) <> Nothing Then
                                             If stuff(IO).Contains("<div class=" & Chr(34) & "image_content" & Chr(34) & ">") Then
                                                 ' The loop variable itself is advanced, so scanning
@@ -240,7 +246,7 @@ Partial Public Class Explorer1
                                                 IO += 2
                                                 ' The poster URL is taken from the third
                                                 ' "="-separated field two lines below the marker.
-                                                ' The other lookup branch takes the fourth field.
+                                                ' The other lookup branch takes the same field.
                                                 stuff(IO) = stuff(IO).Split({"="}, StringSplitOptions.None)(2)
 
                                                 Dim Oep As Integer = InStr(stuff(IO), ".jpg")
@@ -296,7 +302,9 @@ Partial Public Class Explorer1
                                         End If
                                     Next
                                     ' Reached when the scan finishes without finding a
-                                    ' synopsis. The poster, if one was found, still loads.
+                                    ' synopsis. The previous text and poster are cleared; a
+                                    ' poster found above still loads.
+                                    LBl1.Text = "" : Pic2.Image = Nothing
                                     Exit Sub
                                 End If
 
@@ -308,6 +316,7 @@ Partial Public Class Explorer1
 
                                 GetHttpStream(ListStr, Pic2, cts6)
                                 LBl1.Text = ""
+                                Module1.SMonieTv = ""
                                 cts6 = Nothing
                                 Exit Sub
 
@@ -320,7 +329,7 @@ Partial Public Class Explorer1
                                 If FyI <> "" Then
                                     FyI = FyI.Replace("1", "").Replace("2", "").Replace("3", "").Replace("4", "").Replace("5", "").Replace("6", "").Replace("7", "").Replace("8", "").Replace("9", "").Replace("S0E0", " ").Replace(")", "").Replace("(", "").Replace("α", "").Replace("β", "").Replace("γ", "").Replace("δ", "").Replace("ε", "").Replace("ζ", "").Replace("η", "").Replace("θ", "").Replace("ι", "").Replace("κ", "").Replace("λ", "").Replace("μ", "").Replace("ν", "").Replace("ξ", "").Replace("ο", "").Replace("π", "").Replace("ρ", "").Replace("σ", "").Replace("τ", "").Replace("υ", "").Replace("φ", "").Replace("χ", "").Replace("ψ", "").Replace("ω", "").Replace("Α", "").Replace("Β", "").Replace("Γ", "").Replace("Δ", "").Replace("Ε", "").Replace("Ζ", "").Replace("Η", "").Replace("Θ", "").Replace("Ι", "").Replace("Κ", "").Replace("Λ", "").Replace("Μ", "").Replace("Ν", "").Replace("Ξ", "").Replace("Ο", "").Replace("Π", "").Replace("Ρ", "").Replace("Σ", "").Replace("Τ", "").Replace("Υ", "").Replace("Φ", "").Replace("Χ", "").Replace("Ψ", "").Replace("Ω", "").Replace("ά", "").Replace("έ", "").Replace("ί", "").Replace("ό", "").Replace("ύ", "").Replace("ώ", "").Replace("ή", "").Replace("ϊ", "").Replace("ΐ", "").Replace("ς", "").Replace("SDH", "").Replace("sdh", "").Replace("'", "").Replace(" -", "").Replace("0", "")
 
-                                    FyI = FyI.Replace(" ", "+")
+                                    FyI = Uri.EscapeDataString(FyI).Replace("%20", "+")
                                 End If
                                 Dim XtvMov As String = "Αδημono"
                                 Dim XtvMov1 As String = "Αδημono"
@@ -338,6 +347,7 @@ Partial Public Class Explorer1
                                 SMonieTv = "https://www.themoviedb.org/search?query=" & FyI
                                 Dim cts As CancellationTokenSource = New CancellationTokenSource
                                 Dim stuff As String() = (Await GetHttpString(SMonieTv, cts)).Split(ControlChars.Lf)
+                                If myGen <> ClickGen Then Exit Sub
                                 cts = Nothing
                                 For Jk = 50 To stuff.Length - 50
                                     If stuff(Jk) <> Nothing Then
@@ -403,15 +413,16 @@ Partial Public Class Explorer1
                                     Dim cts2 As CancellationTokenSource = New CancellationTokenSource
                                     ' The search result lines are replaced by the title page.
                                     stuff = (Await GetHttpString(SMonieTv, cts2)).Split(ControlChars.Lf)
+                                    If myGen <> ClickGen Then Exit Sub
                                     cts2 = Nothing
                                     Module1.SMonieTv = SMonieTv
-                                    For IO = 280 To 999
+                                    For IO = 0 To stuff.Length - 1
                                         If stuff(IO) <> Nothing Then
                                             If stuff(IO).Contains("<div class=" & Chr(34) & "image_content" & Chr(34) & ">") Then
                                                 IO += 2
-                                                ' The fourth "="-separated field is taken here,
-                                                ' where the other branch takes the third.
-                                                stuff(IO) = stuff(IO).Split({"="}, StringSplitOptions.None)(3)
+                                                ' The third "="-separated field is taken here,
+                                                ' as in the other branch.
+                                                stuff(IO) = stuff(IO).Split({"="}, StringSplitOptions.None)(2)
 
                                                 Dim Oep As Integer = InStr(stuff(IO), ".jpg")
                                                 stuff(IO) = Mid(stuff(IO), 2, Oep + 2)
@@ -443,6 +454,7 @@ Partial Public Class Explorer1
 
                                         End If
                                     Next
+                                    LBl1.Text = "" : Pic2.Image = Nothing
                                     Exit Sub
                                 End If
                             End If
@@ -462,8 +474,13 @@ Partial Public Class Explorer1
                             ' The greeting is set immediately, while the cover is still
                             ' loading.
                             LBl1.Text = "Online Music For You!"
+                            Module1.SMonieTv = ""
                         End If
                     Catch
+                        If myGen = ClickGen Then
+                            LBl1.Text = ""
+                            Pic2.Image = Nothing
+                        End If
                     End Try
                 End If
             End If
