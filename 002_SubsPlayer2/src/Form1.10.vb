@@ -148,7 +148,7 @@ Partial Public Class Form1
             If My.Settings.HDCodec = False Then Tpaxos = "1"
 
             ' GainIxos is stored in tenths. For example, 15 gives a gain of 1.5.
-            Dim Gn As Double = My.Settings.GainIxos / 10
+            Dim Gn As String = (My.Settings.GainIxos / 10).ToString(System.Globalization.CultureInfo.InvariantCulture)
 
             ' WASAPI-capable systems get the mmdevice output with the chosen endpoint. Others fall
             ' back to DirectSound. Both receive vIdOutput.
@@ -631,16 +631,14 @@ Partial Public Class Form1
                         Next
                         ' Blanked entries leave two separators side by side; collapsing them keeps
                         ' one separator per entry.
-                        V_txtBox1 = V_txtBox1.Replace(ChrW(160) & ChrW(160), ChrW(160))
+                        V_txtBox1 = V_txtBox1.Replace(ChrW(160) & ChrW(160), ChrW(160)).TrimStart(ChrW(160))
                         My.Settings.PlPosExpl = V_txtBox1
-                        If words.Length < 11 Then
+                        If My.Settings.PlPosExpl.Split(New Char() {ChrW(160)}, StringSplitOptions.RemoveEmptyEntries).Length < 10 Then
                             My.Settings.PlPosExpl &= Get_CurrentMedia & "^" & VlcControl1.Time.ToString & ChrW(160)
                         Else
                             Dim Pis As Integer = InStr(My.Settings.PlPosExpl, ChrW(160), CompareMethod.Binary)
-                            ' words counts the entries plus the empty piece after the final
-                            ' separator, so a Length of 11 means ten entries are stored. Pis
-                            ' points at the first separator, so Mid drops the oldest entry before
-                            ' the new one is appended.
+                            ' At ten entries Pis points at the first separator, so Mid drops the
+                            ' oldest entry before the new one is appended.
                             My.Settings.PlPosExpl = Mid(My.Settings.PlPosExpl, Pis + 1)
                             My.Settings.PlPosExpl &= Get_CurrentMedia & "^" & VlcControl1.Time.ToString & ChrW(160)
                         End If
@@ -661,9 +659,9 @@ Partial Public Class Form1
                         II = II + 1
                         If II = words.Length - 1 Then Exit For
                     Next
-                    V_txtBox1 = V_txtBox1.Replace(ChrW(160) & ChrW(160), ChrW(160))
+                    V_txtBox1 = V_txtBox1.Replace(ChrW(160) & ChrW(160), ChrW(160)).TrimStart(ChrW(160))
                     My.Settings.PlayPos = V_txtBox1
-                    If words.Length < 11 Then
+                    If My.Settings.PlayPos.Split(New Char() {ChrW(160)}, StringSplitOptions.RemoveEmptyEntries).Length < 10 Then
                         My.Settings.PlayPos &= TextBox5.Text & "^" & VlcControl1.Time.ToString & ChrW(160)
                     Else
                         Dim Pis As Integer = InStr(My.Settings.PlayPos, ChrW(160), CompareMethod.Binary)
