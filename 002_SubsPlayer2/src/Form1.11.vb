@@ -204,7 +204,7 @@ Partial Public Class Form1
 
                 Dim url As String = it & DateProAdress
 
-                Dim hc = New HttpClient() With {
+                Using hc = New HttpClient() With {
         .Timeout = TimeSpan.FromMilliseconds(5000)
     }
 
@@ -220,6 +220,7 @@ Partial Public Class Form1
                 st.Dispose
                 sr.Dispose
                 hc.Dispose
+                End Using
 
                 Dim separator2 = New [String]() {vbLf}
                 Dim elementara2 As String() = apot.Split(separator2, System.StringSplitOptions.None)
@@ -241,7 +242,7 @@ Partial Public Class Form1
                 Dim it As String = DateProAdress1
                 Dim url As String = it
 
-                Dim hc = New HttpClient() With {
+                Using hc = New HttpClient() With {
         .Timeout = TimeSpan.FromMilliseconds(5000)
     }
                 dim st = hc.GetStreamAsync(url).Result
@@ -251,6 +252,7 @@ Partial Public Class Form1
                 st.Dispose
                 sr.Dispose
                 hc.Dispose
+                End Using
                 Dim separator2 = New [String]() {vbLf}
                 Dim elementara2 As String() = apot.Split(separator2, System.StringSplitOptions.None)
 
@@ -279,11 +281,10 @@ Partial Public Class Form1
             a = assemblyName.Version.ToString().Replace(".", "")
 
 
-            ' Integer.Parse throws on any non-digit left after removing the dots, and that lands
-            ' in the outer Catch.
-            Dim cur As Integer = Integer.Parse(VersPubl)
+            ' A malformed published version string throws here, and that lands in the outer Catch.
+            Dim cur As System.Version = New System.Version(apot.Split("^"c)(1).Trim())
 
-            Dim cur2 As Integer = Integer.Parse(CStr(a))
+            Dim cur2 As System.Version = assemblyName.Version
 
             If cur > cur2 Then
 
@@ -536,7 +537,7 @@ Partial Public Class Form1
             If Not _soundOut Is Nothing Then
                 ' The volume is restored only once the value differs from the one recorded when
                 ' the drag started.
-                If PosScroll <> TrackBar1.Value Then
+                If PosScroll <> TrackBar1.Value AndAlso Button4.ImageIndex <> 10 Then
 
                     _soundOut.Volume = Convert.ToSingle(TrackBar2.Value / 125)
 
@@ -544,7 +545,7 @@ Partial Public Class Form1
             Else
                 If VlcControl1.IsPlaying Then
 
-                    If PosScroll <> TrackBar1.Value Then
+                    If PosScroll <> TrackBar1.Value AndAlso Button4.ImageIndex <> 10 Then
 
                         VlcControl1.Audio.Volume = CInt(TrackBar2.Value)
                     End If
