@@ -77,8 +77,8 @@ Partial Public Class Form1
                 Timer2.Stop()
                 Timer2.Dispose()
 
-                ' This match is case-sensitive, so ".M3U" falls through to the video branch.
-                If Str_DirWithout = ".m3u" Then
+                ' This match ignores case, so ".M3U" is saved as a list too.
+                If Str_DirWithout.ToLower = ".m3u" Then
                     Dim pos As Integer = Math.Max(InStrRev(TextBox4.Text, "\"), InStrRev(TextBox4.Text, "/")) ' Mono gives "/" paths
                     Dim Filename As String = Mid(TextBox4.Text, pos + 1, pos2 - pos - 1)
                     Dim Pigi As String = IO.File.ReadAllText((TextBox4.Text), System.Text.Encoding.UTF8)
@@ -224,7 +224,10 @@ Partial Public Class Form1
                                     Hex = Mid(device.DeviceID, pos4)
                                     guid = Hex.Replace("{", "").Replace("}", "")
                                 End If
-                                If Hex <> My.Settings.Hxos Then device = MMDeviceEnumerator.DefaultAudioEndpoint(CSCore.CoreAudioAPI.DataFlow.Render, Role.Console)
+                                If Hex <> My.Settings.Hxos Then
+                                    device = MMDeviceEnumerator.DefaultAudioEndpoint(CSCore.CoreAudioAPI.DataFlow.Render, Role.Console)
+                                    guid = Mid(device.DeviceID, InStrRev(device.DeviceID, "{")).Replace("{", "").Replace("}", "")
+                                End If
 
                                 If CSCore.SoundOut.WasapiOut.IsSupportedOnCurrentPlatform Then
                                     _soundOut = New WasapiOut With {.Device = device}
@@ -290,10 +293,10 @@ Partial Public Class Form1
                                     guid = Hex.Replace("{", "").Replace("}", "")
                                 End If
 
-                                If Hex <> My.Settings.Hxos Then device = MMDeviceEnumerator.DefaultAudioEndpoint(CSCore.CoreAudioAPI.DataFlow.Render, Role.Console)
-                                ' The DirectSound Guid comes from the name-matched device even
-                                ' when Hxos did not match. If device was Nothing, guid is "",
-                                ' Guid("") throws, and the result is "Error 2".
+                                If Hex <> My.Settings.Hxos Then
+                                    device = MMDeviceEnumerator.DefaultAudioEndpoint(CSCore.CoreAudioAPI.DataFlow.Render, Role.Console)
+                                    guid = Mid(device.DeviceID, InStrRev(device.DeviceID, "{")).Replace("{", "").Replace("}", "")
+                                End If
                                 _soundOut = New DirectSoundOut With {.Device = New System.Guid(guid)}
                             End If
 
@@ -395,9 +398,10 @@ Partial Public Class Form1
                     End If
 
                     Dim position As TimeSpan
-                    ' This loop has no time limit. It ends only when Label3 shows a real time
+                    ' This loop gives up after ten seconds. It ends sooner only when Label3 shows a real time
                     ' rather than an empty or zero time or a state name. For VLC the times are
                     ' refreshed only while Time is under 3000 ms.
+                    Dim timPl As DateTime = DateTime.Now.AddSeconds(10)
                     Do
                         If _soundOut IsNot Nothing Then
                             If _soundOut.PlaybackState = CSCore.SoundOut.PlaybackState.Playing Then
@@ -422,6 +426,7 @@ Partial Public Class Form1
 
                         Label3.Text = String.Format("{0:D2}:{1:D2}:{2:D2} / " & TimeTr & "", position.Hours, position.Minutes, position.Seconds)
                         Application.DoEvents()
+                        If DateTime.Now > timPl Then Exit Do
                     Loop Until Label3.Text <> "00:00:00 / 00:00:00" And Label3.Text <> "" And Label3.Text <> " " And Label3.Text <> "Opening" And Label3.Text <> "NothingSpecial" And Label3.Text <> "Stopped" And Label3.Text <> "Playing"
                     ' The trackbar counts whole seconds. Converting the Double rounds, so 201.6 s
                     ' gives a maximum of 202.
@@ -464,9 +469,8 @@ Partial Public Class Form1
                         End If
                         If textos1 = " - " Then
                             pos2 = InStrRev(TextBox4.Text, "\")
-                            ' This falls back to the file name minus four characters. "song.mp3"
-                            ' gives "song", but "song.flac" gives "song." with the dot left in.
-                            textos1 = Mid(TextBox4.Text, pos2 + 1, TextBox4.Text.Length - pos2 - 4)
+                            ' This falls back to the file name without its extension.
+                            textos1 = Mid(TextBox4.Text, pos2 + 1, TextBox4.Text.Length - pos2 - IO.Path.GetExtension(TextBox4.Text).Length)
                         End If
                         ' A Label treats a single "&" as a mnemonic marker, so it is doubled to
                         ' show up.
@@ -501,7 +505,9 @@ Partial Public Class Form1
                         If file.Tag.Pictures.Length >= 1 Then
                             Dim bin As Byte() = file.Tag.Pictures(0).Data.Data
                             Try
-                                Text7.BackgroundImage = Bitmap.FromStream(New MemoryStream(bin)).GetThumbnailImage(320, 240, Nothing, IntPtr.Zero)
+                                Using ms As New MemoryStream(bin), src As System.Drawing.Image = Bitmap.FromStream(ms)
+                                    Text7.BackgroundImage = src.GetThumbnailImage(320, 240, Nothing, IntPtr.Zero)
+                                End Using
                             Catch
                                 Text7.BackgroundImage = Nothing
                             End Try
@@ -517,7 +523,9 @@ Partial Public Class Form1
                             If file.Tag.Pictures.Length >= 1 Then
                                 Dim bin As Byte() = file.Tag.Pictures(0).Data.Data
                                 Try
-                                    Label5.Image = Bitmap.FromStream(New MemoryStream(bin)).GetThumbnailImage(90, 70, Nothing, IntPtr.Zero)
+                                    Using ms As New MemoryStream(bin), src As System.Drawing.Image = Bitmap.FromStream(ms)
+                                        Label5.Image = src.GetThumbnailImage(90, 70, Nothing, IntPtr.Zero)
+                                    End Using
                                 Catch
                                     Label5.Image = Nothing
                                 End Try
@@ -532,7 +540,7 @@ Partial Public Class Form1
                     Catch
                         Dim Tisi As String = ""
                         pos2 = InStrRev(TextBox4.Text, "\")
-                        Tisi = Mid(TextBox4.Text, pos2 + 1, TextBox4.Text.Length - pos2 - 4)
+                        Tisi = Mid(TextBox4.Text, pos2 + 1, TextBox4.Text.Length - pos2 - IO.Path.GetExtension(TextBox4.Text).Length)
                         If Tisi.Contains("&") Then Tisi = Tisi.Replace("&", "&&")
                         Label5.Text = Tisi + vbCrLf + GetDuration(TextBox4.Text, 28).ToString
                     End Try
@@ -970,10 +978,10 @@ Partial Public Class Form1
                             MediaTr = New [String]() {":sub-file=" + IntTemp + "", ":sout=#transcode{vcodec=WMV2,vfilter=lavfi{c=format=pix_fmts=yuv420p},width=1248,height=530,acodec=WMA2,ab=128,channels=2,soverlay,sfilter=marq}" & ":" & "http{mux=asf,dst=:8080/SubsPlayer,sdp=sap,name=Subs_Player}", ":no-sout-all", ":sout-keep", ":sout-avcodec-hurry-up", ":sout-avcodec-strict=-2"}
                         End If
                         If Meth6ToolStripMenuItem.Checked = True Then
-                            MediaTr = New [String]() {":sub-file=" + IntTemp + "", ":sout=#transcode{vcodec=div3,vfilter=lavfi{c=format=pix_fmts=yuv420p},scale=auto,acodec=opus,ab=128,channels=2,soverlay,sfilter=marq}" & ":" & "duplicate{dst=display,dst=http{mux=mux_ogg,dst=:8080/SubsPlayer,sdp=sap,name=Subs_Player}", ":no-sout-all", ":sout-keep", ":sout-avcodec-hurry-up"}
+                            MediaTr = New [String]() {":sub-file=" + IntTemp + "", ":sout=#transcode{vcodec=div3,vfilter=lavfi{c=format=pix_fmts=yuv420p},scale=auto,acodec=opus,ab=128,channels=2,soverlay,sfilter=marq}" & ":" & "duplicate{dst=display,dst=http{mux=mux_ogg,dst=:8080/SubsPlayer,sdp=sap,name=Subs_Player}}", ":no-sout-all", ":sout-keep", ":sout-avcodec-hurry-up"}
                         End If
                         If Meth7ToolStripMenuItem.Checked = True Then
-                            MediaTr = New [String]() {":sub-file=" + IntTemp + "", ":sout=#transcode{vcodec=div3,vfilter=lavfi{c=format=pix_fmts=yuv420p},scale=0.85,acodec=opus,ab=128,channels=2,soverlay,sfilter=marq}" & ":" & "duplicate{dst=display,dst=http{mux=mux_ts,dst=:8080/SubsPlayer,sdp=sap,name=Subs_Player}", ":no-sout-all", ":sout-keep", ":sout-avcodec-hurry-up"}
+                            MediaTr = New [String]() {":sub-file=" + IntTemp + "", ":sout=#transcode{vcodec=div3,vfilter=lavfi{c=format=pix_fmts=yuv420p},scale=0.85,acodec=opus,ab=128,channels=2,soverlay,sfilter=marq}" & ":" & "duplicate{dst=display,dst=http{mux=mux_ts,dst=:8080/SubsPlayer,sdp=sap,name=Subs_Player}}", ":no-sout-all", ":sout-keep", ":sout-avcodec-hurry-up"}
                         End If
 
                     ElseIf ActivateUsbStickToolStripMenuItem.Checked = True Then
@@ -1025,7 +1033,7 @@ Partial Public Class Form1
                                 Fileok = IntuMediaTr + namo + "mp4"
                                 MediaTr = New [String]() {":sub-file=" + IntTemp + "", ":sout=#transcode{vcodec=" + Name2 + ",vfilter=lavfi{c=format=pix_fmts=yuv420p},venc=" + Name3 + "{crf=" & OverL & "},scale=1,soverlay,sfilter=marq}" & ":" & "file{mux=" + Name4 + ",dst=" + Fileok + "}", ":no-sout-all"}
                             ElseIf Codec2.Checked = True Then
-                                Dim Name2 As String = "mkv"
+                                Dim Name2 As String = "h265"
                                 Dim Name3 As String = "x265"
                                 Dim Name4 As String = "mp4"
                                 Fileok = IntuMediaTr + namo + "mp4"
@@ -1082,14 +1090,16 @@ Partial Public Class Form1
                     ElseIf ToolStripMenuItem14.Checked = True Then
                         VlcControl1.Video.AspectRatio = "14:10"
                     End If
-                    ' This wait also has no time limit. It refreshes Label3 until VLC reports
+                    ' This wait also gives up after ten seconds. It refreshes Label3 until VLC reports
                     ' playing.
+                    Dim timVd As DateTime = DateTime.Now.AddSeconds(10)
                     Do
                         total = TimeSpan.FromMilliseconds(VlcControl1.Length)
                         TimeTr = String.Format("{0:D2}:{1:D2}:{2:D2}", total.Hours, total.Minutes, total.Seconds)
                         Dim position As TimeSpan = TimeSpan.FromMilliseconds(VlcControl1.Time)
                         Label3.Text = String.Format("{0:D2}:{1:D2}:{2:D2} / " & TimeTr & "", position.Hours, position.Minutes, position.Seconds)
                         Application.DoEvents()
+                        If DateTime.Now > timVd Then Exit Do
                     Loop Until VlcControl1.IsPlaying
                     TrackBar1.Maximum = total.TotalSeconds
                     t2_ = DateTime.Now.AddSeconds(0.05)
