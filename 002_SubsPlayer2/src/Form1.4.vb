@@ -31,10 +31,10 @@ Partial Public Class Form1
             ' The row number is one past the current count, e.g. 4 for a list of three rows.
             Dim iin As Integer = FormList.ListView1.Items.Count + 1
             Dim tr As Integer = InStrRev("" & TextBox5.Text, IO.Path.DirectorySeparatorChar)
-            ' Takes the file name after the last path separator and drops its last four characters,
-            ' a dot and a three-letter extension: "C:\a\song.mp3" gives "song". Without a separator
-            ' InStrRev returns 0 and the name starts at the first character.
-            Dim nameCor1 As String = Mid(TextBox5.Text, tr + 1, TextBox5.Text.Length - tr - 4)
+            ' Takes the file name after the last path separator and drops its extension:
+            ' "C:\a\song.flac" gives "song". Without a separator InStrRev returns 0 and the name
+            ' starts at the first character.
+            Dim nameCor1 As String = Mid(TextBox5.Text, tr + 1, TextBox5.Text.Length - tr - System.IO.Path.GetExtension(TextBox5.Text).Length)
             ' Only hours, minutes and seconds are shown. The days in total are left out, so 1 day
             ' 2 h reads "02:00:00".
             Dim foo As String = String.Format(
@@ -81,10 +81,10 @@ Partial Public Class Form1
                             Next i
                         End If
                     End If
-                    If nameCor1 = " - " Then nameCor1 = Mid(TextBox5.Text, tr + 1, TextBox5.Text.Length - tr - 4)
+                    If nameCor1 = " - " Then nameCor1 = Mid(TextBox5.Text, tr + 1, TextBox5.Text.Length - tr - System.IO.Path.GetExtension(TextBox5.Text).Length)
                     judo.Dispose()
                 Else
-                    nameCor1 = Mid(TextBox5.Text, tr + 1, TextBox5.Text.Length - tr - 4)
+                    nameCor1 = Mid(TextBox5.Text, tr + 1, TextBox5.Text.Length - tr - System.IO.Path.GetExtension(TextBox5.Text).Length)
                 End If
             End If
             ' Column order is number, name, path, an empty column, duration; the duplicate check
@@ -198,12 +198,12 @@ Partial Public Class Form1
                                 Exit For
                             End If
                         Next
-                        NewListpl = NewListpl.Replace(ChrW(160) & ChrW(160), ChrW(160))
+                        NewListpl = NewListpl.Replace(ChrW(160) & ChrW(160), ChrW(160)).TrimStart(ChrW(160))
                         My.Settings.PlPosExpl = NewListpl
-                        ' Split counts the trailing empty element, so fewer than 11 means fewer
-                        ' than 10 entries. At 10 entries the oldest, the text up to the first
+                        ' The entries left after the removal above are counted without empty
+                        ' elements. At 10 entries the oldest, the text up to the first
                         ' separator, is dropped before appending, which keeps the list at 10.
-                        If ListSaved.Length < 11 Then
+                        If My.Settings.PlPosExpl.Split(New Char() {ChrW(160)}, StringSplitOptions.RemoveEmptyEntries).Length < 10 Then
                             My.Settings.PlPosExpl += Media & "^" & VlcControl1.Time.ToString & ChrW(160)
                         Else
                             Dim firstChar1 As Integer = InStr(My.Settings.PlPosExpl, ChrW(160))
@@ -232,9 +232,9 @@ Partial Public Class Form1
                             Exit For
                         End If
                     Next
-                    NewListpl = NewListpl.Replace(ChrW(160) & ChrW(160), ChrW(160))
+                    NewListpl = NewListpl.Replace(ChrW(160) & ChrW(160), ChrW(160)).TrimStart(ChrW(160))
                     My.Settings.PlayPos = NewListpl
-                    If ListSaved.Length < 11 Then
+                    If My.Settings.PlayPos.Split(New Char() {ChrW(160)}, StringSplitOptions.RemoveEmptyEntries).Length < 10 Then
                         My.Settings.PlayPos += "" & TextBox5.Text & "^" & VlcControl1.Time.ToString & ChrW(160)
                     Else
                         Dim firstChar1 As Integer = InStr(My.Settings.PlayPos, ChrW(160))
