@@ -68,50 +68,49 @@ Partial Public Class Form1
 
                 ' Replace strips the leading LF left by the split, so the stored text holds only
                 ' the line itself.
-                While sbytBuffer(lineNum) <> vbLf
+                While lineNum < numOfLines AndAlso sbytBuffer(lineNum) <> vbLf
                     sbytBuffer(lineNum) = sbytBuffer(lineNum).Replace(vbLf, "")
                     My.Settings.Form1Lang &= sbytBuffer(lineNum) & ChrW(160)
                     lineNum += 1
                 End While
                 ' Steps over the blank-line piece that ended the previous block.
                 lineNum += 1
-                While sbytBuffer(lineNum) <> vbLf
+                While lineNum < numOfLines AndAlso sbytBuffer(lineNum) <> vbLf
                     sbytBuffer(lineNum) = sbytBuffer(lineNum).Replace(vbLf, "")
                     My.Settings.ExplorerLang &= sbytBuffer(lineNum) & ChrW(160)
                     lineNum += 1
                 End While
                 lineNum += 1
-                While sbytBuffer(lineNum) <> vbLf
+                While lineNum < numOfLines AndAlso sbytBuffer(lineNum) <> vbLf
                     sbytBuffer(lineNum) = sbytBuffer(lineNum).Replace(vbLf, "")
                     My.Settings.FormListLang &= sbytBuffer(lineNum) & ChrW(160)
                     lineNum += 1
                 End While
                 lineNum += 1
-                While sbytBuffer(lineNum) <> vbLf
+                While lineNum < numOfLines AndAlso sbytBuffer(lineNum) <> vbLf
                     sbytBuffer(lineNum) = sbytBuffer(lineNum).Replace(vbLf, "")
                     My.Settings.Mp3InfoLang &= sbytBuffer(lineNum) & ChrW(160)
                     lineNum += 1
                 End While
                 lineNum += 1
-                While sbytBuffer(lineNum) <> vbLf
+                While lineNum < numOfLines AndAlso sbytBuffer(lineNum) <> vbLf
                     sbytBuffer(lineNum) = sbytBuffer(lineNum).Replace(vbLf, "")
                     My.Settings.AudioOutLang &= sbytBuffer(lineNum) & ChrW(160)
                     lineNum += 1
                 End While
                 lineNum += 1
-                While sbytBuffer(lineNum) <> vbLf
+                While lineNum < numOfLines AndAlso sbytBuffer(lineNum) <> vbLf
                     sbytBuffer(lineNum) = sbytBuffer(lineNum).Replace(vbLf, "")
                     My.Settings.LicenLang &= sbytBuffer(lineNum) & ChrW(160)
                     lineNum += 1
                 End While
                 lineNum += 1
-                While sbytBuffer(lineNum) <> vbLf
+                While lineNum < numOfLines AndAlso sbytBuffer(lineNum) <> vbLf
                     sbytBuffer(lineNum) = sbytBuffer(lineNum).Replace(vbLf, "")
                     My.Settings.SubLang &= sbytBuffer(lineNum) & ChrW(160)
                     lineNum += 1
-                    ' The last block ends at the final piece instead of at a blank line. That
-                    ' final piece, the text after the last CR, is never appended.
-                    If lineNum = sbytBuffer.Length - 1 Then Exit While
+                    ' The last block also ends once the final piece has been read.
+                    If lineNum = sbytBuffer.Length Then Exit While
                 End While
                 ' If pieces remain, the separator is skipped and reading starts again with the
                 ' first block, appending to the texts already collected.
