@@ -157,9 +157,9 @@ Partial Public Class Form1
                             lines(i) = lines(i).Replace(Chr(10), "")
                             My.Settings.SubLang = My.Settings.SubLang & lines(i) & ChrW(160)
                             i += 1
-                            ' The Sub section also stops when i reaches the last index. The jump
-                            ' below then leaves the outer loop.
-                            If i = lines.Length - 1 Then Exit Do
+                            ' The Sub section also stops once the last index has been read. The
+                            ' jump below then leaves the outer loop.
+                            If i = lines.Length Then Exit Do
                         Loop
 
                         If i >= lines.Length - 1 Then GoTo ees1
