@@ -153,6 +153,7 @@ Partial Public Class Form4
             End If
             Dim fileName1 As String = OpenFileDialog1.FileName
             Form1.TextBox4.Text = fileName1
+            Change_Song = True
             Form1.Button5_Click(sender, e)
             ' The menus are built after Form1.Button5_Click, so they list the tracks VlcControl1
             ' reports at that moment.
@@ -399,7 +400,7 @@ Partial Public Class Form4
 
                     Form1.Button5_Click_1(sender, e)
                 Catch ex As Exception
-                    TextBox4.Text = ""
+                    Form1.TextBox4.Text = ""
                     Return
                 End Try
             Next
@@ -460,6 +461,7 @@ Partial Public Class Form4
             FormList.ListView1.Items(i - 1).Selected = True
             FormList.ListView1.Items(i - 1).EnsureVisible()
             FormList.ListView1.Items(i - 1).ForeColor = Color.Blue
+            Change_Song = True
             Form1.Button5_Click(sender, e)
         End If
     End Sub
@@ -486,6 +488,7 @@ Partial Public Class Form4
             FormList.ListView1.Items(i + 1).Selected = True
             FormList.ListView1.Items(i + 1).EnsureVisible()
             FormList.ListView1.Items(i + 1).ForeColor = Color.Blue
+            Change_Song = True
             Form1.Button5_Click(sender, e)
         End If
     End Sub
