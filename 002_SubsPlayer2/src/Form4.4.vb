@@ -189,14 +189,14 @@ Partial Public Class Form4
         If Me.TrackBar1.Focused Then
             If _soundOut IsNot Nothing Then
                 ' A change to the value just sought to keeps the seek mute. Any other value
-                ' restores the volume.
-                If PosScroll <> TrackBar1.Value Then
+                ' restores the volume, unless Button4 shows mute (image 5).
+                If PosScroll <> TrackBar1.Value AndAlso Button4.ImageIndex <> 5 Then
                     ' TrackBar2 is divided by 125 for CSCore's float volume, so a value of 100
                     ' gives 0.8. The VLC branch uses the raw value.
                     _soundOut.Volume = CSng(TrackBar2.Value / 125)
                 End If
             Else
-                If PosScroll <> TrackBar1.Value Then
+                If PosScroll <> TrackBar1.Value AndAlso Button4.ImageIndex <> 5 Then
                     Form1.VlcControl1.Audio.Volume = TrackBar2.Value
                 End If
             End If
@@ -259,7 +259,7 @@ Partial Public Class Form4
             End If
             If e.Control = True AndAlso e.KeyCode = Keys.B Then
                 If Form1.VlcControl1.IsPlaying = True Then
-                    Form1.VlcControl1.Rate -= 0.1
+                    Form1.VlcControl1.Rate = Math.Max(0.1, Form1.VlcControl1.Rate - 0.1)
                     VlcText.Label1.Text = "Speed:" & String.Format("{0:0.00}", Form1.VlcControl1.Rate) & "x"
                     If VlcText.Label1.Font.Size <> 18 Then
                         VlcText.Label1.Font = New System.Drawing.Font("Verdana", 18, FontStyle.Bold)
