@@ -24,13 +24,13 @@ Public Class KeyDetectorAsync
             Throw New FileNotFoundException("Audio file not found.", filePath)
         End If
 
-        ' New Uri needs an absolute path or a full URL; a relative path throws UriFormatException.
-        Dim uri As New Uri(filePath)
+        ' New Uri needs an absolute path or a full URL, so an existing local file is made absolute first.
+        Dim uri As New Uri(If(File.Exists(filePath), Path.GetFullPath(filePath), filePath))
 
         ' Decode audio langsung dari URL atau file lokal
         Dim original As IWaveSource = CodecFactory.Instance.GetCodec(uri).
                                   ChangeSampleRate(44100)
-        _source = original.ToSampleSource()
+        _source = original.ToSampleSource().ToMono()
         _sampleRate = _source.WaveFormat.SampleRate
 
         durationSec = CInt(_source.GetMilliseconds(_source.Length) / 1000)
@@ -70,7 +70,7 @@ Public Class KeyDetectorAsync
 
         ' Only whole windows are analysed. Audio shorter than one window (176,400 samples) gives
         ' no frames and "Unknown"; 10 s gives windows at 0 and 176,400.
-        For offset = 0 To copySamples.Length - samplesPerWindow - 1 Step samplesPerWindow
+        For offset = 0 To copySamples.Length - samplesPerWindow Step samplesPerWindow
             Dim window = copySamples.Skip(offset).Take(samplesPerWindow).ToArray()
             Dim chromaWindow = ComputeChromaCQT(window, _sampleRate)
 

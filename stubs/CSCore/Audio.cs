@@ -64,6 +64,9 @@ namespace CSCore
         /// <summary>8, 16 or 24 bits give PCM, 32 gives IEEE float.</summary>
         public static IWaveSource ToWaveSource(this ISampleSource sampleSource, int bits) => new SampleToWave(sampleSource, bits);
 
+        /// <summary>One channel, each frame the mean of its channels; a mono source is returned as it is.</summary>
+        public static ISampleSource ToMono(this ISampleSource input) => input.WaveFormat.Channels == 1 ? input : new ChannelMixer(input);
+
         public static IWaveSource ChangeSampleRate(this IWaveSource input, int destinationSampleRate)
         {
             if (input.WaveFormat.SampleRate == destinationSampleRate) return input;
@@ -199,6 +202,43 @@ namespace CSCore
                 for (int b = 0; b < _bps; b++) buffer[p + b] = (byte)(s >> (8 * b));
             }
             return got * _bps;
+        }
+
+        public void Dispose() => _source.Dispose();
+    }
+
+    /// <summary>Mixes interleaved frames down to one channel; Position and Length count frames.</summary>
+    internal sealed class ChannelMixer : ISampleSource
+    {
+        private readonly ISampleSource _source;
+        private readonly int _ch;
+        private float[] _buf = new float[0];
+
+        public ChannelMixer(ISampleSource source)
+        {
+            _source = source;
+            _ch = source.WaveFormat.Channels;
+            WaveFormat = new WaveFormat(source.WaveFormat.SampleRate, 32, 1, AudioEncoding.IeeeFloat);
+        }
+
+        public WaveFormat WaveFormat { get; }
+        public bool CanSeek => _source.CanSeek;
+        public long Position { get => _source.Position / _ch; set => _source.Position = value * _ch; }
+        public long Length => _source.Length / _ch;
+
+        public int Read(float[] buffer, int offset, int count)
+        {
+            int want = count * _ch, got = 0, r;
+            if (_buf.Length < want) _buf = new float[want];
+            while (got < want && (r = _source.Read(_buf, got, want - got)) > 0) got += r;
+            int frames = got / _ch;
+            for (int i = 0; i < frames; i++)
+            {
+                float sum = 0;
+                for (int c = 0; c < _ch; c++) sum += _buf[i * _ch + c];
+                buffer[offset + i] = sum / _ch;
+            }
+            return frames;
         }
 
         public void Dispose() => _source.Dispose();
