@@ -53,7 +53,7 @@ Public Class LomontFFT
 
             For i = 0 To m - 1
 
-                Dim j1 = i
+                Dim j1 = 2 * i
                 ' Butterfly partners are 2 * m doubles apart, and blocks repeat every 2 * doublem
                 ' doubles.
                 For j2 = j1 To 2 * dataLength - 1 Step 2 * doublem
