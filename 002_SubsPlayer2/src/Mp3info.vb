@@ -17,6 +17,7 @@ Public Class Mp3info
         On Error Resume Next
         If My.Computer.FileSystem.FileExists(List_File) Then
             Dim tagFile As TagLib.File
+            Dim SaveError As String = Nothing
             tagFile = TagLib.File.Create(List_File)
             If Not tagFile Is Nothing Then
                 tagFile.GetTag(TagLib.TagTypes.Id3v2)
@@ -77,7 +78,7 @@ Public Class Mp3info
                     If Filename = List_File Then
                         Dim VlcC As Long = Form1.VlcControl1.Time
                         Form1.VlcControl1.Stop()
-                        tagFile.Save()
+                        SaveError = SaveTag(tagFile)
                         tagFile.Dispose()
                         Form1.VlcControl1.Play()
                         Form1.VlcControl1.Time = VlcC
@@ -85,7 +86,7 @@ Public Class Mp3info
                         ' 83.
                         Form1.TrackBar1.Value = Form1.VlcControl1.Time / 1000
                     Else
-                        tagFile.Save()
+                        SaveError = SaveTag(tagFile)
                         tagFile.Dispose()
                     End If
                 Else
@@ -102,7 +103,7 @@ Public Class Mp3info
                                 _soundOut.Dispose()
                                 _equalizer = Nothing
                                 _soundOut = Nothing
-                                tagFile.Save()
+                                SaveError = SaveTag(tagFile)
                                 tagFile.Dispose()
                                 Dim device As MMDevice = Nothing
                                 ' "Automatic" uses WASAPI where the platform supports it and
@@ -129,12 +130,16 @@ Public Class Mp3info
                                         For d As Integer = 0 To devices.Count - 1
                                             If devices(d).FriendlyName.Contains(DjPL) Then
                                                 m_DeviceNo = d
+                                                If Not device Is Nothing Then device.Dispose()
                                                 device = MMDeviceEnumerator.EnumerateDevices(DataFlow.Render, DeviceState.Active).ElementAtOrDefault(m_DeviceNo)
                                                 Exit For
                                             Else
+                                                If Not device Is Nothing Then device.Dispose()
                                                 device = MMDeviceEnumerator.DefaultAudioEndpoint(DataFlow.Render, CSCore.CoreAudioAPI.Role.Console)
                                             End If
                                         Next
+                                        devices.Dispose()
+                                        enumerator.Dispose()
 
                                         Dim Guiid As String = ""
                                         Dim GuiidDirect As String = ""
@@ -150,6 +155,7 @@ Public Class Mp3info
                                         ' replaced by the default endpoint.
                                         If Guiid <> My.Settings.Hxos Then
                                             device = MMDeviceEnumerator.DefaultAudioEndpoint(DataFlow.Render, CSCore.CoreAudioAPI.Role.Console)
+                                            GuiidDirect = Mid(device.DeviceID, InStrRev(device.DeviceID, "{")).Replace("{", "").Replace("}", "")
                                         End If
 
                                         If WasapiOut.IsSupportedOnCurrentPlatform Then
@@ -171,12 +177,16 @@ Public Class Mp3info
                                         For d As Integer = 0 To devices.Count - 1
                                             If devices(d).FriendlyName.Contains(DjPL) Then
                                                 m_DeviceNo = d
+                                                If Not device Is Nothing Then device.Dispose()
                                                 device = MMDeviceEnumerator.EnumerateDevices(DataFlow.Render, DeviceState.Active).ElementAtOrDefault(m_DeviceNo)
                                                 Exit For
                                             Else
+                                                If Not device Is Nothing Then device.Dispose()
                                                 device = MMDeviceEnumerator.DefaultAudioEndpoint(DataFlow.Render, CSCore.CoreAudioAPI.Role.Console)
                                             End If
                                         Next
+                                        devices.Dispose()
+                                        enumerator.Dispose()
 
                                         Dim Guiid As String = ""
                                         If Not device Is Nothing Then
@@ -200,12 +210,16 @@ Public Class Mp3info
                                         For d As Integer = 0 To devices.Count - 1
                                             If devices(d).FriendlyName.Contains(DjPL) Then
                                                 m_DeviceNo = d
+                                                If Not device Is Nothing Then device.Dispose()
                                                 device = MMDeviceEnumerator.EnumerateDevices(DataFlow.Render, DeviceState.Active).ElementAtOrDefault(m_DeviceNo)
                                                 Exit For
                                             Else
+                                                If Not device Is Nothing Then device.Dispose()
                                                 device = MMDeviceEnumerator.DefaultAudioEndpoint(DataFlow.Render, CSCore.CoreAudioAPI.Role.Console)
                                             End If
                                         Next
+                                        devices.Dispose()
+                                        enumerator.Dispose()
 
                                         Dim Guiid As String = ""
                                         Dim GuiidDirect As String = ""
@@ -216,6 +230,7 @@ Public Class Mp3info
                                         End If
                                         If Guiid <> My.Settings.Hxos Then
                                             device = MMDeviceEnumerator.DefaultAudioEndpoint(DataFlow.Render, CSCore.CoreAudioAPI.Role.Console)
+                                            GuiidDirect = Mid(device.DeviceID, InStrRev(device.DeviceID, "{")).Replace("{", "").Replace("}", "")
                                         End If
                                         _soundOut = New DirectSoundOut() With {.Device = New Guid(GuiidDirect)}
                                     End If
@@ -242,15 +257,19 @@ Public Class Mp3info
                             End If
                         End If
                     End If
-                    ' Runs on every path where VLC is not playing, including after the restart
-                    ' above.
-                    tagFile.Save()
+                    ' Runs on every path where VLC is not playing, unless the tag was saved before
+                    ' the restart above (the restarted output holds the file open).
+                    If SaveError Is Nothing Then SaveError = SaveTag(tagFile)
                     tagFile.Dispose()
                 End If
             End If
 
             ' Uses the index captured at Load, so a selection change in FormList while the dialog
             ' is open does not move the update. Column 1 shows "Artist - Title".
+            If SaveError <> "" Then
+                MsgBox(SaveError, , "Subs Player")
+                Exit Sub
+            End If
             FormList.ListView1.Items(List_File_index).SubItems(1).Text = TextBox1.Text & " - " & TextBox2.Text
             Me.Close()
         Else
@@ -290,7 +309,9 @@ Public Class Mp3info
                 ' embedded on save.
                 Pic_Path = OpenFileDialog1.FileName
                 ' The thumbnail is scaled to 187x173, the size of Picture1.
-                Picture1.Image = Image.FromFile(Pic_Path).GetThumbnailImage(187, 173, Nothing, IntPtr.Zero)
+                Using FullImage As Image = Image.FromFile(Pic_Path)
+                    Picture1.Image = FullImage.GetThumbnailImage(187, 173, Nothing, IntPtr.Zero)
+                End Using
             Catch ex As Exception
 
             End Try
@@ -302,4 +323,13 @@ Public Class Mp3info
         Picture1.Image = Nothing
         Pic_Path = "DEL"
     End Sub
+
+    Private Function SaveTag(tagFile As TagLib.File) As String
+        Try
+            tagFile.Save()
+            Return ""
+        Catch ex As Exception
+            Return ex.Message
+        End Try
+    End Function
 End Class

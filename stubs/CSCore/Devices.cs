@@ -199,7 +199,7 @@ namespace CSCore.CoreAudioAPI
         internal float Level = 1f;
     }
 
-    public class MMDeviceCollection : IEnumerable<MMDevice>
+    public class MMDeviceCollection : Win32.ComObject, IEnumerable<MMDevice>
     {
         private readonly List<MMDevice> _items;
         internal MMDeviceCollection(IEnumerable<MMDevice> items) { _items = items.ToList(); }
