@@ -170,9 +170,9 @@ Partial Public Class MusicPlayer
                         For i = 1 To 6
                             For Each listitem As ListViewItem In ListView2.Items
 
-                                ' CDbl throws on a non-numeric tempo cell. The empty Catch then
-                                ' ends the whole routine, skipping the deck B half as well.
-                                If Math.Abs(CDbl(listitem.SubItems.Item(2).Text) - MultiplierVarA) <= i Then
+                                ' A row whose tempo cell is not a number is not a candidate here.
+                                Dim rowTempo As Double = 0
+                                If Double.TryParse(listitem.SubItems.Item(2).Text, rowTempo) AndAlso Math.Abs(rowTempo - MultiplierVarA) <= i Then
                                     ' Only rows whose column-1 text is White are candidates.
                                     If listitem.SubItems.Item(1).ForeColor = Color.White Then
                                         If listitem.Tag.ToString <> SongA Then
@@ -266,7 +266,8 @@ Partial Public Class MusicPlayer
                         For i = 1 To 6
                             For Each listitem As ListViewItem In ListView2.Items
 
-                                If Math.Abs(CDbl(listitem.SubItems.Item(2).Text) - MultiplierVarB) <= i Then
+                                Dim rowTempo As Double = 0
+                                If Double.TryParse(listitem.SubItems.Item(2).Text, rowTempo) AndAlso Math.Abs(rowTempo - MultiplierVarB) <= i Then
                                     If listitem.SubItems.Item(1).ForeColor = Color.White Then
                                         If listitem.Tag.ToString <> SongB Then
                                             If listitem.SubItems.Item(8).Text = Zone Then
