@@ -602,15 +602,15 @@ Partial Public Class MusicPlayer
 
     Private Sub DrawWaveform(mp3Path As String, extpicture As Integer)
 
-        ' New Uri needs an absolute path; a relative one throws UriFormatException before anything
-        ' is drawn.
-        Dim fileUri = New Uri(mp3Path)
+        ' New Uri needs an absolute path or a full URL, so an existing local file is made absolute first.
+        Dim fileUri = New Uri(If(System.IO.File.Exists(mp3Path), System.IO.Path.GetFullPath(mp3Path), mp3Path))
         Dim keyword As String = mp3Path
+        Dim deckA As Boolean = keyword = SongA
 
         Dim tmp_im As Bitmap
         ' The deck is chosen by exact string match with SongA. Any other path, including one that
         ' differs only in letter case, is drawn for deck B.
-        If keyword = SongA Then
+        If deckA Then
             tmp_im = If(pictureBoxTop.Image, New Bitmap(pictureBoxTop.Width, pictureBoxTop.Height))
         Else
             tmp_im = If(pictureBoxTop2.Image, New Bitmap(pictureBoxTop2.Width, pictureBoxTop2.Height))
@@ -621,10 +621,8 @@ Partial Public Class MusicPlayer
         Dim waveformBitmap As New Bitmap(tmp_im)
         Dim waveformBitmap2 As Bitmap
 
-        ' Me.Invoke runs this whole block on the UI thread, including decoding and reading the
-        ' entire file. The pool thread started by DrawWaveformAsync waits here until the block
-        ' returns.
-        Me.Invoke(Sub()
+        ' Decoding, reading and drawing run on the pool thread started by DrawWaveformAsync. Only
+        ' the final assignments go through Me.Invoke, and this thread waits until they return.
 
                       'tricky way to draw the waveform
                       Using waveSource As IWaveSource = CodecFactory.Instance.GetCodec(fileUri)
@@ -677,7 +675,7 @@ Partial Public Class MusicPlayer
                           Dim penA As New Pen(Color.DarkRed, 1)
                           Dim penB As New Pen(Color.Teal, 1)
 
-                          ButtonEnabled = True
+                          Me.Invoke(Sub() ButtonEnabled = True)
 
                           ' Lese die gesamte Audioquelle Block für Block über die Read-Methode in das Array
                           Do
@@ -765,7 +763,7 @@ Partial Public Class MusicPlayer
                               ' The colour depends on the column's larger absolute peak (below
                               ' 0.2, below 0.4, otherwise the loudest colour). The deck is again
                               ' chosen by exact match with SongA.
-                              If keyword = SongA Then
+                              If deckA Then
 
                                   If l2 < 0.2 Then
 
@@ -887,7 +885,7 @@ Partial Public Class MusicPlayer
                               ' since the last beat, so its beat lines are at least 2 columns
                               ' apart. Deck B only needs a positive gap, which every later column
                               ' has, so it marks every column that passes the threshold.
-                              If keyword = SongA Then
+                              If deckA Then
 
                                   If l3 AndAlso ((x - lastBeatX) > minBeatAbstand) Then
                                       lastBeatX = x
@@ -956,6 +954,8 @@ Partial Public Class MusicPlayer
                           Next
 
                           grp1.Dispose()
+                          penA.Dispose()
+                          penB.Dispose()
 
                           ' Schritte und Launch-Punkt berechnen
                           Dim step1 As Integer = extpicture \ 2
@@ -981,12 +981,16 @@ Partial Public Class MusicPlayer
 
                           End Using
 
+                          waveformBitmap1.Dispose()
+
                       End Using
+
+        Me.Invoke(Sub()
 
                       ' The picture box receives waveformBitmap itself, while the fields below get
                       ' separate clones, so replacing or disposing one bitmap leaves the other
                       ' intact.
-                      If keyword = SongA Then
+                      If deckA Then
                           pictureBoxTop.Image = waveformBitmap
                       Else
                           pictureBoxTop2.Image = waveformBitmap
@@ -994,13 +998,18 @@ Partial Public Class MusicPlayer
 
                       ' waveformBitmap2 is only stored here as a clone; this method never shows it
                       ' in a picture box.
-                      If keyword = SongA Then
+                      If deckA Then
+                          _waveformBitmap?.Dispose()
                           _waveformBitmap = CType(waveformBitmap.Clone(), Bitmap)
+                          _extwaveformBitmapA?.Dispose()
                           _extwaveformBitmapA = CType(waveformBitmap2.Clone(), Bitmap)
                       Else
+                          _waveformBitmap2?.Dispose()
                           _waveformBitmap2 = CType(waveformBitmap.Clone(), Bitmap)
+                          _extwaveformBitmap2B?.Dispose()
                           _extwaveformBitmap2B = CType(waveformBitmap2.Clone(), Bitmap)
                       End If
+                      waveformBitmap2.Dispose()
 
                   End Sub)
 
