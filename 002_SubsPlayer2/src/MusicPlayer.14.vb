@@ -353,6 +353,14 @@ Partial Public Class MusicPlayer
                 End If
             End If
 
+        ElseIf cancelSync IsNot Nothing Then
+            ' AutoBeat was turned off while the pair was syncing, so tempos return to base once.
+            cancelSync = Nothing
+            If _pitchShifterA IsNot Nothing Then _pitchShifterA.Tempo = TempoA
+            If _pitchShifterB IsNot Nothing Then _pitchShifterB.Tempo = TempoB
+            If _pitchShifterAH IsNot Nothing Then _pitchShifterAH.Tempo = TempoA
+            If _pitchShifterBH IsNot Nothing Then _pitchShifterBH.Tempo = TempoB
+            MixAB = False
         End If
 
     End Sub
