@@ -24,9 +24,10 @@ Partial Public Class MusicPlayer
 
     ''' <summary>
     ''' Deck A accepts a drop only while _soundOutA is Nothing. Any exception ends the handler with
-    ''' no message.
+    ''' its message shown.
     ''' </summary>
     Private Async Sub Label1_DragDrop(sender As Object, e As DragEventArgs) Handles Label1.DragDrop
+        Dim previousSongA = SongA
 
         Try
             If _soundOutA Is Nothing Then
@@ -42,7 +43,7 @@ Partial Public Class MusicPlayer
                     ' A library drop arrives as "path^title^bpm", for example
                     ' "C:\m\song.mp3^Song^128.00". That gives SongA "C:\m\song.mp3", label "Song"
                     ' and BPM "128.00". A string with one "^" throws at index 2, and the outer
-                    ' Catch then drops it silently.
+                    ' Catch then shows the error.
                     If DropString.Contains("^") Then
                         s = DropString.Split("^")(1)
                         g = DropString.Split("^")(2)
@@ -50,10 +51,10 @@ Partial Public Class MusicPlayer
                     End If
 
                     ' InStrRev gives the 1-based position of the last dot, for example 11 in
-                    ' "C:\m\a.mp3"... Mid then takes ".mp3". With no dot the position is 0, Mid
-                    ' throws, and the drop is ignored.
+                    ' "C:\m\a.mp3"... Mid then takes ".mp3". With no dot the position is 0, the
+                    ' extension is empty, and the drop is ignored.
                     Dim dot As Integer = InStrRev(DropString & "", ".")
-                    Dim fileExtension As String = Mid(DropString & "", dot)
+                    Dim fileExtension As String = If(dot > 0, Mid(DropString & "", dot), "")
 
                     If fileExtension.ToLower = ".mp3" Or fileExtension.ToLower = ".flac" Or fileExtension.ToLower = ".m4a" Or fileExtension.ToLower = ".wav" Or fileExtension.ToLower = ".wma" Then
 
@@ -62,8 +63,12 @@ Partial Public Class MusicPlayer
                         ' bundled image scaled to 110x70 is shown.
                         If f.Tag.Pictures.Length >= 1 Then
                             Dim bin As Byte() = CType(f.Tag.Pictures(0).Data.Data, Byte())
-                            Dim artwork_thumb As Image = Image.FromStream(New MemoryStream(bin)).GetThumbnailImage(120, 120, Nothing, IntPtr.Zero)
-                            Label1.Image = artwork_thumb
+                            Using ms As New MemoryStream(bin), fullImage As Image = Image.FromStream(ms)
+                                Dim artwork_thumb As Image = fullImage.GetThumbnailImage(120, 120, Nothing, IntPtr.Zero)
+                                Dim oldImage As Image = Label1.Image
+                                Label1.Image = artwork_thumb
+                                If oldImage IsNot Nothing Then oldImage.Dispose()
+                            End Using
                         Else
                             Dim Coverartfix As New Bitmap(My.Resources.smixer_win2, New Size(110, 70))
                             Label1.Image = Coverartfix
@@ -124,7 +129,7 @@ Partial Public Class MusicPlayer
                     ' Every dropped path is loaded onto deck A in turn, each replacing the
                     ' previous one. The loop stops at the first unsupported extension or failure.
                     ' If no "FileDrop" data is present, the array is Nothing and the outer Catch
-                    ' ends the handler.
+                    ' shows the error.
                     Dim file() As String = e.Data.GetData("FileDrop", True)
                     For Each item As String In file
                         Try
@@ -133,8 +138,12 @@ Partial Public Class MusicPlayer
                                 Dim f As TagLib.File = TagLib.File.Create(item, TagLib.ReadStyle.Average)
                                 If f.Tag.Pictures.Length >= 1 Then
                                     Dim bin As Byte() = CType(f.Tag.Pictures(0).Data.Data, Byte())
-                                    Dim artwork_thumb As Image = Image.FromStream(New MemoryStream(bin)).GetThumbnailImage(120, 120, Nothing, IntPtr.Zero)
-                                    Label1.Image = artwork_thumb
+                                    Using ms As New MemoryStream(bin), fullImage As Image = Image.FromStream(ms)
+                                        Dim artwork_thumb As Image = fullImage.GetThumbnailImage(120, 120, Nothing, IntPtr.Zero)
+                                        Dim oldImage As Image = Label1.Image
+                                        Label1.Image = artwork_thumb
+                                        If oldImage IsNot Nothing Then oldImage.Dispose()
+                                    End Using
                                 Else
                                     Dim Coverartfix As New Bitmap(My.Resources.smixer_win2, New Size(110, 70))
                                     Label1.Image = Coverartfix
@@ -170,6 +179,7 @@ Partial Public Class MusicPlayer
                                     Application.DoEvents()
                                 End While
                                 Me.Button5.Enabled = True
+                                previousSongA = SongA
 
                                 If _soundOutA IsNot Nothing Then
                                     Me._soundOutA.Stop()
@@ -201,6 +211,9 @@ Partial Public Class MusicPlayer
                         Catch ex As Exception
                             ' One failing file ends the loop. Files already loaded keep their
                             ' results.
+                            If Not Me.Button5.Enabled Then SongA = previousSongA
+                            Me.Button5.Enabled = True
+                            MessageBox.Show(ex.Message)
                             Exit For
                         End Try
 
@@ -210,6 +223,9 @@ Partial Public Class MusicPlayer
 
             End If
         Catch ex As Exception
+            If Not Me.Button5.Enabled Then SongA = previousSongA
+            Me.Button5.Enabled = True
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
 
@@ -217,6 +233,7 @@ Partial Public Class MusicPlayer
     ''' This mirrors deck A for deck B, using Label2, SongB, Button8, LBpm2 and PictureBox5.
     ''' </summary>
     Private Async Sub Label2_DragDrop(sender As Object, e As DragEventArgs) Handles Label2.DragDrop
+        Dim previousSongB = SongB
 
         Try
             If _soundOutB Is Nothing Then
@@ -230,7 +247,7 @@ Partial Public Class MusicPlayer
                     s = ""
                     g = ""
                     ' The format is the same as deck A's "path^title^bpm". Too few fields throw,
-                    ' and the outer Catch ignores the drop.
+                    ' and the outer Catch shows the error.
                     If DropString.Contains("^") Then
                         s = DropString.Split("^")(1)
                         g = DropString.Split("^")(2)
@@ -239,15 +256,19 @@ Partial Public Class MusicPlayer
 
                     Dim dot As Integer = InStrRev(DropString & "", ".")
 
-                    Dim fileExtension As String = Mid(DropString & "", dot)
+                    Dim fileExtension As String = If(dot > 0, Mid(DropString & "", dot), "")
 
                     If fileExtension.ToLower = ".mp3" Or fileExtension.ToLower = ".flac" Or fileExtension.ToLower = ".m4a" Or fileExtension.ToLower = ".wav" Or fileExtension.ToLower = ".wma" Then
 
                         Dim f As TagLib.File = TagLib.File.Create(DropString, TagLib.ReadStyle.Average)
                         If f.Tag.Pictures.Length >= 1 Then
                             Dim bin As Byte() = CType(f.Tag.Pictures(0).Data.Data, Byte())
-                            Dim artwork_thumb As Image = Image.FromStream(New MemoryStream(bin)).GetThumbnailImage(120, 120, Nothing, IntPtr.Zero)
-                            Label2.Image = artwork_thumb
+                            Using ms As New MemoryStream(bin), fullImage As Image = Image.FromStream(ms)
+                                Dim artwork_thumb As Image = fullImage.GetThumbnailImage(120, 120, Nothing, IntPtr.Zero)
+                                Dim oldImage As Image = Label2.Image
+                                Label2.Image = artwork_thumb
+                                If oldImage IsNot Nothing Then oldImage.Dispose()
+                            End Using
                         Else
                             Dim Coverartfix As New Bitmap(My.Resources.smixer_win2, New Size(110, 70))
                             Label2.Image = Coverartfix
@@ -302,8 +323,12 @@ Partial Public Class MusicPlayer
                                 Dim f As TagLib.File = TagLib.File.Create(item, TagLib.ReadStyle.Average)
                                 If f.Tag.Pictures.Length >= 1 Then
                                     Dim bin As Byte() = CType(f.Tag.Pictures(0).Data.Data, Byte())
-                                    Dim artwork_thumb As Image = Image.FromStream(New MemoryStream(bin)).GetThumbnailImage(120, 120, Nothing, IntPtr.Zero)
-                                    Label2.Image = artwork_thumb
+                                    Using ms As New MemoryStream(bin), fullImage As Image = Image.FromStream(ms)
+                                        Dim artwork_thumb As Image = fullImage.GetThumbnailImage(120, 120, Nothing, IntPtr.Zero)
+                                        Dim oldImage As Image = Label2.Image
+                                        Label2.Image = artwork_thumb
+                                        If oldImage IsNot Nothing Then oldImage.Dispose()
+                                    End Using
                                 Else
                                     Dim Coverartfix As New Bitmap(My.Resources.smixer_win2, New Size(110, 70))
                                     Label2.Image = Coverartfix
@@ -336,6 +361,7 @@ Partial Public Class MusicPlayer
                                     Application.DoEvents()
                                 End While
                                 Me.Button8.Enabled = True
+                                previousSongB = SongB
 
                                 If _soundOutB IsNot Nothing Then
                                     Me._soundOutB.Stop()
@@ -366,6 +392,9 @@ Partial Public Class MusicPlayer
                             End If
 
                         Catch ex As Exception
+                            If Not Me.Button8.Enabled Then SongB = previousSongB
+                            Me.Button8.Enabled = True
+                            MessageBox.Show(ex.Message)
                             Exit For
                         End Try
 
@@ -375,6 +404,9 @@ Partial Public Class MusicPlayer
 
             End If
         Catch ex As Exception
+            If Not Me.Button8.Enabled Then SongB = previousSongB
+            Me.Button8.Enabled = True
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
 
