@@ -106,7 +106,7 @@ Partial Public Class MusicPlayer
                             ' The catalogue lists a "1^" folder line followed by its entries, each
                             ' "name^target", up to the next "1^" line. The walk starts at the line
                             ' after the match and adds every non-"1^" line as a child.
-                            If items(i) = selected Then
+                            If items(i) = selected AndAlso i + 1 <= items.Count - 1 Then
                                 i += 1
                                 items(i) = items(i).Replace(vbLf, "").Replace(vbCr, "").Replace(vbCrLf, "")
                                 While Mid(items(i), 1, 2) <> "1^"
