@@ -17,9 +17,11 @@ Partial Public Class MusicPlayer
     ''' <summary>
     ''' Loads into deck A when _soundOutA is Nothing, otherwise into deck B when _soundOutB is
     ''' Nothing; when both are busy nothing happens. Column 1 is the title, 2 the tempo, 4 and 5 the
-    ''' cue times, 9 the mix mode. Any exception ends the load silently.
+    ''' cue times, 9 the mix mode. Any exception ends the load silently and re-enables the deck's
+    ''' button.
     ''' </summary>
     Private Async Sub LoadTrackFromItem(item As ListViewItem)
+        Dim disabledButton As Control = Nothing
         Try
             If item IsNot Nothing Then
                 ' The Tag holds the file path or URL, so a row without one loads nothing.
@@ -40,7 +42,11 @@ Partial Public Class MusicPlayer
                             If tfile2.Tag.Pictures.Length >= 1 Then
                                 Dim bin2 As Byte() = CType(tfile2.Tag.Pictures(0).Data.Data, Byte())
                                 ' Cover art is scaled to 120x120 whatever its aspect ratio.
-                                Label1.Image = System.Drawing.Image.FromStream(New MemoryStream(bin2)).GetThumbnailImage(120, 120, Nothing, New IntPtr())
+                                Dim oldImage As System.Drawing.Image = Label1.Image
+                                Using ms As New MemoryStream(bin2), fullImage As System.Drawing.Image = System.Drawing.Image.FromStream(ms)
+                                    Label1.Image = fullImage.GetThumbnailImage(120, 120, Nothing, New IntPtr())
+                                End Using
+                                If oldImage IsNot Nothing Then oldImage.Dispose()
                             Else
                                 Dim bm As New Bitmap(My.Resources.smixer_win2, New Size(110, 70))
                                 Label1.Image = bm
@@ -55,6 +61,7 @@ Partial Public Class MusicPlayer
                         ' An empty mix-mode column keeps the previous MixModeA.
                         If Not item.SubItems(9).Text = "" Then MixModeA = item.SubItems(9).Text
                         Button5.Enabled = False
+                        disabledButton = Button5
 
 
                         Dim tempo As String = item.SubItems(2).Text
@@ -139,7 +146,11 @@ Partial Public Class MusicPlayer
                                 Dim tfile2 As TagLib.File = TagLib.File.Create(songPath)
                                 If tfile2.Tag.Pictures.Length >= 1 Then
                                     Dim bin2 As Byte() = CType(tfile2.Tag.Pictures(0).Data.Data, Byte())
-                                    Label2.Image = System.Drawing.Image.FromStream(New MemoryStream(bin2)).GetThumbnailImage(120, 120, Nothing, New IntPtr())
+                                    Dim oldImage As System.Drawing.Image = Label2.Image
+                                    Using ms As New MemoryStream(bin2), fullImage As System.Drawing.Image = System.Drawing.Image.FromStream(ms)
+                                        Label2.Image = fullImage.GetThumbnailImage(120, 120, Nothing, New IntPtr())
+                                    End Using
+                                    If oldImage IsNot Nothing Then oldImage.Dispose()
                                 Else
                                     Dim bm As New Bitmap(My.Resources.smixer_win2, New Size(110, 70))
                                     Label2.Image = bm
@@ -153,6 +164,7 @@ Partial Public Class MusicPlayer
                             SongBcheck = songPath
                             If Not item.SubItems(9).Text = "" Then MixModeB = item.SubItems(9).Text
                             Button8.Enabled = False
+                            disabledButton = Button8
 
                             Dim tempo As String = item.SubItems(2).Text
                             If Not item.SubItems(4).Text = "" Then
@@ -210,7 +222,7 @@ Partial Public Class MusicPlayer
 
             End If
         Catch
-
+            If disabledButton IsNot Nothing Then disabledButton.Enabled = True
         End Try
 
     End Sub
@@ -220,6 +232,8 @@ Partial Public Class MusicPlayer
     ''' unchanged.
     ''' </summary>
     Private Async Sub Play1Tool_Click(sender As Object, e As EventArgs) Handles Play1Tool.Click
+        Dim previousSongA = SongA
+        Dim button5Disabled As Boolean = False
         Try
             If ListView1.SelectedItems.Count = 0 Then Exit Sub
             Dim item As ListViewItem = ListView1.SelectedItems(0)
@@ -227,13 +241,17 @@ Partial Public Class MusicPlayer
             If item.SubItems(1).Text = "Folder" Then Exit Sub
             If _soundOutA Is Nothing Then
                 Dim songPath As String = item.Tag.ToString
-                Dim fileExtension As String = Mid(songPath, InStrRev(songPath, "."))
+                Dim fileExtension As String = If(InStrRev(songPath, ".") > 0, Mid(songPath, InStrRev(songPath, ".")), "")
                 If fileExtension.ToLower = ".mp3" Or fileExtension.ToLower = ".flac" Or fileExtension.ToLower = ".m4a" Or fileExtension.ToLower = ".wav" Or fileExtension.ToLower = ".wma" Or songPath.Contains("http") Then
                     If Not songPath.Contains("http") Then
                         Dim tfile2 As TagLib.File = TagLib.File.Create(songPath)
                         If tfile2.Tag.Pictures.Length >= 1 Then
                             Dim bin2 As Byte() = CType(tfile2.Tag.Pictures(0).Data.Data, Byte())
-                            Label1.Image = System.Drawing.Image.FromStream(New MemoryStream(bin2)).GetThumbnailImage(120, 120, Nothing, New IntPtr())
+                            Dim oldImage As System.Drawing.Image = Label1.Image
+                            Using ms As New MemoryStream(bin2), fullImage As System.Drawing.Image = System.Drawing.Image.FromStream(ms)
+                                Label1.Image = fullImage.GetThumbnailImage(120, 120, Nothing, New IntPtr())
+                            End Using
+                            If oldImage IsNot Nothing Then oldImage.Dispose()
                         Else
                             Dim bm As New Bitmap(My.Resources.smixer_win2, New Size(110, 70))
                             Label1.Image = bm
@@ -245,6 +263,7 @@ Partial Public Class MusicPlayer
                     Label1.Text = ListView1.SelectedItems(0).SubItems(0).Text
                     SongA = songPath
                     Button5.Enabled = False
+                    button5Disabled = True
 
                     Dim bpmDouble As Double = Await Task.Run(Function()
                                                                  Using bpmDetector As New BPMDetectorAsync(songPath)
@@ -267,8 +286,12 @@ Partial Public Class MusicPlayer
 
             End If
 
-        Catch
-
+        Catch ex As Exception
+            If button5Disabled Then
+                SongA = previousSongA
+                Button5.Enabled = True
+            End If
+            MessageBox.Show(ex.Message)
         End Try
 
     End Sub
