@@ -52,7 +52,7 @@ Partial Public Class MusicPlayer
                     ' compared lowercased. Entries containing "http" pass whatever their
                     ' extension.
                     Dim pos2 As Integer = InStrRev(ListView2.Items(indexer).Tag.ToString & "", ".")
-                    Dim ext As String = Mid(ListView2.Items(indexer).Tag.ToString & "", pos2)
+                    Dim ext As String = If(pos2 > 0, Mid(ListView2.Items(indexer).Tag.ToString & "", pos2), "")
                     If ext.ToLower = ".mp3" Or ext.ToLower = ".flac" Or ext.ToLower = ".m4a" Or ext.ToLower = ".wav" Or
                             ext.ToLower = ".wma" Or ListView2.Items(indexer).Tag.ToString.Contains("http") Then
                         Dim filepath As String = ListView2.Items(indexer).Tag.ToString
@@ -89,6 +89,10 @@ Partial Public Class MusicPlayer
                 End If
             Next
         Catch ex As Exception
+            MessageBox.Show($"BPM detection failed: {ex.Message}")
+        Finally
+            AddBpm = False
+            DetectBpmTool.Text = "Analyze Bpm"
         End Try
     End Sub
 
@@ -115,7 +119,7 @@ Partial Public Class MusicPlayer
                     indexer = row.Index
                     If ListView2.Items(indexer).Tag.ToString = "" Then Continue For
                     Dim pos2 As Integer = InStrRev(ListView2.Items(indexer).Tag.ToString & "", ".")
-                    Dim ext As String = Mid(ListView2.Items(indexer).Tag.ToString & "", pos2)
+                    Dim ext As String = If(pos2 > 0, Mid(ListView2.Items(indexer).Tag.ToString & "", pos2), "")
                     If ext.ToLower = ".mp3" Or ext.ToLower = ".flac" Or ext.ToLower = ".m4a" Or ext.ToLower = ".wav" Or
                             ext.ToLower = ".wma" Or ListView2.Items(indexer).Tag.ToString.Contains("http") Then
                         Dim filepath As String = ListView2.Items(indexer).Tag.ToString
@@ -165,6 +169,10 @@ Partial Public Class MusicPlayer
                 End If
             Next
         Catch ex As Exception
+            MessageBox.Show($"Key detection failed: {ex.Message}")
+        Finally
+            AddKey = False
+            DetectKeyTool.Text = "Analyze Key"
         End Try
 
     End Sub
