@@ -90,8 +90,8 @@ Partial Public Class MusicPlayer
     Private Function GetEqualiserA(StrSour As String) As Object
         Dim channels As Integer = 2
 
-        ' StrSour must be an absolute URI or path, otherwise the Uri constructor throws.
-        Dim uri1 As Uri = New Uri(StrSour)
+        ' New Uri needs an absolute path or a full URL, so an existing local file is made absolute first.
+        Dim uri1 As Uri = New Uri(If(System.IO.File.Exists(StrSour), System.IO.Path.GetFullPath(StrSour), StrSour))
         Dim source As ISampleSource = CodecFactory.Instance.GetCodec(uri1).ChangeSampleRate(48030).ToSampleSource()
 
         Dim filters As EqualizerChannelFilter() = New EqualizerChannelFilter() {
@@ -129,7 +129,7 @@ Partial Public Class MusicPlayer
     Private Function GetEqualiserB(StrSour As String) As Object
         Dim channels As Integer = 2
 
-        Dim uri1 As Uri = New Uri(StrSour)
+        Dim uri1 As Uri = New Uri(If(System.IO.File.Exists(StrSour), System.IO.Path.GetFullPath(StrSour), StrSour))
         ' This mirrors deck A, with its own equalizer and slider fields.
         Dim source As ISampleSource = CodecFactory.Instance.GetCodec(uri1).ChangeSampleRate(48030).ToSampleSource()
 
@@ -483,7 +483,9 @@ Partial Public Class MusicPlayer
 
         Using g As Graphics = Graphics.FromImage(bmp)
 
-            g.DrawLine(New Pen(Color.White, 2), _currentPlaybackX, 0, _currentPlaybackX, _waveformBitmap.Height)
+            Using linePen As New Pen(Color.White, 2)
+                g.DrawLine(linePen, _currentPlaybackX, 0, _currentPlaybackX, _waveformBitmap.Height)
+            End Using
 
             Dim CurPos As Integer
             CurPos = _currentPlaybackX
@@ -500,18 +502,23 @@ Partial Public Class MusicPlayer
                 ' The loop marker is in milliseconds of the source length. For example, 30000 of
                 ' 120000 ms on a 500 px bitmap draws at x 125.
                 Dim l As Single = StartA1 * (BmpWid / _pitchShifterA.GetLength.TotalMilliseconds)
-                g.DrawLine(New Pen(Color.Lime, 2), l, 0, l, _waveformBitmap.Height)
+                Using linePen As New Pen(Color.Lime, 2)
+                    g.DrawLine(linePen, l, 0, l, _waveformBitmap.Height)
+                End Using
 
             End If
 
             If EndA1 <> Nothing Then
                 Dim l As Single = EndA1 * (BmpWid / _pitchShifterA.GetLength.TotalMilliseconds)
-                g.DrawLine(New Pen(Color.Yellow, 2), l, 0, l, _waveformBitmap.Height)
+                Using linePen As New Pen(Color.Yellow, 2)
+                    g.DrawLine(linePen, l, 0, l, _waveformBitmap.Height)
+                End Using
 
             End If
 
         End Using
 
+        If pb.Image IsNot Nothing AndAlso pb.Image IsNot _waveformBitmap Then pb.Image.Dispose()
         pb.Image = bmp
 
     End Sub
@@ -529,7 +536,9 @@ Partial Public Class MusicPlayer
 
         Using g As Graphics = Graphics.FromImage(bmp)
 
-            g.DrawLine(New Pen(Color.White, 2), _currentPlaybackX1, 0, _currentPlaybackX1, _waveformBitmap2.Height)
+            Using linePen As New Pen(Color.White, 2)
+                g.DrawLine(linePen, _currentPlaybackX1, 0, _currentPlaybackX1, _waveformBitmap2.Height)
+            End Using
 
             Dim CurPos As Integer
             CurPos = _currentPlaybackX1
@@ -543,18 +552,23 @@ Partial Public Class MusicPlayer
             If StartB1 <> Nothing Then
                 ' Milliseconds map to bitmap pixels the same way as for deck A.
                 Dim l As Single = StartB1 * (BmpWid2 / _pitchShifterB.GetLength.TotalMilliseconds)
-                g.DrawLine(New Pen(Color.Lime, 2), l, 0, l, _waveformBitmap2.Height)
+                Using linePen As New Pen(Color.Lime, 2)
+                    g.DrawLine(linePen, l, 0, l, _waveformBitmap2.Height)
+                End Using
 
             End If
 
             If EndB1 <> Nothing Then
                 Dim l As Single = EndB1 * (BmpWid2 / _pitchShifterB.GetLength.TotalMilliseconds)
-                g.DrawLine(New Pen(Color.Yellow, 2), l, 0, l, _waveformBitmap2.Height)
+                Using linePen As New Pen(Color.Yellow, 2)
+                    g.DrawLine(linePen, l, 0, l, _waveformBitmap2.Height)
+                End Using
 
             End If
 
         End Using
 
+        If pb2.Image IsNot Nothing AndAlso pb2.Image IsNot _waveformBitmap2 Then pb2.Image.Dispose()
         pb2.Image = bmp
 
     End Sub
