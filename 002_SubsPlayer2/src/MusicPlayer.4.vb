@@ -257,10 +257,10 @@ Partial Public Class MusicPlayer
             SyncLock beatLockAB
                 Dim offsetMs As Double = Double.MaxValue
 
-                ' Only the millisecond parts of the two dates are compared, so the result lies in
+                ' The difference of the two dates is taken modulo one second, so the result lies in
                 ' -999..999 and whole seconds are ignored. Example: A at 12.900 s and B at 13.100
-                ' s gives 800.
-                offsetMs = OffsetA.Millisecond - OffsetB.Millisecond
+                ' s gives -200.
+                offsetMs = (OffsetA - OffsetB).TotalMilliseconds Mod 1000
 
                 If (offsetMs = Double.MaxValue) Then
                     Return 9999
