@@ -239,8 +239,7 @@ Partial Public Class MusicPlayer
         ' Any exception from a volume setter is swallowed, so moving the fader never raises.
         Try
 
-            ' At exactly 0 neither volume is written, so both keep the level set at the previous
-            ' position.
+            ' At exactly 0 both decks are set to the full level of their own volume sliders.
             If Not ColorSlider3.Value = 0 Then
                 If ColorSlider3.Value < 0 Then
                     If Not _soundOutA Is Nothing Then
@@ -257,6 +256,13 @@ Partial Public Class MusicPlayer
                         _soundOutA.Volume = ColorSlider1.Value / 100 - ((ColorSlider1.Value / 100) * (ColorSlider3.Value / 100))
                     End If
                 End If
+            Else
+                If Not _soundOutA Is Nothing Then
+                    _soundOutA.Volume = ColorSlider1.Value / 100
+                End If
+                If Not _soundOutB Is Nothing Then
+                    _soundOutB.Volume = ColorSlider2.Value / 100
+                End If
             End If
 
         Catch
@@ -266,7 +272,7 @@ Partial Public Class MusicPlayer
 
     Private Sub MusicPlayer_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
         Try
-            If e.KeyCode = Keys.NumPad1 Then
+            If e.KeyCode = Keys.NumPad1 AndAlso Not e.Control Then
                 Call Button5_Click(sender, e)
                 e.Handled = True
             End If
@@ -294,13 +300,13 @@ Partial Public Class MusicPlayer
                 e.Handled = True
             End If
 
-            If e.KeyCode = Keys.NumPad2 Then
+            If e.KeyCode = Keys.NumPad2 AndAlso Not e.Control Then
                 Call Button8_Click(sender, e)
                 e.Handled = True
             End If
 
-            ' Plain NumPad1 was already matched above, so Ctrl+NumPad1 runs Button5_Click and then
-            ' Button6_Click. Ctrl+NumPad2 likewise runs Button8_Click and then Button7_Click.
+            ' Plain NumPad1 and NumPad2 above skip Ctrl, so Ctrl+NumPad1 runs only Button6_Click
+            ' and Ctrl+NumPad2 runs only Button7_Click.
             If e.Control Then
                 If e.KeyCode = Keys.NumPad1 Then
                     Call Button6_Click(sender, e)
@@ -326,8 +332,7 @@ Partial Public Class MusicPlayer
                 End If
                 e.Handled = True
             End If
-            ' Centres the fader. The +1/-1 pass makes ValueChanged run at a nonzero position,
-            ' because that handler ignores 0.
+            ' Centres the fader. The +1/-1 pass makes ValueChanged run again around the centre.
             If e.KeyCode = Keys.NumPad5 Then
                 ColorSlider3.Value = 0
                 If Not ColorSlider3.Value + 1 > 100 Then
