@@ -399,6 +399,7 @@ Partial Public Class MusicPlayer
         ' GetSubItemIndex returns -1 when the pointer is past the last column.
         If colIndex < 0 OrElse colIndex >= item.SubItems.Count Then
             lvToolTip.Hide(List)
+            lastItem = Nothing
             Exit Sub
         End If
         Dim text As String = item.SubItems(colIndex).Text
