@@ -39,7 +39,12 @@ Partial Public Class MusicPlayer
                 Dim Files() As String = CType(e.Data.GetData("FileDrop", True), String())
 
                 If Files Is Nothing Then
-                    Files = CType(e.Data.GetData(DataFormats.StringFormat), String())
+                    Dim textData As Object = e.Data.GetData(DataFormats.StringFormat)
+                    If TypeOf textData Is String Then
+                        Files = New String() {CStr(textData)}
+                    Else
+                        Files = TryCast(textData, String())
+                    End If
                 End If
                 If Files Is Nothing OrElse Files.Length = 0 Then Exit Sub
 
@@ -64,12 +69,12 @@ Partial Public Class MusicPlayer
                             Continue For
                         End If
                     End If
-                    ' With no dot, InStrRev returns 0 and Mid rejects a start of 0, so the
-                    ' exception ends the whole drop in the outer handler.
+                    ' With no dot, InStrRev returns 0 and the extension stays empty, so the
+                    ' item is reported as not supported and the drop continues.
                     Dim dotPos As Integer = InStrRev(If(Filename, ""), ".")
-                    Dim ext2 As String = Mid(Filename, dotPos)
+                    Dim ext2 As String = If(dotPos > 0, Mid(Filename, dotPos), "")
 
-                    If ext2.ToLower = ".mp3" Or ext2.ToLower = ".flac" Or ext2.ToLower = ".m4a" Or ext2.ToLower = ".wav" Or ext2.ToLower = ".wma" Or ext2.Contains("http") Then
+                    If ext2.ToLower = ".mp3" Or ext2.ToLower = ".flac" Or ext2.ToLower = ".m4a" Or ext2.ToLower = ".wav" Or ext2.ToLower = ".wma" Or Filename.Contains("http") Then
                         Try
                             Dim lvi As New ListViewItem
                             Dim fil As TagLib.File = TagLib.File.Create(Filename)
@@ -355,7 +360,7 @@ Partial Public Class MusicPlayer
                 End If
 
                 Dim dotPos As Integer = InStrRev(If(Filename, ""), ".")
-                Dim ext2 As String = Mid(Filename, dotPos)
+                Dim ext2 As String = If(dotPos > 0, Mid(Filename, dotPos), "")
                 If ext2.ToLower = ".mp3" Or ext2.ToLower = ".flac" Or ext2.ToLower = ".m4a" Or ext2.ToLower = ".wav" Or ext2.ToLower = ".wma" Or Filename.Contains("http") Then
                     Try
                         Dim lvi As New ListViewItem
@@ -442,6 +447,7 @@ Partial Public Class MusicPlayer
     End Sub
 
     Private Sub BpmX2Tool_Click(sender As Object, e As EventArgs) Handles BpmX2Tool.Click
+        If ListView2.SelectedItems.Count = 0 Then Exit Sub
         If ListView2.SelectedItems(0).SubItems(2).Text = "" Then Exit Sub
         ' Text converts with the current culture and is written back with two decimals; for
         ' example 128 doubled gives "256.00".
@@ -451,6 +457,7 @@ Partial Public Class MusicPlayer
     End Sub
 
     Private Sub Bpmdia2Tool_Click(sender As Object, e As EventArgs) Handles Bpmdia2Tool.Click
+        If ListView2.SelectedItems.Count = 0 Then Exit Sub
         If ListView2.SelectedItems(0).SubItems(2).Text = "" Then Exit Sub
         ' For example 128 halved gives "64.00".
         Dim LvBPM As Double = ListView2.SelectedItems(0).SubItems(2).Text
