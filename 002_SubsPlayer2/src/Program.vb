@@ -12,7 +12,35 @@ Module Program
 
     Public Structure DEVMODE
         <MarshalAs(UnmanagedType.ByValTStr, SizeConst:=32)> Public dmDeviceName As String
+        Public dmSpecVersion As Short
+        Public dmDriverVersion As Short
+        Public dmSize As Short
+        Public dmDriverExtra As Short
+        Public dmFields As Integer
+        Public dmPositionX As Integer
+        Public dmPositionY As Integer
+        Public dmDisplayOrientation As Integer
+        Public dmDisplayFixedOutput As Integer
+        Public dmColor As Short
+        Public dmDuplex As Short
+        Public dmYResolution As Short
+        Public dmTTOption As Short
+        Public dmCollate As Short
+        <MarshalAs(UnmanagedType.ByValTStr, SizeConst:=32)> Public dmFormName As String
+        Public dmLogPixels As Short
+        Public dmBitsPerPel As Integer
+        Public dmPelsWidth As Integer
+        Public dmPelsHeight As Integer
+        Public dmDisplayFlags As Integer
         Public dmDisplayFrequency As Integer
+        Public dmICMMethod As Integer
+        Public dmICMIntent As Integer
+        Public dmMediaType As Integer
+        Public dmDitherType As Integer
+        Public dmReserved1 As Integer
+        Public dmReserved2 As Integer
+        Public dmPanningWidth As Integer
+        Public dmPanningHeight As Integer
     End Structure
 
     Private Const ENUM_CURRENT_SETTINGS As Integer = -1
@@ -48,6 +76,7 @@ Module Program
 
     Public Function GetMonitorRefresh() As Integer
         Dim dm As New DEVMODE
+        dm.dmSize = CShort(Marshal.SizeOf(GetType(DEVMODE)))
         EnumDisplaySettings(Nothing, ENUM_CURRENT_SETTINGS, dm)
         Return 1
     End Function
@@ -57,11 +86,14 @@ Module Program
         Try
             ' Only the first video controller returned is read. Further monitors do not affect
             ' the rate.
-            Dim searcher As New ManagementObjectSearcher("SELECT CurrentRefreshRate FROM Win32_VideoController")
-            For Each obj As ManagementObject In searcher.Get()
-                rate = Convert.ToInt32(obj("CurrentRefreshRate"))
-                Exit For
-            Next
+            Using searcher As New ManagementObjectSearcher("SELECT CurrentRefreshRate FROM Win32_VideoController")
+                Using results As ManagementObjectCollection = searcher.Get()
+                    For Each obj As ManagementObject In results
+                        rate = Convert.ToInt32(obj("CurrentRefreshRate"))
+                        Exit For
+                    Next
+                End Using
+            End Using
         Catch ex As Exception
             Return rate = 1
         End Try
@@ -294,7 +326,7 @@ Module Program
                     ' viewport. A point meets the centre line when the view offset reaches its
                     ' pixel position. The loop spans LoopA1 beats.
                     Dim loopStartX = CSng(Loop1Start / totalms * waveformWidth + (viewportWidth / 2) - _visualOffset)
-                    Dim loopEndX = CSng((Loop1Start + (secondsPerBeat * LoopA1)) / totalms * waveformWidth + (viewportWidth / 2) - _visualOffset)
+                    Dim loopEndX = CSng((Loop1Start + (secondsPerBeat * LoopA1 * stSource.Tempo)) / totalms * waveformWidth + (viewportWidth / 2) - _visualOffset)
                     ' Swapping the edges keeps the fill width and the gradient rectangles from
                     ' going negative.
                     If loopEndX < loopStartX Then
