@@ -39,18 +39,20 @@ Public Class AudioAnalysisTests
         Return a
     End Function
 
-    ''' <summary>40 s mono click track at 120 BPM: a 30 ms decaying 150 Hz + 2 kHz burst every 0.5 s.</summary>
-    Private Shared Function ClickTrack() As String
+    ''' <summary>Click track, by default 40 s mono at 120 BPM: a 30 ms decaying 150 Hz + 2 kHz burst on every beat, alike in all channels.</summary>
+    Private Shared Function ClickTrack(Optional bpm As Integer = 120, Optional seconds As Integer = 40, Optional channels As Integer = 1) As String
         Const rate = 44100
-        Dim a(40 * rate - 1) As Single
-        For start = 0 To a.Length - 1 Step rate \ 2
+        Dim a(seconds * rate * channels - 1) As Single
+        For start = 0 To seconds * rate - 1 Step rate * 60 \ bpm
             For i = 0 To CInt(0.03 * rate) - 1
-                If start + i >= a.Length Then Exit For
+                If start + i >= seconds * rate Then Exit For
                 Dim env = Math.Exp(-i / (0.008 * rate))
-                a(start + i) = CSng(env * (0.6 * Math.Sin(2 * Math.PI * 150 * i / rate) + 0.3 * Math.Sin(2 * Math.PI * 2000 * i / rate)))
+                For c = 0 To channels - 1
+                    a((start + i) * channels + c) = CSng(env * (0.6 * Math.Sin(2 * Math.PI * 150 * i / rate) + 0.3 * Math.Sin(2 * Math.PI * 2000 * i / rate)))
+                Next
             Next
         Next
-        Return WriteWav("click120.wav", a, rate, 1)
+        Return WriteWav($"click{bpm}-{seconds}s-{channels}ch.wav", a, rate, channels)
     End Function
 
     <Fact>
@@ -74,6 +76,16 @@ Public Class AudioAnalysisTests
         End Using
     End Sub
 
+    ''' <summary>Stereo is mixed to mono (else the tempo comes out halved); exactly 18 s is one whole window.</summary>
+    <Theory>
+    <InlineData(140, 40, 2)>
+    <InlineData(120, 18, 1)>
+    Public Sub BpmOfStereoAndOf18sClickTracks(bpm As Integer, seconds As Integer, channels As Integer)
+        Using d As New BPMDetectorAsync(ClickTrack(bpm, seconds, channels))
+            Assert.InRange(d.AnalyzeBPMAsync().Result, bpm - 3.0, bpm + 3.0)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub KeyOfCMajorTriadIs8B()
         ' C4, E4, G4 for 12 s: three 4-second analysis windows.
@@ -81,6 +93,25 @@ Public Class AudioAnalysisTests
         Using k As New KeyDetectorAsync(wav)
             Assert.Equal("8B", k.AnalyzeKeysync().Result)
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub KeyOf4sTriadAndOfRelativePathIs8B()
+        ' 4 s is exactly one analysis window.
+        Dim wav = WriteWav("cmajor4.wav", Tones(4, 44100, 261.63, 329.63, 392.0), 44100, 1)
+        Using k As New KeyDetectorAsync(wav)
+            Assert.Equal("8B", k.AnalyzeKeysync().Result)
+        End Using
+        ' The same file by a path relative to the current directory.
+        Dim rel = $"cmajor4-{Guid.NewGuid():N}.wav"
+        System.IO.File.Copy(wav, rel)
+        Try
+            Using k As New KeyDetectorAsync(rel)
+                Assert.Equal("8B", k.AnalyzeKeysync().Result)
+            End Using
+        Finally
+            System.IO.File.Delete(rel)
+        End Try
     End Sub
 
     <Fact>
@@ -100,6 +131,19 @@ Public Class AudioAnalysisTests
                 total += read
             Loop While read > 0
             Assert.InRange(total / 2 / 44100.0, 7.8, 8.2)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SoundTouchSeekDropsWhatWasReadBeforeIt()
+        ' 2 s of 440 Hz, then 2 s of silence; decoded at 48030 Hz as the decks do.
+        Dim wav = WriteWav("toneThenSilence.wav", Tones(2, 44100, 440).Concat(New Single(2 * 44100 - 1) {}).ToArray(), 44100, 1)
+        Using st As New SoundTouchSampleSource(CodecFactory.Instance.GetCodec(New Uri(wav)).ChangeSampleRate(48030).ToSampleSource())
+            Dim buffer(99) As Single
+            st.Read(buffer, 0, 100)
+            st.Position = 3 * 48030
+            Assert.Equal(100, st.Read(buffer, 0, 100))
+            Assert.InRange(buffer.Max(Function(x) Math.Abs(x)), 0.0F, 0.01F)
         End Using
     End Sub
 
