@@ -202,7 +202,7 @@ Partial Public Class Explorer1
                     ' earlier would stop that pattern from ever matching.
                     Filmimdb = Filmimdb.Replace("0", "")
 
-                    Filmimdb = Filmimdb.Replace(" ", "+")
+                    Filmimdb = System.Uri.EscapeDataString(Filmimdb).Replace("%20", "+")
                     Dim ASA As String
                     Dim Teen As String = "Αδημono"
                     Dim Teen2 As String = "Αδημono"
@@ -248,13 +248,11 @@ Partial Public Class Explorer1
                     Dim Uri = "https://www.themoviedb.org/search" & ASA2 & "query=" & Filmimdb
                     ' The request blocks the UI thread for at most 3 seconds. A timeout or any
                     ' network error is caught below and opens the site home page instead.
-                    Dim river1 As New HttpClient With {.Timeout = TimeSpan.FromMilliseconds(3000)}
-                    Dim reader1 = river1.GetStreamAsync(Uri).Result
-                    Dim f01 As New StreamReader(reader1)
-                    ASA = f01.ReadToEnd()
-                    reader1.Dispose()
-                    f01.Dispose()
-                    river1.Dispose()
+                    Using river1 As New HttpClient With {.Timeout = TimeSpan.FromMilliseconds(3000)}
+                        Using f01 As New StreamReader(river1.GetStreamAsync(Uri).Result)
+                            ASA = f01.ReadToEnd()
+                        End Using
+                    End Using
                     Dim lWords As String() = ASA.Split(ControlChars.Lf)
                     Dim position As Integer
                     For position = 130 To lWords.Length
@@ -416,7 +414,7 @@ Partial Public Class Explorer1
                 Filmimdb = Filmimdb.Replace("-", " ")
                 Filmimdb = Filmimdb.Replace("++", "+")
                 Filmimdb = Filmimdb.Replace("+++", "+")
-                Process.Start("https://www.imdb.com/find?q=" & Filmimdb & "&ref_=nv_sr_sm")
+                Process.Start("https://www.imdb.com/find?q=" & System.Uri.EscapeDataString(Filmimdb).Replace("%2B", "+") & "&ref_=nv_sr_sm")
                 Button1.Enabled = False
             End If
         Catch
