@@ -246,7 +246,7 @@ ErrorHandler:
 
     Private Sub MinusToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MinusToolStripMenuItem.Click, MoreLessSpeedToolStripMenuItem.Click
         If VlcControl1.IsPlaying = False Then Exit Sub
-        VlcControl1.Rate += -0.1
+        VlcControl1.Rate = Math.Max(0.1, VlcControl1.Rate - 0.1)
         VlcText.Label1.Text = "Speed:" & String.Format("{0:0.00}", VlcControl1.Rate) & "x"
         If VlcText.Label1.Font.Size <> 18 Then VlcText.Label1.Font = New Font("Verdana", 18, FontStyle.Bold)
         Me.AddOwnedForm(VlcText) : VlcText.Show()
