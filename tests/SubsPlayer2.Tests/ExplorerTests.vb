@@ -282,4 +282,54 @@ Public Class ExplorerTests
         f.VlcControl1.Stop()
     End Sub
 
+    ''' <summary>
+    ''' A chosen title's page (served here on a free local port) gives the poster and synopsis. A
+    ''' slow earlier lookup must not overwrite a later one; a lookup that finds no synopsis (short
+    ''' page, failed request) clears the title shown before.
+    ''' </summary>
+    <Fact>
+    Public Sub LookupsShowOnlyTheLastChosenTitle()
+        Dim probe As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        probe.Start()
+        Dim link = "http://127.0.0.1:" & CType(probe.LocalEndpoint, Net.IPEndPoint).Port & "/"
+        probe.Stop()
+        Dim poster As New MemoryStream()
+        Using b As New Bitmap(4, 4) : b.Save(poster, Imaging.ImageFormat.Png) : End Using
+        Using web As New Net.HttpListener()
+            web.Prefixes.Add(link)
+            web.Start()
+            Task.Run(Sub()
+                         Do
+                             Dim c = web.GetContext()
+                             Task.Run(Sub()
+                                          Dim name = c.Request.Url.Segments.Last()
+                                          If name = "slow" Then Threading.Thread.Sleep(1500)
+                                          If name = "gone" Then c.Response.StatusCode = 404
+                                          Dim page = Text.Encoding.UTF8.GetBytes(If(name = "short", "<html></html>", String.Join(vbLf, "<div class=""image_content"">", "", "<img class=""poster"" src=""" & link & "p.jpg"" />", "<div class=""header_info"">", "<p>" & name & " story</p>")))
+                                          c.Response.Close(If(name = "p.jpg", poster.ToArray(), page), False)
+                                      End Sub)
+                         Loop
+                     End Sub)
+            Dim x = OpenExplorer()
+            Dim lv = Entries(x)
+            For Each name In {"slow", "fast", "short", "gone"}
+                Dim row = lv.Items.Add(name)
+                row.SubItems.AddRange({"0", "0", "0", "0", "0", link & name})
+                row.Tag = 1
+            Next
+            Choose(lv, "slow")
+            Choose(lv, "fast")
+            Dim fastShown = Function() x.LBl1.Text.EndsWith("fast story") AndAlso x.Pic2.Image IsNot Nothing
+            Assert.True(PumpUntil(fastShown, 5), x.LBl1.Text)
+            Pump(2500)
+            Assert.EndsWith("fast story", x.LBl1.Text)
+            For Each name In {"short", "gone"}
+                Choose(lv, "fast")
+                Assert.True(PumpUntil(fastShown, 5), x.LBl1.Text)
+                Choose(lv, name)
+                Assert.True(PumpUntil(Function() x.LBl1.Text = "" AndAlso x.Pic2.Image Is Nothing, 5), name & ": " & x.LBl1.Text)
+            Next
+        End Using
+    End Sub
+
 End Class
