@@ -276,6 +276,20 @@ Public Class Form4Tests
         Assert.StartsWith("Speed:1", Forms.VlcText.Label1.Text)
     End Sub
 
+    ''' <summary>Slowing down with Ctrl+B, on Form4 and on Form1, stops at a tenth of normal speed and keeps playing.</summary>
+    <Fact>
+    Public Sub SlowDownStopsAtATenth()
+        Dim f4 = PlayThroughForm4(Video("a.mp4"))
+        For Each target As Form In {f4, F1}
+            Raise(target, "OnKeyDown", New KeyEventArgs(Keys.Control Or Keys.N))
+            For i = 1 To 12
+                Raise(target, "OnKeyDown", New KeyEventArgs(Keys.Control Or Keys.B))
+            Next
+            Assert.Equal(0.1, F1.VlcControl1.Rate, 2)
+            Assert.True(F1.VlcControl1.IsPlaying)
+        Next
+    End Sub
+
     <Fact>
     Public Sub DialogsOpen()
         Dim f4 = OpenForm4()
