@@ -270,6 +270,23 @@ Public Class MusicPlayerMixTests
         mp.ListView2.Items.Clear()
     End Sub
 
+    ''' <summary>A folder among dropped files is passed over and the track still added; a plain-text drop (a stream link) adds its row.</summary>
+    <Fact>
+    Public Sub PlaylistDropTakesFilesBesideAFolderAndAPlainTextLink()
+        Dim mp = Mixer()
+        mp.ListView2.Items.Clear()
+        Dim folder = Path.Combine(Dir, "dropfolder"), file = Track("dropped.wav", 120), link = "http://radio.example/stream"
+        IO.Directory.CreateDirectory(folder)
+        Messages.Clear()
+        Raise(mp.ListView2, "OnDragDrop", New DragEventArgs(New DataObject(DataFormats.FileDrop, {folder, file}), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
+        Assert.DoesNotContain("Error SM_1", Messages)
+        Assert.Equal({file}, mp.ListView2.Items.Cast(Of ListViewItem).Select(Function(r) r.Tag.ToString()))
+        ' Text dragged from a browser arrives as one String under StringFormat.
+        Raise(mp.ListView2, "OnDragDrop", Drop(link))
+        Assert.Equal({file, link}, mp.ListView2.Items.Cast(Of ListViewItem).Select(Function(r) r.Tag.ToString()))
+        mp.ListView2.Items.Clear()
+    End Sub
+
     ''' <summary>Types the path into the next file dialog that opens and presses its OK button, as a user does.</summary>
     Private Shared Sub AnswerFileDialog(file As String)
         Dim t As New Timer With {.Interval = 100}
