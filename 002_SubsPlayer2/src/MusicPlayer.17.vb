@@ -27,7 +27,7 @@ Partial Public Class MusicPlayer
                 items(i) = items(i).Replace(vbLf, "").Replace(vbCr, "").Replace(vbCrLf, "")
                 ' A "1^" header equal to path owns every following line up to the next "1^"
                 ' header or the end of the list; each owned line must have the form name^tag.
-                If items(i) = path Then
+                If items(i) = path AndAlso i + 1 <= items.Count - 1 Then
                     i += 1
                     items(i) = items(i).Replace(vbLf, "").Replace(vbCr, "").Replace(vbCrLf, "")
                     While Not Mid(items(i), 1, 2) = "1^"
