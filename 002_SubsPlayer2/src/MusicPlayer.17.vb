@@ -146,7 +146,11 @@ Partial Public Class MusicPlayer
                         ' Only the first embedded picture is used, shrunk to a 120x120
                         ' thumbnail.
                         Dim bin = CType(tagInfos.Tag.Pictures(0).Data.Data, Byte())
-                        Label1.Image = Drawing.Image.FromStream(New MemoryStream(bin)).GetThumbnailImage(120, 120, Nothing, IntPtr.Zero)
+                        Dim oldImage As Drawing.Image = Label1.Image
+                        Using ms As New MemoryStream(bin), fullImage As Drawing.Image = Drawing.Image.FromStream(ms)
+                            Label1.Image = fullImage.GetThumbnailImage(120, 120, Nothing, IntPtr.Zero)
+                        End Using
+                        If oldImage IsNot Nothing Then oldImage.Dispose()
                     Else
                         Dim btmp1 As New Bitmap(My.Resources.smixer_win2, New Size(110, 70))
                         Me.Label1.Image = btmp1
@@ -199,7 +203,11 @@ Partial Public Class MusicPlayer
                     Dim tagInfos = TagLib.File.Create(tagFileName, ReadStyle.Average)
                     If tagInfos.Tag.Pictures.Length >= 1 Then
                         Dim bin = CType(tagInfos.Tag.Pictures(0).Data.Data, Byte())
-                        Label2.Image = Drawing.Image.FromStream(New MemoryStream(bin)).GetThumbnailImage(120, 120, Nothing, IntPtr.Zero)
+                        Dim oldImage As Drawing.Image = Label2.Image
+                        Using ms As New MemoryStream(bin), fullImage As Drawing.Image = Drawing.Image.FromStream(ms)
+                            Label2.Image = fullImage.GetThumbnailImage(120, 120, Nothing, IntPtr.Zero)
+                        End Using
+                        If oldImage IsNot Nothing Then oldImage.Dispose()
                     Else
                         Dim btmp1 As New Bitmap(My.Resources.smixer_win2, New Size(110, 70))
                         Me.Label2.Image = btmp1
