@@ -32,6 +32,8 @@ Partial Public Class MusicPlayer
     ''' BPM every time because this list has no tempo column.
     ''' </summary>
     Private Async Sub Play2Tool_Click(sender As Object, e As EventArgs) Handles Play2Tool.Click
+        Dim previousSongB = SongB
+        Dim button8Disabled As Boolean = False
         Try
 
             If ListView1.SelectedItems.Count = 0 Then Exit Sub
@@ -46,10 +48,10 @@ Partial Public Class MusicPlayer
             Dim StorB As String = item.Tag.ToString
 
             ' InStrRev gives the 1-based position of the last dot, and Mid keeps the dot. For
-            ' example, "C:\a\song.MP3" gives 10, then ".MP3". A path with no dot gives 0, Mid
-            ' throws, and the empty Catch ends the load silently.
+            ' example, "C:\a\song.MP3" gives 10, then ".MP3". A path with no dot gives 0 and an
+            ' empty extension, so the test below ends the load.
             Dim indx4 As Integer = InStrRev(StorB, ".")
-            Dim extB As String = Mid(StorB, indx4)
+            Dim extB As String = If(indx4 > 0, Mid(StorB, indx4), "")
             ' Any path containing "http" skips the extension test, so streams load whatever their
             ' suffix is.
             If extB.ToLower <> ".mp3" And
@@ -80,6 +82,7 @@ Partial Public Class MusicPlayer
             Label2.Text = ListView1.SelectedItems(0).SubItems(0).Text
             SongB = StorB
             Button8.Enabled = False
+            button8Disabled = True
 
             ' Detection runs on the thread pool, so the blocking .Result waits there and not on
             ' the UI thread.
@@ -115,7 +118,12 @@ Partial Public Class MusicPlayer
                 _soundOutB.Stop()
             End If
 
-        Catch
+        Catch ex As Exception
+            If button8Disabled Then
+                SongB = previousSongB
+                Button8.Enabled = True
+            End If
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
 
@@ -124,6 +132,8 @@ Partial Public Class MusicPlayer
     ''' mode from the list's columns.
     ''' </summary>
     Private Async Sub PlayDeckA_Click(sender As Object, e As EventArgs) Handles PlayDeckA.Click
+        Dim previousSongA = SongA
+        Dim button5Disabled As Boolean = False
         Try
             If ListView2.SelectedItems.Count = 0 Then Exit Sub
             Dim item As ListViewItem = ListView2.SelectedItems(0)
@@ -134,7 +144,7 @@ Partial Public Class MusicPlayer
             Dim StorA As String = item.Tag.ToString
 
             Dim indx As Integer = InStrRev(StorA, ".")
-            Dim extA As String = Mid(StorA, indx)
+            Dim extA As String = If(indx > 0, Mid(StorA, indx), "")
             If extA.ToLower <> ".mp3" And
                         extA.ToLower <> ".flac" And
                         extA.ToLower <> ".m4a" And
@@ -167,7 +177,7 @@ Partial Public Class MusicPlayer
             If ListView2.SelectedItems(0).SubItems(4).Text <> "" Then
                 ' Cue times use the "mm:ss.ff" format. For example, "01:30.50" becomes 90.5
                 ' seconds. Bad text, or a value outside the control's range, throws before SongA
-                ' is set. Button5 is then left disabled.
+                ' is set, and the Catch shows the error.
                 NumericUpDown1.Value = TimeSpan.ParseExact(ListView2.SelectedItems(0).SubItems(4).Text, "mm\:ss\.ff", System.Globalization.CultureInfo.InvariantCulture).TotalSeconds
             Else
                 NumericUpDown1.Value = 0
@@ -185,6 +195,7 @@ Partial Public Class MusicPlayer
             End If
             ' Button5 stays disabled through BPM detection and waveform drawing.
             Button5.Enabled = False
+            button5Disabled = True
             If bpmA <> "" Then
                 LBpm1.Text = bpmA
                 ' bpmA is a String, so "F2" has no effect here. ChangeBpmA receives the column
@@ -234,7 +245,12 @@ Partial Public Class MusicPlayer
                 _soundOutA.Stop()
             End If
 
-        Catch
+        Catch ex As Exception
+            If button5Disabled Then
+                SongA = previousSongA
+                Button5.Enabled = True
+            End If
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
 #End Region
@@ -245,6 +261,8 @@ Partial Public Class MusicPlayer
     ''' Mirrors PlayDeckA_Click for deck B, using NumericUpDown3/4, SongB, MixModeB and Button8.
     ''' </summary>
     Private Async Sub PlayDeckB_Click(sender As Object, e As EventArgs) Handles PlayDeckB.Click
+        Dim previousSongB = SongB
+        Dim button8Disabled As Boolean = False
         Try
             If ListView2.SelectedItems.Count = 0 Then Exit Sub
             Dim item As ListViewItem = ListView2.SelectedItems(0)
@@ -255,7 +273,7 @@ Partial Public Class MusicPlayer
             Dim StorB As String = item.Tag.ToString
 
             Dim indx As Integer = InStrRev(StorB, ".")
-            Dim extA As String = Mid(StorB, indx)
+            Dim extA As String = If(indx > 0, Mid(StorB, indx), "")
             If extA.ToLower <> ".mp3" And
                         extA.ToLower <> ".flac" And
                         extA.ToLower <> ".m4a" And
@@ -300,6 +318,7 @@ Partial Public Class MusicPlayer
                 MixModeB = item.SubItems(9).Text
             End If
             Button8.Enabled = False
+            button8Disabled = True
             If bpmB <> "" Then
                 LBpm2.Text = bpmB
                 ' bpmB is a String, so ChangeBpmB receives the column text unchanged rather than a
@@ -351,7 +370,12 @@ Partial Public Class MusicPlayer
             End If
 
 
-        Catch
+        Catch ex As Exception
+            If button8Disabled Then
+                SongB = previousSongB
+                Button8.Enabled = True
+            End If
+            MessageBox.Show(ex.Message)
         End Try
 
     End Sub
