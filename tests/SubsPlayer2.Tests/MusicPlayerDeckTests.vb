@@ -114,6 +114,21 @@ Public Class MusicPlayerDeckTests
         Assert.NotNull(Field(mp, "_extwaveformBitmapA"))
     End Sub
 
+    ''' <summary>Issue 23: while a long track loads on deck A, the mixer's timers keep ticking (the waveform is drawn off the UI thread).</summary>
+    <Fact>
+    Public Sub TheMixerStaysResponsiveWhileADeckLoads()
+        Dim mp = Mixer()
+        Dim a = Track(120, 240), ticks = 0
+        Eject(mp)
+        Using clock As New Timer With {.Interval = 20}
+            AddHandler clock.Tick, Sub() ticks += 1
+            clock.Start()
+            Raise(mp, "Label1_DragDrop", mp.Label1, Drop(New DataObject(DataFormats.StringFormat, a & "^A^" & Bpm(120))))
+            PumpUntil(Function() mp.Button5.Enabled AndAlso mp.SongA = a, 60000)
+        End Using
+        Assert.InRange(ticks, 10, Integer.MaxValue)
+    End Sub
+
     Private Shared Function Key(k As Keys) As KeyEventArgs
         Return New KeyEventArgs(k)
     End Function
@@ -196,6 +211,9 @@ Public Class MusicPlayerDeckTests
             mp.ColorSlider3.Value = -50
             Assert.Equal(0.6F, mp._soundOutA.Volume, 3)
             Assert.Equal(0.4F, mp._soundOutB.Volume, 3)
+            ' Back at the centre, deck B is at its own slider's level again.
+            mp.ColorSlider3.Value = 0
+            Assert.Equal(0.8F, mp._soundOutB.Volume, 3)
             ' Headphone mute toggles the cue output only.
             mp.Button2.PerformClick()
             Assert.Equal(0F, head.Volume)
@@ -260,6 +278,29 @@ Public Class MusicPlayerDeckTests
         PumpUntil(Function() mp.ListView2.Items(0).SubItems(3).Text <> "")
         Assert.Matches("^\d{1,2}[ABC]$", mp.ListView2.Items(0).SubItems(3).Text)
         Assert.Equal("Analyze Key", mp.DetectKeyTool.Text)
+        ' With no row selected, x2 and /2 do nothing.
+        mp.ListView2.SelectedItems.Clear()
+        mp.BpmX2Tool.PerformClick()
+        mp.Bpmdia2Tool.PerformClick()
+    End Sub
+
+    ''' <summary>Issue 23: a BPM run ends (button text and flag reset) even when its last row fails, and the rows before it get their BPM.</summary>
+    <Fact>
+    Public Sub BpmRunEndsWhenItsLastRowFails()
+        Dim mp = Mixer()
+        Dim bad = Path.Combine(TestDir, "unreadable.mp3")
+        System.IO.File.WriteAllBytes(bad, {})
+        Eject(mp)
+        mp.ListView2.Items.Clear()
+        Raise(mp, "ListView2_DragDrop", mp.ListView2, Drop(New DataObject(DataFormats.FileDrop, {Track(120), bad})))
+        mp.ListView2.Items(0).Selected = True
+        mp.ListView2.Items(1).Selected = True
+        Messages.Clear()
+        mp.DetectBpmTool.PerformClick()
+        PumpUntil(Function() mp.DetectBpmTool.Text = "Analyze Bpm", 20000, Function() mp.DetectBpmTool.Text)
+        Assert.False(CBool(Field(mp, "AddBpm")))
+        Assert.InRange(CDbl(mp.ListView2.Items(0).SubItems(2).Text), 118, 122)
+        Assert.Contains(Messages, Function(m) m.StartsWith("BPM detection failed"))
     End Sub
 
     ''' <summary>Manual sync sets the tempo to the ratio of the BPMs, so both decks then beat alike.</summary>
@@ -333,6 +374,25 @@ Public Class MusicPlayerDeckTests
         mp.AutoMix2.PerformClick()
         PumpUntil(Function() mp._soundOutA Is Nothing, 20000, modal:=True)
         Assert.True(Playing(mp._soundOutB))
+        Eject(mp)
+    End Sub
+
+    ''' <summary>Issue 23: BeatSync turned off while both decks play gives each deck its base tempo back.</summary>
+    <Fact>
+    Public Sub BeatSyncOffRestoresTheBaseTempos()
+        Dim mp = Mixer()
+        LoadShort(mp, Track(120), Track(100))
+        mp.AutoBeat.Checked = True
+        mp.Button5.PerformClick()
+        PumpUntil(Function() Playing(mp._soundOutA))
+        mp.Button8.PerformClick()
+        Dim stA = Function() CType(Field(mp, "_pitchShifterA"), SoundTouchWrapper.SoundTouchSampleSource)
+        Dim stB = Function() CType(Field(mp, "_pitchShifterB"), SoundTouchWrapper.SoundTouchSampleSource)
+        PumpUntil(Function() stB() IsNot Nothing AndAlso (stA().Tempo <> Program.TempoA OrElse stB().Tempo <> Program.TempoB), 20000, Function() $"{stA().Tempo} {stB()?.Tempo}", modal:=True)
+        mp.AutoBeat.Checked = False
+        Wait(Function() False, 300)
+        Assert.Equal(Program.TempoA, stA().Tempo)
+        Assert.Equal(Program.TempoB, stB().Tempo)
         Eject(mp)
     End Sub
 
