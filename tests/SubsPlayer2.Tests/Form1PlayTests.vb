@@ -158,6 +158,8 @@ Public Class Form1PlayTests
     <Fact>
     Public Sub Job3_VolumeMuteTracksAndOutputDevice()
         Dim f = Fresh()
+        ' The gain (18 tenths) reaches VLC with a point, also under the Greek culture.
+        Assert.Contains("--gain=1.8", f.VlcControl1.VlcMediaplayerOptions)
         Dim film = Media("twolang.mkv", "-f lavfi -i testsrc=size=320x240:rate=25 -f lavfi -i sine=frequency=440 -f lavfi -i sine=frequency=660 -t 10 -map 0 -map 1 -map 2 -c:v libx264 -pix_fmt yuv420p -c:a aac -shortest")
         f.TextBox4.Text = film
         f.Button5.PerformClick()
@@ -267,7 +269,92 @@ Public Class Form1PlayTests
         f.Button5.PerformClick()
         entries = Sets.Default.PlayPos.Split(ChrW(160))
         Assert.Single(entries.Where(Function(x) x.StartsWith(film & "^")))
+        Assert.Equal(11, entries.Length)
+        ' The oldest entry played again goes to the end; the list holds ten after the next file too.
+        f.TextBox4.Text = film
+        f.Button5.PerformClick()
+        Assert.True(PumpUntil(Function() f.VlcControl1.IsPlaying AndAlso f.TextBox5.Text = film))
+        Sets.Default.PlayPos = film & "^1000" & ChrW(160) & older.Substring(older.IndexOf(ChrW(160)) + 1)
+        For Each file In {Video("other.mp4"), film}
+            f.TextBox4.Text = file
+            f.Button5.PerformClick()
+            Assert.True(PumpUntil(Function() f.VlcControl1.IsPlaying AndAlso f.TextBox5.Text = file))
+        Next
+        Assert.Equal(11, Sets.Default.PlayPos.Split(ChrW(160)).Length)
         f.Button3.PerformClick()
+    End Sub
+
+    ''' <summary>
+    ''' A track shorter than a second shows 00:00:00 / 00:00:00 for as long as it is open: Button5
+    ''' must still return, and the end of the track must still be handled.
+    ''' </summary>
+    <Fact>
+    Public Sub TrackUnderASecondPlaysAndEnds()
+        Dim f = Fresh()
+        Dim hung = False
+        ' Breaks a loop that would wait for a real time for ever.
+        Dim guard As New Timer With {.Interval = 30000}
+        AddHandler guard.Tick, Sub()
+                                   guard.Stop()
+                                   hung = True
+                                   f.Label3.Text = "00:00:01 / 00:00:01"
+                               End Sub
+        guard.Start()
+        f.TextBox4.Text = Media("half.mp3", "-f lavfi -i sine=frequency=440:duration=0.5")
+        f.Button5.PerformClick()
+        guard.Stop()
+        Assert.False(hung)
+        Assert.True(PumpUntil(Function() f.Button1.ImageIndex = 0 AndAlso Not f.Timer2.Enabled), $"{f.Button1.ImageIndex}|{f.Timer2.Enabled}|{f.Label3.Text}")
+    End Sub
+
+    ''' <summary>
+    ''' Types a title in the tag editor (the list's Info menu) and presses Save; returns whether the
+    ''' editor stayed open (it is then closed here).
+    ''' </summary>
+    Private Shared Function SaveTitle(list As FormList, title As String) As Boolean
+        Dim stayed = False, clicked = False
+        Dim t As New Timer With {.Interval = 100}
+        AddHandler t.Tick, Sub()
+                               Dim m = Application.OpenForms.OfType(Of Mp3info).FirstOrDefault()
+                               If m Is Nothing OrElse Not m.Visible Then Exit Sub
+                               If clicked Then t.Stop() : stayed = True : m.Close() : Exit Sub
+                               clicked = True
+                               t.Interval = 3000
+                               m.TextBox2.Text = title
+                               m.Button1.PerformClick()
+                           End Sub
+        t.Start()
+        list.InfoToolStripMenuItem.PerformClick()
+        t.Stop()
+        Return stayed
+    End Function
+
+    <Fact>
+    Public Sub TagEditorSavesThePlayingSongAndTellsWhenItCannot()
+        Dim f = Fresh()
+        Dim song = Media("tagged.mp3", "-f lavfi -i sine=frequency=330:duration=8 -metadata artist=Καλλιτέχνης -metadata title=Παλιός")
+        If IsOpen(Of FormList)() Then f.ListToolStripMenuItem.Checked = True : f.ListToolStripMenuItem.PerformClick()
+        f.ListToolStripMenuItem.PerformClick()
+        Dim list = Global.Subs_Player_2.My.MyProject.Forms.FormList
+        list.ListView1.Items.Clear()
+        ' Playing with the equalizer: the editor stops the output, saves and plays on.
+        Sets.Default.EqOn = True
+        f.TextBox4.Text = song
+        f.Button5.PerformClick()
+        Assert.True(PumpUntil(Function() _soundOut IsNot Nothing AndAlso _soundOut.PlaybackState = CSCore.SoundOut.PlaybackState.Playing), String.Join("|", Messages))
+        list.ListView1.Items(0).Selected = True
+        Assert.False(SaveTitle(list, "Νέος"), String.Join("|", Messages))
+        Assert.Empty(Messages)
+        Assert.Equal("Καλλιτέχνης - Νέος", list.ListView1.Items(0).SubItems(1).Text)
+        ' Stopped, with the file held open by another program: the editor says so and stays open.
+        f.Button3.PerformClick()
+        Using New FileStream(song, FileMode.Open, FileAccess.Read, FileShare.Read)
+            list.ListView1.Items(0).Selected = True
+            Assert.True(SaveTitle(list, "Άλλος"))
+        End Using
+        Assert.Single(Messages)
+        list.ListView1.Items.Clear()
+        f.ListToolStripMenuItem.PerformClick()
     End Sub
 
 End Class
