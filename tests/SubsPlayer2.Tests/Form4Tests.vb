@@ -357,4 +357,25 @@ Public Class Form4Tests
         Assert.Equal(file, F1.TextBox5.Text)
     End Sub
 
+    ''' <summary>A song opened here over one playing with the equalizer (WASAPI) replaces it.</summary>
+    <Fact>
+    Public Sub OpeningASongStopsTheOneBefore()
+        Dim tone = Path.Combine(TestDir, "tone.mp3")
+        Directory.CreateDirectory(TestDir)
+        If Not IO.File.Exists(tone) Then Process.Start(New ProcessStartInfo("ffmpeg", "-loglevel error -y -f lavfi -i sine=frequency=440 -t 6 """ & tone & """") With {.UseShellExecute = False}).WaitForExit()
+        F1.WasapiToolStripMenuItem.PerformClick()
+        Settings.EqOn = True
+        Dim f4 = OpenForm4()
+        AnswerDialog(f4.OpenFileDialog1, tone)
+        f4.Button7.PerformClick()
+        Assert.True(PumpUntil(Function() _soundOut IsNot Nothing AndAlso _soundOut.PlaybackState = CSCore.SoundOut.PlaybackState.Playing), String.Join("|", Messages))
+        Dim first = _soundOut
+        AnswerDialog(f4.OpenFileDialog1, tone)
+        f4.Button7.PerformClick()
+        Assert.True(PumpUntil(Function() _soundOut IsNot first))
+        Assert.Equal(CSCore.SoundOut.PlaybackState.Stopped, first.PlaybackState)
+        Settings.EqOn = False
+        F1.AutomaticToolStripMenuItem.PerformClick()
+    End Sub
+
 End Class
