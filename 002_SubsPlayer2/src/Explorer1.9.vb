@@ -5,7 +5,7 @@ Partial Public Class Explorer1
     Inherits System.Windows.Forms.Form
 
     Private ClickGen As Integer
-    Dim IO As Integer
+    Dim lineIndex As Integer
 
     ''' <summary>
     ''' Runs on both mouse clicks and key releases, so arrow-key navigation through the list
@@ -237,27 +237,27 @@ Partial Public Class Explorer1
                                     If myGen <> ClickGen Then Exit Sub
                                     cts = Nothing
                                     Module1.SMonieTv = SMonieTv
-                                    For IO = 0 To stuff.Length - 1
-                                        If stuff(IO) <> Nothing Then
-                                            If stuff(IO).Contains("<div class=" & Chr(34) & "image_content" & Chr(34) & ">") Then
+                                    For lineIndex = 0 To stuff.Length - 1
+                                        If stuff(lineIndex) <> Nothing Then
+                                            If stuff(lineIndex).Contains("<div class=" & Chr(34) & "image_content" & Chr(34) & ">") Then
                                                 ' The loop variable itself is advanced, so scanning
                                                 ' resumes after the poster line. The header check
                                                 ' below tests that new line.
-                                                IO += 2
+                                                lineIndex += 2
                                                 ' The poster URL is taken from the third
                                                 ' "="-separated field two lines below the marker.
                                                 ' The other lookup branch takes the same field.
-                                                stuff(IO) = stuff(IO).Split({"="}, StringSplitOptions.None)(2)
+                                                stuff(lineIndex) = stuff(lineIndex).Split({"="}, StringSplitOptions.None)(2)
 
-                                                Dim Oep As Integer = InStr(stuff(IO), ".jpg")
+                                                Dim Oep As Integer = InStr(stuff(lineIndex), ".jpg")
                                                 ' Skips the first character and ends at the "g" of
                                                 ' ".jpg". If ".jpg" starts at position 20,
                                                 ' characters 2 through 23 are kept.
-                                                stuff(IO) = Mid(stuff(IO), 2, Oep + 2)
+                                                stuff(lineIndex) = Mid(stuff(lineIndex), 2, Oep + 2)
                                                 Dim cts3 As CancellationTokenSource = New CancellationTokenSource
                                                 ' This call is not awaited, so the poster loads into
                                                 ' Pic2 while the scan goes on to the synopsis.
-                                                GetHttpStream(stuff(IO), Pic2, cts3)
+                                                GetHttpStream(stuff(lineIndex), Pic2, cts3)
                                                 cts3 = Nothing
 
 
@@ -265,22 +265,22 @@ Partial Public Class Explorer1
                                             ' The poster must come before the header in the
                                             ' page. Once the synopsis is shown the handler
                                             ' exits, and no further poster is looked for.
-                                            If stuff(IO).Contains("<div class=" & Chr(34) & "header_info" & Chr(34) & ">") Then
+                                            If stuff(lineIndex).Contains("<div class=" & Chr(34) & "header_info" & Chr(34) & ">") Then
                                                 ' Advances at least one line and stops at the first
                                                 ' line containing "<p>". If none follows, it runs
                                                 ' past the end and throws.
                                                 Do
-                                                    IO += 1
-                                                Loop Until stuff(IO).Contains("<p>")
-                                                Dim Oep As Integer = InStr(stuff(IO), "<p>")
+                                                    lineIndex += 1
+                                                Loop Until stuff(lineIndex).Contains("<p>")
+                                                Dim Oep As Integer = InStr(stuff(lineIndex), "<p>")
                                                 ' Starts right after the first "<p>" and drops the
                                                 ' last four characters. For example, "  <p>Text</p>"
                                                 ' gives "Text".
-                                                stuff(IO) = Mid(stuff(IO), Oep + 3, stuff(IO).Length - Oep - 6)
+                                                stuff(lineIndex) = Mid(stuff(lineIndex), Oep + 3, stuff(lineIndex).Length - Oep - 6)
                                                 ' Clears any paragraph tags still left when the text
                                                 ' continues past the first paragraph.
-                                                stuff(IO) = stuff(IO).Replace("<p>", "").Replace("</p>", "")
-                                                LBl1.Text = TxtShow & Chr(13) & Chr(10) & stuff(IO)
+                                                stuff(lineIndex) = stuff(lineIndex).Replace("<p>", "").Replace("</p>", "")
+                                                LBl1.Text = TxtShow & Chr(13) & Chr(10) & stuff(lineIndex)
                                                 Dim path As String = ""
                                                 path = TxtShow
 
@@ -416,30 +416,30 @@ Partial Public Class Explorer1
                                     If myGen <> ClickGen Then Exit Sub
                                     cts2 = Nothing
                                     Module1.SMonieTv = SMonieTv
-                                    For IO = 0 To stuff.Length - 1
-                                        If stuff(IO) <> Nothing Then
-                                            If stuff(IO).Contains("<div class=" & Chr(34) & "image_content" & Chr(34) & ">") Then
-                                                IO += 2
+                                    For lineIndex = 0 To stuff.Length - 1
+                                        If stuff(lineIndex) <> Nothing Then
+                                            If stuff(lineIndex).Contains("<div class=" & Chr(34) & "image_content" & Chr(34) & ">") Then
+                                                lineIndex += 2
                                                 ' The third "="-separated field is taken here,
                                                 ' as in the other branch.
-                                                stuff(IO) = stuff(IO).Split({"="}, StringSplitOptions.None)(2)
+                                                stuff(lineIndex) = stuff(lineIndex).Split({"="}, StringSplitOptions.None)(2)
 
-                                                Dim Oep As Integer = InStr(stuff(IO), ".jpg")
-                                                stuff(IO) = Mid(stuff(IO), 2, Oep + 2)
+                                                Dim Oep As Integer = InStr(stuff(lineIndex), ".jpg")
+                                                stuff(lineIndex) = Mid(stuff(lineIndex), 2, Oep + 2)
                                                 Dim cts4 As CancellationTokenSource = New CancellationTokenSource
-                                                GetHttpStream(stuff(IO), Pic2, cts4)
+                                                GetHttpStream(stuff(lineIndex), Pic2, cts4)
                                                 cts4 = Nothing
 
 
                                             End If
-                                            If stuff(IO).Contains("<div class=" & Chr(34) & "header_info" & Chr(34) & ">") Then
+                                            If stuff(lineIndex).Contains("<div class=" & Chr(34) & "header_info" & Chr(34) & ">") Then
                                                 Do
-                                                    IO += 1
-                                                Loop Until stuff(IO).Contains("<p>")
-                                                Dim Oep As Integer = InStr(stuff(IO), "<p>")
-                                                stuff(IO) = Mid(stuff(IO), Oep + 3, stuff(IO).Length - Oep - 6)
-                                                stuff(IO) = stuff(IO).Replace("<p>", "").Replace("</p>", "")
-                                                LBl1.Text = TxtShow & Chr(13) & Chr(10) & stuff(IO)
+                                                    lineIndex += 1
+                                                Loop Until stuff(lineIndex).Contains("<p>")
+                                                Dim Oep As Integer = InStr(stuff(lineIndex), "<p>")
+                                                stuff(lineIndex) = Mid(stuff(lineIndex), Oep + 3, stuff(lineIndex).Length - Oep - 6)
+                                                stuff(lineIndex) = stuff(lineIndex).Replace("<p>", "").Replace("</p>", "")
+                                                LBl1.Text = TxtShow & Chr(13) & Chr(10) & stuff(lineIndex)
                                                 Dim path As String = ""
                                                 path = TxtShow
                                                 LBl1.SelectionStart = LBl1.Text.IndexOf(path)
