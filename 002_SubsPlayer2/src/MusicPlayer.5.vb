@@ -406,7 +406,7 @@ Partial Public Class MusicPlayer
         End If
     End Sub
 
-    Private Sub Form1_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
+    Private Sub MusicPlayer_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
         ' A failed DWM call is ignored, so the form still loads where the corner attribute is
         ' unavailable.
         Try
