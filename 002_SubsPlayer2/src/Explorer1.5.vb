@@ -466,7 +466,7 @@ Partial Public Class Explorer1
             End If
         End If
     End Sub
-    Private Sub Timer2_Tick(sender As System.Object, e As System.EventArgs) Handles Timer1.Tick
+    Private Sub Timer1_Tick(sender As System.Object, e As System.EventArgs) Handles Timer1.Tick
         Try
             ' Form1.Timer2 is stopped on every tick of this handler.
             Form1.Timer2.Stop()

@@ -314,7 +314,7 @@ mkat2:
         Me.Button9.ImageIndex = 10
     End Sub
 
-    Private Sub Timer2_Tick_1(sender As Object, e As System.EventArgs) Handles Timer2.Tick
+    Private Sub Timer2_Tick(sender As Object, e As System.EventArgs) Handles Timer2.Tick
         ' Any failure in this tick, such as FlePathInfo0 being Nothing or a value beyond the bar's
         ' range, skips that statement and the tick continues.
         On Error Resume Next
