@@ -550,15 +550,15 @@ Partial Public Class MusicPlayer
     End Sub
     Private Sub BackTool_Click(sender As Object, e As EventArgs) Handles BackTool.Click
         If ListView1.Items.Count > 0 Then
-            If PreviusPathFind IsNot Nothing Then
+            If PreviousPathFind IsNot Nothing Then
 
-                If PreviusPathFind <> "" Then
+                If PreviousPathFind <> "" Then
                     ' Kept before the reload because the loaded view is searched for this folder
                     ' afterwards.
                     Dim currentPath As String = CurrentPathFind 'Save current folder.
 
-                    LoadListViewAsync(PreviusPathFind)
-                    SyncTreeViewToPath(PreviusPathFind)
+                    LoadListViewAsync(PreviousPathFind)
+                    SyncTreeViewToPath(PreviousPathFind)
                     ' Pumps messages while the list is disabled. The selection below needs the
                     ' reloaded items, not the old folder's.
                     While ListView1.Enabled = False

@@ -115,7 +115,7 @@ Partial Public Class MusicPlayer
     Private WithEvents longPressTimer1 As System.Windows.Forms.Timer = New System.Windows.Forms.Timer()
     Private isLongPress1 As Boolean = False 'Flag to track if it is a long press
 
-    Private PreviusPathFind As String = ""
+    Private PreviousPathFind As String = ""
     Private CurrentPathFind As String = ""
     Private WithEvents lvToolTip As New System.Windows.Forms.ToolTip()
 

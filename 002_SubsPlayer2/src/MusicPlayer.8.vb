@@ -362,13 +362,13 @@ Partial Public Class MusicPlayer
                 node.EnsureVisible()
                 nodes = node.Nodes
             Next
-            ' PreviusPathFind becomes the parent of the deepest matched path, so "C:\Music\Rock\"
+            ' PreviousPathFind becomes the parent of the deepest matched path, so "C:\Music\Rock\"
             ' gives "C:\Music\". When only a drive matched it stays Nothing.
             Dim particles As String() = currentPath.TrimEnd(separator).Split(separator)
-            PreviusPathFind = Nothing
+            PreviousPathFind = Nothing
             CurrentPathFind = Nothing
             For i As Integer = 0 To particles.Count - 2
-                PreviusPathFind += particles(i) & separator
+                PreviousPathFind += particles(i) & separator
             Next
             ' This holds the requested path even when only part of it was found.
             CurrentPathFind = path
