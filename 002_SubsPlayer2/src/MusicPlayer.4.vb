@@ -18,16 +18,16 @@ Partial Public Class MusicPlayer
                 If _soundOutA Is Nothing Then Return
                 PictureBox4.Cursor = Cursors.Hand
 
-                Dim hfdd As Integer = CInt(e.X)
+                Dim offsetX As Integer = CInt(e.X)
                 ' When the scaled pointer X passes the previous one, the offset is negated.
                 ' Example: e.X 100 gives about 199.7; against prevX 150 the offset is -200.
                 If e.X / 0.5008 > prevX Then
-                    hfdd = CInt(-hfdd / 0.5008)
-                Else : hfdd = CInt(hfdd / 0.5008)
+                    offsetX = CInt(-offsetX / 0.5008)
+                Else : offsetX = CInt(offsetX / 0.5008)
                 End If
 
                 ' Bereken nieuwe positie in seconden
-                Dim newPositionInSeconds As TimeSpan = TimeSpan.FromSeconds(CSng(_pitchShifterA.AdjustedPositionSeconds + hfdd / _extwaveformBitmapA.Width) * _pitchShifterA.Tempo)
+                Dim newPositionInSeconds As TimeSpan = TimeSpan.FromSeconds(CSng(_pitchShifterA.AdjustedPositionSeconds + offsetX / _extwaveformBitmapA.Width) * _pitchShifterA.Tempo)
                 ' The offset is divided by the bitmap width in seconds and the sum is scaled by
                 ' Tempo, then turned into bytes. Example: -200 over a 2000 px bitmap adds -0.1 s.
                 ' 10 s at 352800 bytes/s is byte 3528000.
@@ -97,12 +97,12 @@ Partial Public Class MusicPlayer
                 PictureBox5.Cursor = Cursors.Hand
                 ' Bereken nieuwe positie in seconden
                 Dim _totalLengtShifter2 As Double = _pitchShifterB.AdjustedLength.TotalSeconds
-                Dim hfdd1 As Integer = CInt(e.X)
+                Dim offsetX As Integer = CInt(e.X)
                 If e.X / 0.5008 > prevX1 Then
-                    hfdd1 = CInt(-hfdd1 / 0.5008)
-                Else : hfdd1 = CInt(hfdd1 / 0.5008)
+                    offsetX = CInt(-offsetX / 0.5008)
+                Else : offsetX = CInt(offsetX / 0.5008)
                 End If
-                Dim newPositionInSeconds As TimeSpan = TimeSpan.FromSeconds(CSng(_pitchShifterB.AdjustedPositionSeconds + hfdd1 / _extwaveformBitmap2B.Width) * _pitchShifterB.Tempo)
+                Dim newPositionInSeconds As TimeSpan = TimeSpan.FromSeconds(CSng(_pitchShifterB.AdjustedPositionSeconds + offsetX / _extwaveformBitmap2B.Width) * _pitchShifterB.Tempo)
                 Dim desiredPosition As Long = CLng(newPositionInSeconds.TotalSeconds * _soundOutB.WaveSource.WaveFormat.BytesPerSecond)
                 prevX1 = CInt(e.X / 0.5008)
                 _soundOutB.WaveSource.Position = desiredPosition
