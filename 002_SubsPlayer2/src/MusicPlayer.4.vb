@@ -96,7 +96,7 @@ Partial Public Class MusicPlayer
                 If _soundOutB Is Nothing Then Return
                 PictureBox5.Cursor = Cursors.Hand
                 ' Bereken nieuwe positie in seconden
-                Dim _totalLengtShifter2 As Double = _pitchShifterB.AdjustedLength.TotalSeconds
+                Dim _totalLengthShifter2 As Double = _pitchShifterB.AdjustedLength.TotalSeconds
                 Dim offsetX As Integer = CInt(e.X)
                 If e.X / 0.5008 > prevX1 Then
                     offsetX = CInt(-offsetX / 0.5008)
