@@ -135,10 +135,10 @@ Partial Public Class MusicPlayer
             ' The extension is everything from the last dot, e.g. "a.b.mp3" gives ".mp3"; a
             ' name with no dot gives "".
             Dim index As Integer = InStrRev(tagFileName, ".")
-            Dim eax As String = If(index > 0, Mid(tagFileName, index), "")
+            Dim extension As String = If(index > 0, Mid(tagFileName, index), "")
             ' Entries containing "http" skip the extension check and the tag and cover
             ' reading.
-            If eax.ToLower = ".mp3" Or eax.ToLower = ".flac" Or eax.ToLower = ".m4a" Or eax.ToLower = ".wav" Or eax.ToLower = ".wma" Or tagFileName.Contains("http") Then
+            If extension.ToLower = ".mp3" Or extension.ToLower = ".flac" Or extension.ToLower = ".m4a" Or extension.ToLower = ".wav" Or extension.ToLower = ".wma" Or tagFileName.Contains("http") Then
                 If tagFileName.Contains("http") = False Then
                     Dim tagInfos = TagLib.File.Create(tagFileName, ReadStyle.Average)
 
@@ -196,8 +196,8 @@ Partial Public Class MusicPlayer
             ' Deck B follows the same steps as deck A, using Label2, SongB, Button8 and
             ' PictureBox5.
             Dim index As Integer = InStrRev(tagFileName, ".")
-            Dim eax As String = If(index > 0, Mid(tagFileName, index), "")
-            If eax.ToLower = ".mp3" Or eax.ToLower = ".flac" Or eax.ToLower = ".m4a" Or eax.ToLower = ".wav" Or eax.ToLower = ".wma" Or tagFileName.Contains("http") Then
+            Dim extension As String = If(index > 0, Mid(tagFileName, index), "")
+            If extension.ToLower = ".mp3" Or extension.ToLower = ".flac" Or extension.ToLower = ".m4a" Or extension.ToLower = ".wav" Or extension.ToLower = ".wma" Or tagFileName.Contains("http") Then
 
                 If tagFileName.Contains("http") = False Then
                     Dim tagInfos = TagLib.File.Create(tagFileName, ReadStyle.Average)
