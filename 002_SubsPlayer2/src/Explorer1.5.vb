@@ -248,8 +248,8 @@ Partial Public Class Explorer1
                     Dim Uri = "https://www.themoviedb.org/search" & ASA2 & "query=" & Filmimdb
                     ' The request blocks the UI thread for at most 3 seconds. A timeout or any
                     ' network error is caught below and opens the site home page instead.
-                    Using river1 As New HttpClient With {.Timeout = TimeSpan.FromMilliseconds(3000)}
-                        Using f01 As New StreamReader(river1.GetStreamAsync(Uri).Result)
+                    Using client As New HttpClient With {.Timeout = TimeSpan.FromMilliseconds(3000)}
+                        Using f01 As New StreamReader(client.GetStreamAsync(Uri).Result)
                             ASA = f01.ReadToEnd()
                         End Using
                     End Using
