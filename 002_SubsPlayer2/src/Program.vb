@@ -139,7 +139,7 @@ Module Program
     Public StartB1 As Double
     Public EndB1 As Double
 
-    Private ReadOnly Centerp As New Pen(Color.White, 2)
+    Private ReadOnly centerPen As New Pen(Color.White, 2)
     Private ReadOnly Dots As New Pen(Color.Red, 2)
     ' caching different parameters
     Private totalms As Double = 0
@@ -303,7 +303,7 @@ Module Program
                 g.ResetTransform()
 
                 Dim centerX As Single = viewportWidth \ 2
-                g.DrawLine(Centerp, centerX, 0, centerX, viewportHeight)
+                g.DrawLine(centerPen, centerX, 0, centerX, viewportHeight)
                 ' Two extra beats on each side keep ticks drawn up to the edges while the grid
                 ' scrolls between frames.
                 Dim visibleBeats As Integer = CInt(Math.Ceiling(viewportWidth / pixelsPerBeat)) + 2
@@ -567,7 +567,7 @@ Module Program
                 g.ResetTransform()
 
                 Dim centerX As Single = viewportWidth \ 2
-                g.DrawLine(Centerp, centerX, 0, centerX, viewportHeight)
+                g.DrawLine(centerPen, centerX, 0, centerX, viewportHeight)
                 Dim visibleBeats As Integer = CInt(Math.Ceiling(viewportWidth / pixelsPerBeat)) + 2
 
                 For offset As Integer = -visibleBeats To visibleBeats
