@@ -18,7 +18,7 @@ Partial Public Class MusicPlayer
                 If _soundOutA Is Nothing Then Return
                 PictureBox4.Cursor = Cursors.Hand
 
-                Dim offsetX As Integer = CInt(e.X)
+                Dim offsetX As Integer = e.X
                 ' When the scaled pointer X passes the previous one, the offset is negated.
                 ' Example: e.X 100 gives about 199.7; against prevX 150 the offset is -200.
                 If e.X / 0.5008 > prevX Then
@@ -97,7 +97,7 @@ Partial Public Class MusicPlayer
                 PictureBox5.Cursor = Cursors.Hand
                 ' Bereken nieuwe positie in seconden
                 Dim _totalLengthShifter2 As Double = _pitchShifterB.AdjustedLength.TotalSeconds
-                Dim offsetX As Integer = CInt(e.X)
+                Dim offsetX As Integer = e.X
                 If e.X / 0.5008 > prevX1 Then
                     offsetX = CInt(-offsetX / 0.5008)
                 Else : offsetX = CInt(offsetX / 0.5008)

@@ -22,7 +22,7 @@ Partial Public Class MusicPlayer
     ''' meters are updated before the deck check, so they keep falling while deck A is empty.
     ''' </summary>
     Private Sub Timer_Tick(ByVal sender As Object, ByVal e As EventArgs)
-        Dim timerParameter = CInt(lastValue)
+        Dim timerParameter = lastValue
         Dim intRight As Integer, intLeft As Integer, CurrentBpm As Double
         Dim CurrentPlayBackTime As Double, TotalSongTime As Double
         ' volumeRight and volumeLeft are written under these locks elsewhere. Deck B reads its
@@ -221,7 +221,7 @@ Partial Public Class MusicPlayer
     ''' of the track goes through Button7_Click.
     ''' </summary>
     Private Sub Timer2_Tick(ByVal sender As Object, ByVal e As EventArgs)
-        Dim timerParameter = CInt(lastValue2)
+        Dim timerParameter = lastValue2
         Dim intRight As Integer, intLeft As Integer, CurrentBpm As Double
         Dim CurrentPlayBackTime As Double, TotalSongTime As Double
         SyncLock valueLockR
