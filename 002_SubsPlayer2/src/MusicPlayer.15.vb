@@ -62,7 +62,7 @@ Partial Public Class MusicPlayer
                         ' The first embedded picture becomes a 120x120 thumbnail. Without one, the
                         ' bundled image scaled to 110x70 is shown.
                         If f.Tag.Pictures.Length >= 1 Then
-                            Dim bin As Byte() = CType(f.Tag.Pictures(0).Data.Data, Byte())
+                            Dim bin As Byte() = f.Tag.Pictures(0).Data.Data
                             Using ms As New MemoryStream(bin), fullImage As Image = Image.FromStream(ms)
                                 Dim artwork_thumb As Image = fullImage.GetThumbnailImage(120, 120, Nothing, IntPtr.Zero)
                                 Dim oldImage As Image = Label1.Image
@@ -137,7 +137,7 @@ Partial Public Class MusicPlayer
 
                                 Dim f As TagLib.File = TagLib.File.Create(item, TagLib.ReadStyle.Average)
                                 If f.Tag.Pictures.Length >= 1 Then
-                                    Dim bin As Byte() = CType(f.Tag.Pictures(0).Data.Data, Byte())
+                                    Dim bin As Byte() = f.Tag.Pictures(0).Data.Data
                                     Using ms As New MemoryStream(bin), fullImage As Image = Image.FromStream(ms)
                                         Dim artwork_thumb As Image = fullImage.GetThumbnailImage(120, 120, Nothing, IntPtr.Zero)
                                         Dim oldImage As Image = Label1.Image
@@ -262,7 +262,7 @@ Partial Public Class MusicPlayer
 
                         Dim f As TagLib.File = TagLib.File.Create(DropString, TagLib.ReadStyle.Average)
                         If f.Tag.Pictures.Length >= 1 Then
-                            Dim bin As Byte() = CType(f.Tag.Pictures(0).Data.Data, Byte())
+                            Dim bin As Byte() = f.Tag.Pictures(0).Data.Data
                             Using ms As New MemoryStream(bin), fullImage As Image = Image.FromStream(ms)
                                 Dim artwork_thumb As Image = fullImage.GetThumbnailImage(120, 120, Nothing, IntPtr.Zero)
                                 Dim oldImage As Image = Label2.Image
@@ -322,7 +322,7 @@ Partial Public Class MusicPlayer
 
                                 Dim f As TagLib.File = TagLib.File.Create(item, TagLib.ReadStyle.Average)
                                 If f.Tag.Pictures.Length >= 1 Then
-                                    Dim bin As Byte() = CType(f.Tag.Pictures(0).Data.Data, Byte())
+                                    Dim bin As Byte() = f.Tag.Pictures(0).Data.Data
                                     Using ms As New MemoryStream(bin), fullImage As Image = Image.FromStream(ms)
                                         Dim artwork_thumb As Image = fullImage.GetThumbnailImage(120, 120, Nothing, IntPtr.Zero)
                                         Dim oldImage As Image = Label2.Image

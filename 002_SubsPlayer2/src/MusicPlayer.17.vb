@@ -145,7 +145,7 @@ Partial Public Class MusicPlayer
                     If tagInfos.Tag.Pictures.Length >= 1 Then
                         ' Only the first embedded picture is used, shrunk to a 120x120
                         ' thumbnail.
-                        Dim bin = CType(tagInfos.Tag.Pictures(0).Data.Data, Byte())
+                        Dim bin = tagInfos.Tag.Pictures(0).Data.Data
                         Dim oldImage As Drawing.Image = Label1.Image
                         Using ms As New MemoryStream(bin), fullImage As Drawing.Image = Drawing.Image.FromStream(ms)
                             Label1.Image = fullImage.GetThumbnailImage(120, 120, Nothing, IntPtr.Zero)
@@ -202,7 +202,7 @@ Partial Public Class MusicPlayer
                 If tagFileName.Contains("http") = False Then
                     Dim tagInfos = TagLib.File.Create(tagFileName, ReadStyle.Average)
                     If tagInfos.Tag.Pictures.Length >= 1 Then
-                        Dim bin = CType(tagInfos.Tag.Pictures(0).Data.Data, Byte())
+                        Dim bin = tagInfos.Tag.Pictures(0).Data.Data
                         Dim oldImage As Drawing.Image = Label2.Image
                         Using ms As New MemoryStream(bin), fullImage As Drawing.Image = Drawing.Image.FromStream(ms)
                             Label2.Image = fullImage.GetThumbnailImage(120, 120, Nothing, IntPtr.Zero)

@@ -40,7 +40,7 @@ Partial Public Class MusicPlayer
                         If Not songPath.Contains("http") Then
                             Dim tfile2 As TagLib.File = TagLib.File.Create(songPath)
                             If tfile2.Tag.Pictures.Length >= 1 Then
-                                Dim bin2 As Byte() = CType(tfile2.Tag.Pictures(0).Data.Data, Byte())
+                                Dim bin2 As Byte() = tfile2.Tag.Pictures(0).Data.Data
                                 ' Cover art is scaled to 120x120 whatever its aspect ratio.
                                 Dim oldImage As System.Drawing.Image = Label1.Image
                                 Using ms As New MemoryStream(bin2), fullImage As System.Drawing.Image = System.Drawing.Image.FromStream(ms)
@@ -145,7 +145,7 @@ Partial Public Class MusicPlayer
                             If Not songPath.Contains("http") Then
                                 Dim tfile2 As TagLib.File = TagLib.File.Create(songPath)
                                 If tfile2.Tag.Pictures.Length >= 1 Then
-                                    Dim bin2 As Byte() = CType(tfile2.Tag.Pictures(0).Data.Data, Byte())
+                                    Dim bin2 As Byte() = tfile2.Tag.Pictures(0).Data.Data
                                     Dim oldImage As System.Drawing.Image = Label2.Image
                                     Using ms As New MemoryStream(bin2), fullImage As System.Drawing.Image = System.Drawing.Image.FromStream(ms)
                                         Label2.Image = fullImage.GetThumbnailImage(120, 120, Nothing, New IntPtr())
@@ -246,7 +246,7 @@ Partial Public Class MusicPlayer
                     If Not songPath.Contains("http") Then
                         Dim tfile2 As TagLib.File = TagLib.File.Create(songPath)
                         If tfile2.Tag.Pictures.Length >= 1 Then
-                            Dim bin2 As Byte() = CType(tfile2.Tag.Pictures(0).Data.Data, Byte())
+                            Dim bin2 As Byte() = tfile2.Tag.Pictures(0).Data.Data
                             Dim oldImage As System.Drawing.Image = Label1.Image
                             Using ms As New MemoryStream(bin2), fullImage As System.Drawing.Image = System.Drawing.Image.FromStream(ms)
                                 Label1.Image = fullImage.GetThumbnailImage(120, 120, Nothing, New IntPtr())
