@@ -119,7 +119,7 @@ Public Class KeyDetectorAsync
 
         ' The Goertzel recurrence costs one pass over all samples for every note tested.
         For Each sampleValue In samples
-            Dim s As Double = CDbl(sampleValue)
+            Dim s As Double = sampleValue
             q0 = coeff * q1 - q2 + s
             q2 = q1
             q1 = q0
