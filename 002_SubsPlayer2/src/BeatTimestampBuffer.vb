@@ -56,8 +56,7 @@ Public Class BeatTimestampBuffer
         If totalSeconds <= 0 Then Return 0
 
         ' Counts intervals, not beats: 5 beats spread over 2 s give 4 / 2 * 60 = 120 BPM.
-        Dim bpm = (beatCount / totalSeconds) * 60
-        Return bpm
+        Return (beatCount / totalSeconds) * 60
     End Function
 
     Public Function GetLatest() As DateTime?

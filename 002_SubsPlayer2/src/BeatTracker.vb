@@ -61,7 +61,6 @@ Public Class BeatTracker
         ' gives lastBeat + 1000.
         Dim beatsSinceStart = Math.Round(offsetMs / intervalMs)
 
-        Dim nextBeatMoment = lastBeat.AddMilliseconds(beatsSinceStart * intervalMs)
-        Return nextBeatMoment
+        Return lastBeat.AddMilliseconds(beatsSinceStart * intervalMs)
     End Function
 End Class

@@ -433,9 +433,7 @@ Public Class KeyDetectorAsync
 
         ' Ambil Camelot dengan bobot terbesar
         If weightMap.Count = 0 Then Return "??"
-        Dim maxCam = weightMap.OrderByDescending(Function(kvp) kvp.Value).First().Key
-
-        Return maxCam
+        Return weightMap.OrderByDescending(Function(kvp) kvp.Value).First().Key
     End Function
 
     ' IDisposable pattern
