@@ -88,8 +88,7 @@ Partial Public Class MusicPlayer
             ' the UI thread.
             Dim bpmB As Double = Await Task.Run(Function()
                                                     Using detector = New BPMDetectorAsync(StorB)
-                                                        Dim detectedBpm As Double = detector.AnalyzeBPMAsync().Result
-                                                        Return detectedBpm
+                                                        Return detector.AnalyzeBPMAsync().Result
                                                     End Using
                                                 End Function)
 
@@ -205,8 +204,7 @@ Partial Public Class MusicPlayer
             Else
                 Dim bpmA2 As Double = Await Task.Run(Function()
                                                          Using detector = New BPMDetectorAsync(StorA)
-                                                             Dim detectedBpm As Double = detector.AnalyzeBPMAsync().Result
-                                                             Return detectedBpm
+                                                             Return detector.AnalyzeBPMAsync().Result
                                                          End Using
                                                      End Function)
 
@@ -328,8 +326,7 @@ Partial Public Class MusicPlayer
             Else
                 Dim bpmB2 As Double = Await Task.Run(Function()
                                                          Using detector = New BPMDetectorAsync(StorB)
-                                                             Dim detectedBpm As Double = detector.AnalyzeBPMAsync().Result
-                                                             Return detectedBpm
+                                                             Return detector.AnalyzeBPMAsync().Result
                                                          End Using
                                                      End Function)
 
