@@ -113,9 +113,7 @@ Partial Public Class MusicPlayer
                                     items(i) = items(i).Replace(vbLf, "").Replace(vbCr, "").Replace(vbCrLf, "")
                                     If Mid(items(i), 1, 2) <> "1^" Then
                                         Dim InternetSubNode = New TreeNode With {.Text = items(i).Split("^")(0), .Tag = items(i).Split("^")(1)}
-                                        Dim Branch = InternetSubNode
-                                        Dim MyInternet = ParentNode
-                                        MyInternet.Nodes.Add(Branch)
+                                        ParentNode.Nodes.Add(InternetSubNode)
                                     End If
                                     ' Ends the walk at the last catalogue line when no later "1^"
                                     ' line closes the folder.
