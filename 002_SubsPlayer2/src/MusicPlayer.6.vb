@@ -601,7 +601,7 @@ Partial Public Class MusicPlayer
             ReleaseCapture()
             ' Value 2 is HTCAPTION. After capture is released, Windows treats the press as a grab
             ' on the title bar and drags the borderless window.
-            SendMessage(Me.Handle, WM_NCLBUTTONDOWN, 2, 0)
+            SendMessage(Me.Handle, WM_NCLBUTTONDOWN, HTCAPTION, 0)
         End If
     End Sub
 
@@ -630,14 +630,14 @@ Partial Public Class MusicPlayer
     Private Sub SimplyMixer_MouseDown(sender As Object, e As MouseEventArgs) Handles SimplyMixer.MouseDown
         If e.Button = MouseButtons.Left Then
             ReleaseCapture()
-            SendMessage(Me.Handle, WM_NCLBUTTONDOWN, 2, 0)
+            SendMessage(Me.Handle, WM_NCLBUTTONDOWN, HTCAPTION, 0)
         End If
     End Sub
 
     Private Sub Ico1_MouseDown(sender As Object, e As MouseEventArgs) Handles Ico1.MouseDown
         If e.Button = MouseButtons.Left Then
             ReleaseCapture()
-            SendMessage(Me.Handle, WM_NCLBUTTONDOWN, 2, 0)
+            SendMessage(Me.Handle, WM_NCLBUTTONDOWN, HTCAPTION, 0)
         End If
     End Sub
 

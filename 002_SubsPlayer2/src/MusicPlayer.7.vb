@@ -611,7 +611,7 @@ Partial Public Class MusicPlayer
         ' Releasing the capture and posting WM_NCLBUTTONDOWN with 2 (HTCAPTION) makes Windows
         ' treat the press as a title-bar drag. Buttons other than the left one are ignored.
         ReleaseCapture()
-        SendMessage(Me.Handle, WM_NCLBUTTONDOWN, 2, 0)
+        SendMessage(Me.Handle, WM_NCLBUTTONDOWN, HTCAPTION, 0)
     End Sub
 
 #End Region
