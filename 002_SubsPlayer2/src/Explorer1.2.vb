@@ -86,7 +86,7 @@ Partial Public Class Explorer1
         If Me.Tag Is Nothing OrElse CStr(Me.Tag) <> "Maximized" Then
             ' Hide border before maximize
             Try
-                Dim preference As Integer = 1 ' DWMWCP_DONOTROUND
+                Dim preference As Integer = DwmWindowCornerPreference.DWMWCP_DONOTROUND
                 ' The returned HRESULT is ignored and any load failure is swallowed, so where the
                 ' attribute is unsupported the corners just stay as they were.
                 DwmSetWindowAttribute(Me.Handle, DWMWA_WINDOW_CORNER_PREFERENCE, preference, Marshal.SizeOf(preference))
@@ -153,7 +153,7 @@ Partial Public Class Explorer1
         Else
             ' Restore border
             Try
-                Dim preference As Integer = 2 ' DWMWCP_ROUND
+                Dim preference As Integer = DwmWindowCornerPreference.DWMWCP_ROUND
                 DwmSetWindowAttribute(Me.Handle, DWMWA_WINDOW_CORNER_PREFERENCE, preference, Marshal.SizeOf(preference))
             Catch ex As Exception
             End Try
@@ -225,7 +225,7 @@ Partial Public Class Explorer1
         Try
             ' Force rounded corners
             Try
-                Dim preference As Integer = 2 ' DWMWCP_ROUND
+                Dim preference As Integer = DwmWindowCornerPreference.DWMWCP_ROUND
                 DwmSetWindowAttribute(Me.Handle, DWMWA_WINDOW_CORNER_PREFERENCE, preference, Marshal.SizeOf(preference))
             Catch ex As Exception
             End Try

@@ -410,7 +410,7 @@ Partial Public Class MusicPlayer
         ' A failed DWM call is ignored, so the form still loads where the corner attribute is
         ' unavailable.
         Try
-            Dim value As Integer = 2
+            Dim value As Integer = DwmWindowCornerPreference.DWMWCP_ROUND
             DwmSetWindowAttribute(Handle, DWMWA_WINDOW_CORNER_PREFERENCE, value, Marshal.SizeOf(value))
         Catch ex As Exception
 
