@@ -11,7 +11,7 @@ Imports Vlc.DotNet.Core
 Partial Public Class Form4
     Inherits System.Windows.Forms.Form
 
-    Private Sub Button5_Click(sender As Object, e As EventArgs) Handles Button13.Click, ToolStripMenuItem2.Click
+    Private Sub Button13_Click(sender As Object, e As EventArgs) Handles Button13.Click, ToolStripMenuItem2.Click
         Try
             ' Restores the main window on the first screen, offset 100,100 from its corner.
             Form1.Location = Screen.AllScreens(0).Bounds.Location + New Point(100, 100)
@@ -363,7 +363,7 @@ Partial Public Class Form4
     End Sub
 
     Private Sub MenuToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles MenuToolStripMenuItem.Click
-        Button5_Click(sender, e)
+        Button13_Click(sender, e)
 
     End Sub
 

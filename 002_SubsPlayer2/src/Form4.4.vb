@@ -37,7 +37,7 @@ Partial Public Class Form4
             End If
         End If
         ' This runs even when the toggle above was skipped.
-        Button5_Click(sender, e)
+        Button13_Click(sender, e)
     End Sub
     Private Sub TrackBar2_MouseLeave(sender As Object, e As EventArgs) Handles TrackBar2.MouseLeave
         TrackBar2.ThumbInnerColor = Color.FromArgb(0, 70, 20)
