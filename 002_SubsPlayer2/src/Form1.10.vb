@@ -502,7 +502,7 @@ Partial Public Class Form1
     ''' <summary>
     ''' Turning streaming on selects Meth1. Turning it off clears every method.
     ''' </summary>
-    Private Sub StreemToolStripMenuItem_Click(sender As Object, e As System.EventArgs) Handles StreamToolStripMenuItem.Click
+    Private Sub StreamToolStripMenuItem_Click(sender As Object, e As System.EventArgs) Handles StreamToolStripMenuItem.Click
         If StreamToolStripMenuItem.Checked = False Then
             StreamToolStripMenuItem.Checked = True
             Meth1ToolStripMenuItem.Checked = True
