@@ -31,9 +31,9 @@ Partial Public Class Form4
             Try
                 ' DWMWA_WINDOW_CORNER_PREFERENCE with value 2 (DWMWCP_ROUND) requests rounded
                 ' corners. Any exception is ignored so the restore carries on.
-                Dim trueValue As Integer = &H2
-                DwmSetWindowAttribute(Form1.Handle, DWMWA_WINDOW_CORNER_PREFERENCE, trueValue,
-                                      Marshal.SizeOf(trueValue))
+                Dim preference As Integer = &H2
+                DwmSetWindowAttribute(Form1.Handle, DWMWA_WINDOW_CORNER_PREFERENCE, preference,
+                                      Marshal.SizeOf(preference))
 
             Catch ex As Exception
 
