@@ -31,7 +31,7 @@ Partial Public Class Form4
             Try
                 ' DWMWA_WINDOW_CORNER_PREFERENCE with value 2 (DWMWCP_ROUND) requests rounded
                 ' corners. Any exception is ignored so the restore carries on.
-                Dim preference As Integer = &H2
+                Dim preference As Integer = DwmWindowCornerPreference.DWMWCP_ROUND
                 DwmSetWindowAttribute(Form1.Handle, DWMWA_WINDOW_CORNER_PREFERENCE, preference,
                                       Marshal.SizeOf(preference))
 
