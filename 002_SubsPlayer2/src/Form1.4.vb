@@ -37,7 +37,7 @@ Partial Public Class Form1
             Dim nameCor1 As String = Mid(TextBox5.Text, tr + 1, TextBox5.Text.Length - tr - System.IO.Path.GetExtension(TextBox5.Text).Length)
             ' Only hours, minutes and seconds are shown. The days in total are left out, so 1 day
             ' 2 h reads "02:00:00".
-            Dim foo As String = String.Format(
+            Dim durationText As String = String.Format(
     "{0:D2}:{1:D2}:{2:D2}", total.Hours, total.Minutes, total.Seconds)
             If Str_DirWithout.ToLower = ".mp3" Or Str_DirWithout.ToLower = ".opus" Or Str_DirWithout.ToLower = ".flac" Or
            Str_DirWithout.ToLower = ".m4a" Or Str_DirWithout.ToLower = ".wav" Or Str_DirWithout.ToLower = ".ogg" Or
@@ -94,7 +94,7 @@ Partial Public Class Form1
             ListII.SubItems.Add(nameCor1)
             ListII.SubItems.Add(TextBox5.Text)
             ListII.SubItems.Add("")
-            ListII.SubItems.Add(foo)
+            ListII.SubItems.Add(durationText)
             For i As Integer = 0 To FormList.ListView1.Items.Count - 1
                 FormList.ListView1.Items.Item(i).ForeColor = Color.Black
             Next
