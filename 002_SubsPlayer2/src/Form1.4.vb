@@ -42,13 +42,13 @@ Partial Public Class Form1
             If Str_DirWithout.ToLower = ".mp3" Or Str_DirWithout.ToLower = ".opus" Or Str_DirWithout.ToLower = ".flac" Or
            Str_DirWithout.ToLower = ".m4a" Or Str_DirWithout.ToLower = ".wav" Or Str_DirWithout.ToLower = ".ogg" Or
            Str_DirWithout.ToLower = ".wma" Then
-                ' Under On Error Resume Next a throwing Create leaves judo as Nothing, which sends
+                ' Under On Error Resume Next a throwing Create leaves tagFile as Nothing, which sends
                 ' the name to the file-name fallback below.
-                Dim judo As TagLib.File = TagLib.File.Create(TextBox5.Text)
-                If judo IsNot Nothing Then
+                Dim tagFile As TagLib.File = TagLib.File.Create(TextBox5.Text)
+                If tagFile IsNot Nothing Then
                     ' With no performer and no title the result is exactly " - ", the value tested
                     ' below to fall back to the file name.
-                    nameCor1 = String.Concat(judo.Tag.Performers.FirstOrDefault(), " - ", judo.Tag.Title)
+                    nameCor1 = String.Concat(tagFile.Tag.Performers.FirstOrDefault(), " - ", tagFile.Tag.Title)
                     Dim va As String = ""
                     If nameCor1 <> " - " Then
                         ' Encoding to ASCII turns every non-ASCII character into "?", so va
@@ -70,7 +70,7 @@ Partial Public Class Form1
                             ' byte per character, so each original character becomes two; the loop
                             ' below keeps only the first of each pair.
                             nameCor1 = System.Text.Encoding.GetEncoding(1253).GetString(System.Text.Encoding.Unicode.GetBytes(
-                                String.Concat(judo.Tag.Performers.FirstOrDefault(), " - ", judo.Tag.Title)))
+                                String.Concat(tagFile.Tag.Performers.FirstOrDefault(), " - ", tagFile.Tag.Title)))
                             ' With i -= 1 and Step 2 the index advances by one per pass while the
                             ' string shrinks by one, so the characters at the original odd
                             ' positions are removed. The bound is fixed once: "a\0b\0" has bound
@@ -82,7 +82,7 @@ Partial Public Class Form1
                         End If
                     End If
                     If nameCor1 = " - " Then nameCor1 = Mid(TextBox5.Text, tr + 1, TextBox5.Text.Length - tr - System.IO.Path.GetExtension(TextBox5.Text).Length)
-                    judo.Dispose()
+                    tagFile.Dispose()
                 Else
                     nameCor1 = Mid(TextBox5.Text, tr + 1, TextBox5.Text.Length - tr - System.IO.Path.GetExtension(TextBox5.Text).Length)
                 End If
