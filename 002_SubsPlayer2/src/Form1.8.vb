@@ -137,28 +137,28 @@ Partial Public Class Form1
                         End If
 
                         ' The playing entry is marked by a blue ForeColor, and the first blue item
-                        ' wins. thj stays -1 when none is blue, and the check below then stops
+                        ' wins. currentIndex stays -1 when none is blue, and the check below then stops
                         ' playback.
-                        Dim thj As Integer = -1
+                        Dim currentIndex As Integer = -1
                         For ifng = 0 To FormList.ListView1.Items.Count - 1
                             If FormList.ListView1.Items(ifng).ForeColor = Color.Blue Then
-                                thj = ifng
+                                currentIndex = ifng
                                 Exit For
                             End If
                         Next
                         ' There is no next entry after the last item, so this falls through to the
                         ' full stop below.
-                        If thj < FormList.ListView1.Items.Count - 1 And thj <> -1 Then
-                            TextBox4.Text = FormList.ListView1.Items(thj + 1).SubItems(2).Text
+                        If currentIndex < FormList.ListView1.Items.Count - 1 And currentIndex <> -1 Then
+                            TextBox4.Text = FormList.ListView1.Items(currentIndex + 1).SubItems(2).Text
                             FormList.ListView1.Focus()
                             ' Exactly one item is left blue, because the next tick's search takes
                             ' the first blue item as current.
                             For cin = 0 To FormList.ListView1.Items.Count - 1
                                 FormList.ListView1.Items(cin).ForeColor = Color.Black
                             Next
-                            FormList.ListView1.Items(thj + 1).Selected = True
-                            FormList.ListView1.Items(thj + 1).EnsureVisible()
-                            FormList.ListView1.Items(thj + 1).ForeColor = Color.Blue
+                            FormList.ListView1.Items(currentIndex + 1).Selected = True
+                            FormList.ListView1.Items(currentIndex + 1).EnsureVisible()
+                            FormList.ListView1.Items(currentIndex + 1).ForeColor = Color.Blue
                             ' The double-click handler opens the selected item, so the selection
                             ' and TextBox4 must be set before this call.
                             FormList.ListView1_DoubleClick(sender, e)
@@ -236,23 +236,23 @@ Partial Public Class Form1
                     Button5_Click(sender, e)
                     Exit Sub
                 ElseIf Application.OpenForms().OfType(Of FormList).Any And FormList.ListView1.Items.Count > 1 And My.Settings.CList = True Then
-                    ' Unlike the VLC branch, thj starts at 0, so with no blue item the next entry
+                    ' Unlike the VLC branch, currentIndex starts at 0, so with no blue item the next entry
                     ' is item 1.
-                    Dim thj As Integer = 0
+                    Dim currentIndex As Integer = 0
                     For ifng = 0 To FormList.ListView1.Items.Count - 1
                         If FormList.ListView1.Items(ifng).ForeColor = Color.Blue Then
-                            thj = ifng
+                            currentIndex = ifng
                             Exit For
                         End If
                     Next
-                    If thj < FormList.ListView1.Items.Count - 1 Then
+                    If currentIndex < FormList.ListView1.Items.Count - 1 Then
                         FormList.ListView1.Focus()
                         For cin = 0 To FormList.ListView1.Items.Count - 1
                             FormList.ListView1.Items(cin).ForeColor = Color.Black
                         Next
-                        FormList.ListView1.Items(thj + 1).Selected = True
-                        FormList.ListView1.Items(thj + 1).EnsureVisible()
-                        FormList.ListView1.Items(thj + 1).ForeColor = Color.Blue
+                        FormList.ListView1.Items(currentIndex + 1).Selected = True
+                        FormList.ListView1.Items(currentIndex + 1).EnsureVisible()
+                        FormList.ListView1.Items(currentIndex + 1).ForeColor = Color.Blue
                         ' An existing file goes back through Button5_Click. A path containing
                         ' "http" is opened in VLC. Anything else only shows PlayTxt2.
                         If My.Computer.FileSystem.FileExists(FormList.ListView1.SelectedItems(0).SubItems(2).Text) Then
@@ -310,20 +310,20 @@ Partial Public Class Form1
             Label3.Text = ""
             Label7.Text = ""
             If Application.OpenForms().OfType(Of FormList).Any And FormList.ListView1.Items.Count > 1 And My.Settings.CList = True Then
-                Dim thj As Integer = 0
+                Dim currentIndex As Integer = 0
                 For ifng = 0 To FormList.ListView1.Items.Count - 1
                     If FormList.ListView1.Items(ifng).ForeColor = Color.Blue Then
-                        thj = ifng
+                        currentIndex = ifng
                         Exit For
                     End If
                 Next
-                If thj < FormList.ListView1.Items.Count - 1 Then
+                If currentIndex < FormList.ListView1.Items.Count - 1 Then
                     For cin = 0 To FormList.ListView1.Items.Count - 1
                         FormList.ListView1.Items(cin).ForeColor = Color.Black
                     Next
-                    FormList.ListView1.Items(thj + 1).Selected = True
-                    FormList.ListView1.Items(thj + 1).EnsureVisible()
-                    FormList.ListView1.Items(thj + 1).ForeColor = Color.Blue
+                    FormList.ListView1.Items(currentIndex + 1).Selected = True
+                    FormList.ListView1.Items(currentIndex + 1).EnsureVisible()
+                    FormList.ListView1.Items(currentIndex + 1).ForeColor = Color.Blue
                     If My.Computer.FileSystem.FileExists(FormList.ListView1.SelectedItems(0).SubItems(2).Text) Then
                         TextBox4.Text = FormList.ListView1.SelectedItems(0).SubItems(2).Text
                         Button5_Click(sender, e)
