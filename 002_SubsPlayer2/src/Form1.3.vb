@@ -1203,9 +1203,9 @@ Partial Public Class Form1
                         ' 1280x720.
                         For Each mediaTrack As MediaTrack In _mediaTracks
                             If mediaTrack.Type = Signatures.MediaTrackTypes.Video Then
-                                Dim track__ As VideoTrack = DirectCast(mediaTrack.TrackInfo, VideoTrack)
-                                WiVid = track__.Width
-                                HeiVid = track__.Height
+                                Dim videoTrack As VideoTrack = DirectCast(mediaTrack.TrackInfo, VideoTrack)
+                                WiVid = videoTrack.Width
+                                HeiVid = videoTrack.Height
                             End If
                         Next
                     Catch
