@@ -459,7 +459,7 @@ Partial Public Class Form1
         Dim substring2 As Integer = InStrRev(endfn, "/")
         Me.Text = "Subs Player - " + mediaName + " "
         LabelTitle.Text = Me.Text
-        Dim COUNC6 As Integer = 0
+        Dim channelCount As Integer = 0
         Dim SAMPLERATE6 As Integer = 0
         Dim kindofAudio6 As String = ""
         ' If there are several audio tracks, the last one sets the channel
@@ -467,13 +467,13 @@ Partial Public Class Form1
         For Each app2 As MediaTrack In VlcControl1.GetCurrentMedia.Tracks
             If app2.Type = MediaTrackTypes.Audio Then
                 Dim audio1 As AudioTrack = DirectCast(app2.TrackInfo, AudioTrack)
-                COUNC6 = audio1.Channels
+                channelCount = audio1.Channels
                 SAMPLERATE6 = audio1.Rate
             End If
         Next
         ' Any channel count other than 2, including 1, is labelled "Joint
         ' Stereo".
-        If COUNC6 = 2 Then kindofAudio6 = "Stereo" Else kindofAudio6 = "Joint Stereo"
+        If channelCount = 2 Then kindofAudio6 = "Stereo" Else kindofAudio6 = "Joint Stereo"
         Label5.Text = mediaName & vbNewLine & SAMPLERATE6 & " Hz" & "  " & kindofAudio6
         Label5.Visible = True
     End Sub
