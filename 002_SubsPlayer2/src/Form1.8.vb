@@ -424,8 +424,7 @@ Partial Public Class Form1
         ' The path is made URL-safe for VLC. Backslashes become slashes and
         ' "?" is removed rather than encoded. For example, "a b\c(1)" becomes
         ' "a%20b/c%281%29".
-        Dim wings As String = link.Replace(" ", "%20").Replace("`", "%60").Replace("\", "/").Replace("|", "%7C").Replace("?", "").Replace("’", "%27").Replace("[", "%5B").Replace("]", "%5D").Replace("(", "%28").Replace(")", "%29")
-        VlcControl1.SetMedia(wings)
+        VlcControl1.SetMedia(link.Replace(" ", "%20").Replace("`", "%60").Replace("\", "/").Replace("|", "%7C").Replace("?", "").Replace("’", "%27").Replace("[", "%5B").Replace("]", "%5D").Replace("(", "%28").Replace(")", "%29"))
         VlcControl1.Play()
         VlcControl1.Audio.Volume = Convert.ToInt32(TrackBar2.Value)
         VlcControl1.Video.IsMouseInputEnabled = True
