@@ -53,8 +53,7 @@ Partial Public Class Form1
             ' path is what lets this branch run.
             If result = System.Windows.Forms.DialogResult.OK Or Me.TextBox4.Text <> "" Then
                 If Me.TextBox4.Text = "" Then
-                    Dim fname As String = OpenFileDialog1.FileName
-                    TextBox4.Text = fname
+                    TextBox4.Text = OpenFileDialog1.FileName
                 End If
 
                 Label7.Text = ""
