@@ -151,8 +151,7 @@ Partial Public Class Form4
                 End If
                 My.Settings.Save()
             End If
-            Dim fileName1 As String = OpenFileDialog1.FileName
-            Form1.TextBox4.Text = fileName1
+            Form1.TextBox4.Text = OpenFileDialog1.FileName
             Change_Song = True
             Form1.Button5_Click(sender, e)
             ' The menus are built after Form1.Button5_Click, so they list the tracks VlcControl1
