@@ -122,15 +122,15 @@ Partial Public Class Form1
             For Each toolStripItem As ToolStripMenuItem In Subs1ToolStripMenuItem.DropDownItems
                 toolStripItem.Checked = False
             Next
-            If CType(sender, ToolStripMenuItem).Text = index.ToString & ". " & VlcControl1.SubTitles.All.ElementAt(index).Name.ToString Then
+            If menuItem.Text = index.ToString & ". " & VlcControl1.SubTitles.All.ElementAt(index).Name.ToString Then
                 VlcControl1.SubTitles.Current = VlcControl1.SubTitles.All.ElementAt(index)
-                CType(sender, ToolStripMenuItem).Checked = True
-            ElseIf CType(sender, ToolStripMenuItem).Text = MgItem16 Then
+                menuItem.Checked = True
+            ElseIf menuItem.Text = MgItem16 Then
                 VlcControl1.SubTitles.Current = VlcControl1.SubTitles.All.ElementAt(0)
-                CType(sender, ToolStripMenuItem).Checked = True
-            ElseIf CType(sender, ToolStripMenuItem).Text = index.ToString & ". Default" Then
+                menuItem.Checked = True
+            ElseIf menuItem.Text = index.ToString & ". Default" Then
                 VlcControl1.SubTitles.Current = VlcControl1.SubTitles.All.ElementAt(index)
-                CType(sender, ToolStripMenuItem).Checked = True
+                menuItem.Checked = True
             End If
         End If
     End Sub
@@ -149,9 +149,9 @@ Partial Public Class Form1
             For Each toolStripItem1 As ToolStripMenuItem In Lang1ToolStripMenuItem.DropDownItems
                 toolStripItem1.Checked = False
             Next
-            If CType(sender, ToolStripMenuItem).Text = index.ToString & ". " & VlcControl1.Audio.Tracks.All.ElementAt(index).Name.ToString Then
+            If menuItem1.Text = index.ToString & ". " & VlcControl1.Audio.Tracks.All.ElementAt(index).Name.ToString Then
                 VlcControl1.Audio.Tracks.Current = VlcControl1.Audio.Tracks.All.ElementAt(index)
-                CType(sender, ToolStripMenuItem).Checked = True
+                menuItem1.Checked = True
             End If
         End If
     End Sub
