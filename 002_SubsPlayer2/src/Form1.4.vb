@@ -207,8 +207,7 @@ Partial Public Class Form1
                             My.Settings.PlPosExpl += Media & "^" & VlcControl1.Time.ToString & ChrW(160)
                         Else
                             Dim firstChar1 As Integer = InStr(My.Settings.PlPosExpl, ChrW(160))
-                            Dim pos1 As String = Mid(My.Settings.PlPosExpl, firstChar1 + 1)
-                            My.Settings.PlPosExpl = pos1
+                            My.Settings.PlPosExpl = Mid(My.Settings.PlPosExpl, firstChar1 + 1)
                             My.Settings.PlPosExpl += Media & "^" & VlcControl1.Time.ToString & ChrW(160)
                         End If
                     Else
@@ -238,8 +237,7 @@ Partial Public Class Form1
                         My.Settings.PlayPos += "" & TextBox5.Text & "^" & VlcControl1.Time.ToString & ChrW(160)
                     Else
                         Dim firstChar1 As Integer = InStr(My.Settings.PlayPos, ChrW(160))
-                        Dim pos1 As String = Mid(My.Settings.PlayPos, firstChar1 + 1)
-                        My.Settings.PlayPos = pos1
+                        My.Settings.PlayPos = Mid(My.Settings.PlayPos, firstChar1 + 1)
                         My.Settings.PlayPos += "" & TextBox5.Text & "^" & VlcControl1.Time.ToString & ChrW(160)
                     End If
                 Else
