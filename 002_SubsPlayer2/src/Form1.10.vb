@@ -108,11 +108,9 @@ Partial Public Class Form1
                 End If
             End If
 
-            Dim Spix As String
             ' The libvlc folder must match the process bitness: a 4-byte IntPtr means a 32-bit
             ' process and picks win-x86.
-            Dim directoryInfo2 = New DirectoryInfo(Path.Combine(Application.StartupPath, If(IntPtr.Size = 4, "win-x86", "win-x64"))).ToString()
-            Spix = directoryInfo2
+            Dim Spix As String = New DirectoryInfo(Path.Combine(Application.StartupPath, If(IntPtr.Size = 4, "win-x86", "win-x64"))).ToString()
 
             e.VlcLibDirectory = New DirectoryInfo(Spix)
 
