@@ -650,8 +650,8 @@ Partial Public Class Form1
                     Dim hex As String = Mid(device.Id, index)
                     My.Settings.Hxos = hex
                     My.Settings.Save()
-                    My.Computer.FileSystem.CreateDirectory(Environment.GetFolderPath(CType(Dir_Path, System.Environment.SpecialFolder)) & "\SubsPlayer")
-                    IO.File.WriteAllText(Environment.GetFolderPath(CType(Dir_Path, System.Environment.SpecialFolder)) & "\SubsPlayer\output.tri", hex, Encoding.UTF8)
+                    My.Computer.FileSystem.CreateDirectory(Environment.GetFolderPath(Dir_Path) & "\SubsPlayer")
+                    IO.File.WriteAllText(Environment.GetFolderPath(Dir_Path) & "\SubsPlayer\output.tri", hex, Encoding.UTF8)
 
                     CType(sender, System.Windows.Forms.ToolStripMenuItem).Checked = True
                     My.Settings.AudioSetOut = device.FriendlyName
