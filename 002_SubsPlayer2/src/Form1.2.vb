@@ -124,7 +124,7 @@ Partial Public Class Form1
             ' control. Sending WM_NCLBUTTONDOWN with HTCAPTION then starts the native window-move
             ' loop.
             ReleaseCapture()
-            SendMessage(Me.Handle, WM_NCLBUTTONDOWN, 2, 0)
+            SendMessage(Me.Handle, WM_NCLBUTTONDOWN, HTCAPTION, 0)
         End If
     End Sub
 
