@@ -66,7 +66,7 @@ Partial Public Class Form1
             Else
                 ' Returning HTCAPTION (2) lets the form be dragged from any point not covered by a
                 ' child control. Children answer their own hit tests.
-                m.Result = CType(2, IntPtr)
+                m.Result = CType(HTCAPTION, IntPtr)
             End If
         Else
             MyBase.WndProc(m)
