@@ -151,6 +151,6 @@ namespace Vlc.DotNet.Forms
 
 namespace Vlc.DotNet.Forms.Interops
 {
-    /// <summary>Form1.2.vb imports this namespace and uses nothing from it.</summary>
+    /// <summary>Form1.TitleBar.vb imports this namespace and uses nothing from it.</summary>
     public static class NothingUsed { }
 }
