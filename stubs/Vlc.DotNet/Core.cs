@@ -148,7 +148,7 @@ namespace Vlc.DotNet.Core
 
 namespace Vlc.DotNet.Core.Medias
 {
-    /// <summary>MusicPlayer.15.vb imports this namespace and uses nothing from it.</summary>
+    /// <summary>MusicPlayer.DeckDrop.vb imports this namespace and uses nothing from it.</summary>
     public static class NothingUsed { }
 }
 
