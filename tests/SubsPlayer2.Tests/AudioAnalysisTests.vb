@@ -5,7 +5,7 @@ Imports SoundTouchWrapper
 Imports Subs_Player_2
 
 ''' <summary>
-''' Issue 2 point 7: the analysis classes, the SoundTouch wrapper and the equalizer on audio the
+''' The analysis classes, the SoundTouch wrapper and the equalizer on audio the
 ''' tests generate themselves.
 ''' </summary>
 Public Class AudioAnalysisTests

@@ -2,7 +2,7 @@ Imports Subs_Player_2
 Imports Sets = Subs_Player_2.My.MySettings
 
 ''' <summary>
-''' Issue 8, Form1's jobs 1-3 (open and play; transport and resume; sound), through Form1's own
+''' Form1's open and play, transport and resume, and sound, through Form1's own
 ''' handlers on media the tests make with ffmpeg, then the rules they rest on.
 ''' </summary>
 Public Class Form1PlayTests

@@ -2,8 +2,8 @@ Imports System.Reflection
 Imports Subs_Player_2
 
 ''' <summary>
-''' Issue 8, Form1's jobs 4-7 (subtitles; video; companion windows, language, help, exit; LAN, USB,
-''' update and Pro) through Form1's own handlers on media the tests make, then the rules they rest on.
+''' Form1's subtitles, video, companion windows, language, help and exit, and LAN, USB, update and
+''' Pro, through Form1's own handlers on media the tests make, then the rules they rest on.
 ''' </summary>
 Public Class Form1ViewTests
     Implements IDisposable

@@ -2,7 +2,7 @@ Imports System.Reflection
 Imports Subs_Player_2
 
 ''' <summary>
-''' Issue 10, Form4: the second-screen remote, opened from Form1's second-screen menu, each job
+''' Form4: the second-screen remote, opened from Form1's second-screen menu, each feature
 ''' through Form4's own controls and handlers, playing through Form1's player.
 ''' </summary>
 Public Class Form4Tests

@@ -3,7 +3,7 @@ Imports CSCore.SoundOut
 Imports Subs_Player_2
 
 ''' <summary>
-''' Issue 9, jobs 1-5: the mixer's decks run through MusicPlayer's own handlers, on click tracks
+''' The mixer's decks run through MusicPlayer's own handlers, on click tracks
 ''' the tests write (the BPM detector needs more than one 18 s window).
 ''' </summary>
 Public Class MusicPlayerDeckTests
@@ -114,7 +114,7 @@ Public Class MusicPlayerDeckTests
         Assert.NotNull(Field(mp, "_extwaveformBitmapA"))
     End Sub
 
-    ''' <summary>Issue 23: while a long track loads on deck A, the mixer's timers keep ticking (the waveform is drawn off the UI thread).</summary>
+    ''' <summary>While a long track loads on deck A, the mixer's timers keep ticking (the waveform is drawn off the UI thread).</summary>
     <Fact>
     Public Sub TheMixerStaysResponsiveWhileADeckLoads()
         Dim mp = Mixer()
@@ -284,7 +284,7 @@ Public Class MusicPlayerDeckTests
         mp.Bpmdia2Tool.PerformClick()
     End Sub
 
-    ''' <summary>Issue 23: a BPM run ends (button text and flag reset) even when its last row fails, and the rows before it get their BPM.</summary>
+    ''' <summary>A BPM run ends (button text and flag reset) even when its last row fails, and the rows before it get their BPM.</summary>
     <Fact>
     Public Sub BpmRunEndsWhenItsLastRowFails()
         Dim mp = Mixer()
@@ -326,7 +326,7 @@ Public Class MusicPlayerDeckTests
         Raise(mp, "PitchA_DoubleClick", mp.PitchA, EventArgs.Empty)
     End Sub
 
-    ''' <summary>Issue 17: Shift+V/F and Ctrl+V/F step the key of deck A and deck B down to -12 and up to +12 (the key sliders' bounds) and stop there.</summary>
+    ''' <summary>Shift+V/F and Ctrl+V/F step the key of deck A and deck B down to -12 and up to +12 (the key sliders' bounds) and stop there.</summary>
     <Fact>
     Public Sub KeyShortcutsStopAtTheKeySlidersBounds()
         Dim mp = Mixer()
@@ -343,7 +343,7 @@ Public Class MusicPlayerDeckTests
         Raise(mp, "BPitch_DoubleClick", mp.BPitch, EventArgs.Empty)
     End Sub
 
-    ''' <summary>Issue 17: auto-sync at deck A's start, from 120 to deck B's 100 BPM, sets the tempo to 100/120, so deck A beats at the 100 its label shows.</summary>
+    ''' <summary>Auto-sync at deck A's start, from 120 to deck B's 100 BPM, sets the tempo to 100/120, so deck A beats at the 100 its label shows.</summary>
     <Fact>
     Public Sub AutoSyncAtStartMakesTheTempoTheRatioOfTheBpms()
         Dim mp = Mixer()
@@ -358,7 +358,7 @@ Public Class MusicPlayerDeckTests
         Assert.InRange(120 * tempo, 99, 101)
     End Sub
 
-    ''' <summary>Issue 17: with BeatSync on and deck A playing, Play B starts deck B (its time runs), and so does AutoMix &gt;&gt;&gt; B, which then ends deck A.</summary>
+    ''' <summary>With BeatSync on and deck A playing, Play B starts deck B (its time runs), and so does AutoMix &gt;&gt;&gt; B, which then ends deck A.</summary>
     <Fact>
     Public Sub BeatSyncStartsDeckBWhileDeckAPlays()
         Dim mp = Mixer()
@@ -377,7 +377,7 @@ Public Class MusicPlayerDeckTests
         Eject(mp)
     End Sub
 
-    ''' <summary>Issue 23: BeatSync turned off while both decks play gives each deck its base tempo back.</summary>
+    ''' <summary>BeatSync turned off while both decks play gives each deck its base tempo back.</summary>
     <Fact>
     Public Sub BeatSyncOffRestoresTheBaseTempos()
         Dim mp = Mixer()
@@ -396,7 +396,7 @@ Public Class MusicPlayerDeckTests
         Eject(mp)
     End Sub
 
-    ''' <summary>Issue 20: AutoMix onto a paused deck resumes it as its Play/Pause does, and the fade ends the other deck in its time; both ways.</summary>
+    ''' <summary>AutoMix onto a paused deck resumes it as its Play/Pause does, and the fade ends the other deck in its time; both ways.</summary>
     <Fact>
     Public Sub AutoMixResumesAPausedDeck()
         Dim mp = Mixer()

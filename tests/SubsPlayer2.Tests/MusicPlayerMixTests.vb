@@ -4,7 +4,7 @@ Imports CSCore.SoundOut
 Imports Subs_Player_2
 
 ''' <summary>
-''' Issue 9, jobs 6-10 of the mixer (MusicPlayer, opened from Form1's SimplyMixer menu): loops, cue,
+''' The mixer (MusicPlayer, opened from Form1's SimplyMixer menu): loops, cue,
 ''' markers, auto-mix, playlist, devices and meters, waveform seeking and the file browser, through
 ''' MusicPlayer's own handlers on click tracks the tests write.
 ''' </summary>
@@ -226,7 +226,7 @@ Public Class MusicPlayerMixTests
         Assert.Equal({files(3), files(1), files(2)}, mp.ListView2.Items.Cast(Of ListViewItem).Select(Function(r) r.Tag.ToString()))
     End Sub
 
-    ''' <summary>Three songs, the fewest a saved playlist takes (issue 17), saved and loaded back alike.</summary>
+    ''' <summary>Three songs, the fewest a saved playlist takes, saved and loaded back alike.</summary>
     <Fact>
     Public Sub PlaylistSaveAndLoadRoundTrip()
         Dim mp = Mixer()
@@ -249,7 +249,7 @@ Public Class MusicPlayerMixTests
         mp.ListView2.Items.Clear()
     End Sub
 
-    ''' <summary>Issue 20: a song without tags, and one whose tags can't be read, are named by the file name without its folder, dropped in or added from the file browser.</summary>
+    ''' <summary>A song without tags, and one whose tags can't be read, are named by the file name without its folder, dropped in or added from the file browser.</summary>
     <Fact>
     Public Sub UntaggedSongsAreNamedByTheirFileName()
         Dim mp = Mixer()
@@ -403,7 +403,7 @@ Public Class MusicPlayerMixTests
         Until(Function() mp.ListView1.Enabled, 20000)
     End Sub
 
-    ''' <summary>Issue 16: a folder of 300 files, opened after one of 5 entries, lists and paints with nothing thrown.</summary>
+    ''' <summary>A folder of 300 files, opened after one of 5 entries, lists and paints with nothing thrown.</summary>
     <Fact>
     Public Sub FileBrowserListsABigFolderAfterASmallOne()
         Dim mp = Mixer()
@@ -428,7 +428,7 @@ Public Class MusicPlayerMixTests
         Assert.Equal(300, mp.ListView1.Items.Count)
     End Sub
 
-    ''' <summary>Issue 16: Back lists the parent of the folder shown, with that folder selected.</summary>
+    ''' <summary>Back lists the parent of the folder shown, with that folder selected.</summary>
     <Fact>
     Public Sub BackListsTheParentFolder()
         Dim mp = Mixer()
@@ -442,7 +442,7 @@ Public Class MusicPlayerMixTests
         Assert.Equal("child", mp.ListView1.SelectedItems(0).Text)
     End Sub
 
-    ''' <summary>Issue 20: with the tree focused (a folder clicked in it), Back lists the folder it goes to and nothing else.</summary>
+    ''' <summary>With the tree focused (a folder clicked in it), Back lists the folder it goes to and nothing else.</summary>
     <Fact>
     Public Sub BackFromTheTreeListsOnlyThatFolder()
         Dim parent = Folder("treeparent", 2), child = Folder(Path.Combine("treeparent", "child"), 1)
