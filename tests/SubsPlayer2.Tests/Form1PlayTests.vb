@@ -67,7 +67,7 @@ Public Class Form1PlayTests
     End Sub
 
     <Fact>
-    Public Sub Job1_OpensVideoWithEncodedSubtitleMusicAndIptvList()
+    Public Sub OpensVideoWithEncodedSubtitleMusicAndIptvList()
         Dim f = Fresh()
         ' A subtitle the program's own encoder (File menu) writes: its first line carries a marquee.
         Directory.CreateDirectory(Dir)
@@ -119,7 +119,7 @@ Public Class Form1PlayTests
     End Sub
 
     <Fact>
-    Public Sub Job2_PausesSeeksStopsAndResumes()
+    Public Sub PausesSeeksStopsAndResumes()
         Dim f = Fresh()
         Dim film = Video("transport.mp4")
         Sets.Default.PlayPos = ""
@@ -156,7 +156,7 @@ Public Class Form1PlayTests
     End Sub
 
     <Fact>
-    Public Sub Job3_VolumeMuteTracksAndOutputDevice()
+    Public Sub VolumeMuteTracksAndOutputDevice()
         Dim f = Fresh()
         ' The gain (18 tenths) reaches VLC with a point, also under the Greek culture.
         Assert.Contains("--gain=1.8", f.VlcControl1.VlcMediaplayerOptions)

@@ -86,7 +86,7 @@ Public Class Form1ViewTests
     End Sub
 
     <Fact>
-    Public Sub Job4_Subtitles()
+    Public Sub SubtitleTracksDelayAndEncoding()
         Dim f = Play(Video("clip"))
         ' The .srt beside the video is loaded and listed; the "off" item switches to track 0.
         Assert.True(PumpUntil(Function() f.VlcControl1.SubTitles.Count > 1), "subs " & f.VlcControl1.SubTitles.Count)
@@ -120,7 +120,7 @@ Public Class Form1ViewTests
     End Sub
 
     <Fact>
-    Public Sub Job5_Video()
+    Public Sub VideoAspectCropSnapshotSpeedAndScreens()
         Dim f = Play(Video("clip"))
         f.ToolStripMenuItem12.PerformClick()
         Assert.Equal("4:3", f.VlcControl1.Video.AspectRatio)
@@ -179,7 +179,7 @@ Public Class Form1ViewTests
     End Sub
 
     <Fact>
-    Public Sub Job6_WindowsLanguageHelpExit()
+    Public Sub PlaylistCompanionWindowsLanguageAndExit()
         Settings.CList = True
         Dim a = Video("short1", 2), b = Video("short2", 2)
         Dim f = MainForm()
@@ -222,7 +222,7 @@ Public Class Form1ViewTests
     End Sub
 
     <Fact>
-    Public Sub Job7_LanUsbUpdatePro()
+    Public Sub LanStreamUsbExportUpdateAndPro()
         Dim f = MainForm()
         Messages.Clear()
         f.StreamToolStripMenuItem.PerformClick()

@@ -104,7 +104,7 @@ Public Class MusicPlayerDeckTests
     End Sub
 
     <Fact>
-    Public Sub Job1_LoadDrawsWaveformDetectsBpmAndEnablesPlay()
+    Public Sub LoadDrawsWaveformDetectsBpmAndEnablesPlay()
         Dim mp = Mixer()
         LoadBoth(mp, Track(120), Track(100))
         Assert.InRange(CDbl(mp.LBpm1.Text), 118, 122)
@@ -148,7 +148,7 @@ Public Class MusicPlayerDeckTests
     End Sub
 
     <Fact>
-    Public Sub Job2_PlayPauseStopAndEndOfTrack()
+    Public Sub PlayPauseStopAndEndOfTrack()
         Dim mp = Mixer()
         LoadShort(mp, Track(120, 3), Track(120, 5))
         ' Deck A: button, NumPad1 to pause, button to resume; it runs to its end and closes itself.
@@ -180,7 +180,7 @@ Public Class MusicPlayerDeckTests
     End Function
 
     <Fact>
-    Public Sub Job3_VolumesCrossfaderEqualizerAndHeadphoneOutput()
+    Public Sub VolumesCrossfaderEqualizerAndHeadphoneOutput()
         Dim mp = Mixer()
         Dim settings = Global.Subs_Player_2.My.MySettings.Default
         settings.Djheadphones = "Speakers"
@@ -234,7 +234,7 @@ Public Class MusicPlayerDeckTests
     End Sub
 
     <Fact>
-    Public Sub Job4_TempoKeyShiftManualSyncAndBpmDoubling()
+    Public Sub TempoKeyShiftManualSyncAndBpmDoubling()
         Dim mp = Mixer()
         LoadShort(mp, Track(120, 24), Track(100, 24))
         mp.Button5.PerformClick()
@@ -264,7 +264,7 @@ Public Class MusicPlayerDeckTests
     End Sub
 
     <Fact>
-    Public Sub Job5_AnalyzeKeyAndBpmFromThePlaylistMenu()
+    Public Sub AnalyzeKeyAndBpmFromThePlaylistMenu()
         Dim mp = Mixer()
         Eject(mp)
         mp.ListView2.Items.Clear()

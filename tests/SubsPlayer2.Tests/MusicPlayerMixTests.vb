@@ -87,7 +87,7 @@ Public Class MusicPlayerMixTests
     End Function
 
     <Fact>
-    Public Sub Job6_LoopLengthsCueAndMarkersInThePlaylist()
+    Public Sub LoopLengthsCueAndMarkersInThePlaylist()
         Dim mp = Mixer()
         Dim file = Track("loop.wav", 120)
         Raise(mp.ListView2, "OnDragDrop", New DragEventArgs(New DataObject(DataFormats.FileDrop, {file}), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
@@ -146,7 +146,7 @@ Public Class MusicPlayerMixTests
     End Sub
 
     <Fact>
-    Public Sub Job7_AutoMixBothWaysAutoSyncBeatsAndProOnly()
+    Public Sub AutoMixBothWaysAutoSyncBeatsAndProOnly()
         Dim mp = Mixer()
         Messages.Clear()
         mp.Button20.PerformClick()
@@ -203,7 +203,7 @@ Public Class MusicPlayerMixTests
     End Sub
 
     <Fact>
-    Public Sub Job8_PlaylistDragInReorderRemoveSaveLoadAndRestart()
+    Public Sub PlaylistDragInReorderRemoveSaveLoadAndRestart()
         Dim mp = Mixer()
         mp.ListView2.Items.Clear()
         Dim files = {Track("p1.wav", 120), Track("p2.wav", 124), Track("p3.wav", 128), Track("p4.wav", 132)}
@@ -317,7 +317,7 @@ Public Class MusicPlayerMixTests
     End Function
 
     <Fact>
-    Public Sub Job9_DeviceMenusMicAndVuMeters()
+    Public Sub DeviceMenusMicAndVuMeters()
         Dim mp = Mixer()
         For Each menu In {mp.PlaybackOutput, mp.HeadphonesOutput, mp.MicrophoneInput}
             menu.ShowDropDown()
@@ -346,7 +346,7 @@ Public Class MusicPlayerMixTests
     End Sub
 
     <Fact>
-    Public Sub Job10_SeekScrubBrowserHelpAndWindowButtons()
+    Public Sub SeekScrubBrowserHelpAndWindowButtons()
         Dim mp = Mixer()
         Dim file = Track("seek.wav", 120)
         ' File browser: a path dragged out of ListView1 arrives at the deck as a String().
