@@ -1,4 +1,4 @@
-/* Stand-in for the Windows DLL functions Subs Player 2 P/Invokes on its job paths (user32: SendMessage,
+/* Stand-in for the Windows DLL functions Subs Player 2 P/Invokes on the paths it runs here (user32: SendMessage,
    ReleaseCapture, GetActiveWindow, EnumDisplaySettingsA; dwmapi: DwmSetWindowAttribute), for Mono on
    Linux: built by SubsPlayer2.vbproj with gcc as libwin32stub.so and mapped by the dllmap in
    SubsPlayer2.exe.config. There is no Windows window manager here, so nothing is done and each returns
