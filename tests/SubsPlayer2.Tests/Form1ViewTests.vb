@@ -218,6 +218,8 @@ Public Class Form1ViewTests
         f.ToolStripMenuItem3.PerformClick()
         Pump()
         Assert.True(f.IsDisposed)
+        ' The full-screen bar was made with the closed Form1's images: the next Form1 makes its own.
+        Forms.ControlBar.Dispose()
         Assert.Equal("Αρχείο", MainForm().MenuStrip1.Items(0).Text)
     End Sub
 

@@ -431,8 +431,11 @@ Public Class MusicPlayerMixTests
     ''' <summary>Back lists the parent of the folder shown, with that folder selected.</summary>
     <Fact>
     Public Sub BackListsTheParentFolder()
-        Dim mp = Mixer()
         Dim parent = Folder("parent", 2), child = Folder(Path.Combine("parent", "child"), 1)
+        ' The tree holds the folders that were there when the mixer opened.
+        Mixer().BtnClose.PerformClick()
+        Pump()
+        Dim mp = Mixer()
         mp.ListView1.Items.Add(New ListViewItem({"parent", "Folder"}) With {.Tag = parent & Path.DirectorySeparatorChar})
         OpenFolder(mp, parent)
         OpenFolder(mp, child)
