@@ -22,7 +22,7 @@ Public Class BPMDetectorAsync
 
         ' Resampling to 44100 and mixing to mono fix the rate, so every frame and lag figure below
         ' assumes 44100 samples per second.
-        _source = CodecFactory.Instance.GetCodec(New Uri(If(IO.File.Exists(filePath), IO.Path.GetFullPath(filePath), filePath))) _
+        _source = CodecFactory.Instance.GetCodec(MediaUri(filePath)) _
                   .ChangeSampleRate(44100) _
                   .ToSampleSource().ToMono()
 

@@ -24,8 +24,7 @@ Public Class KeyDetectorAsync
             Throw New FileNotFoundException("Audio file not found.", filePath)
         End If
 
-        ' New Uri needs an absolute path or a full URL, so an existing local file is made absolute first.
-        Dim uri As New Uri(If(File.Exists(filePath), Path.GetFullPath(filePath), filePath))
+        Dim uri As Uri = MediaUri(filePath)
 
         ' Decode audio langsung dari URL atau file lokal
         Dim original As IWaveSource = CodecFactory.Instance.GetCodec(uri).

@@ -277,10 +277,18 @@ Module Module1
         Return ""
     End Function
 
+    ''' <summary>
+    ''' The Uri of a media path or URL. New Uri needs an absolute path or a full URL, so an existing
+    ''' local file is made absolute first.
+    ''' </summary>
+    Public Function MediaUri(path As String) As Uri
+        Return New Uri(If(System.IO.File.Exists(path), System.IO.Path.GetFullPath(path), path))
+    End Function
+
     ''' <summary>Builds _equalizer for the file with the twelve bands of Eq0 to Eq11.</summary>
     Public Sub GetEqualiser(path As String)
         Dim source As CSCore.ISampleSource = CSCore.FluentExtensions.ToSampleSource(
-            CSCore.FluentExtensions.ChangeSampleRate(CSCore.Codecs.CodecFactory.Instance.GetCodec(New Uri(If(System.IO.File.Exists(path), System.IO.Path.GetFullPath(path), path))), 48030))
+            CSCore.FluentExtensions.ChangeSampleRate(CSCore.Codecs.CodecFactory.Instance.GetCodec(MediaUri(path)), 48030))
         Dim rates As Integer() = {48084, 48079, 48090, 48102, 48188, 48226, 48420, 48518, 48860, 50701, 55720, 60300}
         Dim freqs As Integer() = {33, 63, 126, 252, 634, 1510, 2660, 4660, 8112, 12281, 14200, 16000}
         Dim widths As Integer() = {19, 20, 24, 22, 22, 23, 24, 26, 24, 21, 22, 23}

@@ -146,11 +146,7 @@ Partial Public Class MusicPlayer
                         ' Only the first embedded picture is used, shrunk to a 120x120
                         ' thumbnail.
                         Dim bin = tagInfos.Tag.Pictures(0).Data.Data
-                        Dim oldImage As Drawing.Image = Label1.Image
-                        Using ms As New MemoryStream(bin), fullImage As Drawing.Image = Drawing.Image.FromStream(ms)
-                            Label1.Image = fullImage.GetThumbnailImage(120, 120, Nothing, IntPtr.Zero)
-                        End Using
-                        If oldImage IsNot Nothing Then oldImage.Dispose()
+                        ShowCoverArt(Label1, bin)
                     Else
                         Dim btmp1 As New Bitmap(My.Resources.smixer_win2, New Size(110, 70))
                         Me.Label1.Image = btmp1
@@ -203,11 +199,7 @@ Partial Public Class MusicPlayer
                     Dim tagInfos = TagLib.File.Create(tagFileName, ReadStyle.Average)
                     If tagInfos.Tag.Pictures.Length >= 1 Then
                         Dim bin = tagInfos.Tag.Pictures(0).Data.Data
-                        Dim oldImage As Drawing.Image = Label2.Image
-                        Using ms As New MemoryStream(bin), fullImage As Drawing.Image = Drawing.Image.FromStream(ms)
-                            Label2.Image = fullImage.GetThumbnailImage(120, 120, Nothing, IntPtr.Zero)
-                        End Using
-                        If oldImage IsNot Nothing Then oldImage.Dispose()
+                        ShowCoverArt(Label2, bin)
                     Else
                         Dim btmp1 As New Bitmap(My.Resources.smixer_win2, New Size(110, 70))
                         Me.Label2.Image = btmp1

@@ -152,7 +152,7 @@ Partial Public Class MusicPlayer
                     Else
                         _soundOutAH = New DirectSoundOut() With {.Device = New Guid(deviceId)}
                     End If
-                    Dim Mp3 As New Uri(If(System.IO.File.Exists(SongA), System.IO.Path.GetFullPath(SongA), SongA))
+                    Dim Mp3 As Uri = MediaUri(SongA)
                     Await Task.Run(
 Sub()
     ' The headphone chain has its own SoundTouch source, so its tempo has to be set separately to

@@ -112,7 +112,7 @@ Partial Public Class MusicPlayer
 
                 End If
 
-                Dim songUriB As New Uri(If(System.IO.File.Exists(SongB), System.IO.Path.GetFullPath(SongB), SongB))
+                Dim songUriB As Uri = MediaUri(SongB)
 
                 Await Task.Run(
                 Sub()

@@ -63,12 +63,7 @@ Partial Public Class MusicPlayer
                         ' bundled image scaled to 110x70 is shown.
                         If f.Tag.Pictures.Length >= 1 Then
                             Dim bin As Byte() = f.Tag.Pictures(0).Data.Data
-                            Using ms As New MemoryStream(bin), fullImage As Image = Image.FromStream(ms)
-                                Dim artwork_thumb As Image = fullImage.GetThumbnailImage(120, 120, Nothing, IntPtr.Zero)
-                                Dim oldImage As Image = Label1.Image
-                                Label1.Image = artwork_thumb
-                                If oldImage IsNot Nothing Then oldImage.Dispose()
-                            End Using
+                            ShowCoverArt(Label1, bin)
                         Else
                             Dim Coverartfix As New Bitmap(My.Resources.smixer_win2, New Size(110, 70))
                             Label1.Image = Coverartfix
@@ -138,12 +133,7 @@ Partial Public Class MusicPlayer
                                 Dim f As TagLib.File = TagLib.File.Create(item, TagLib.ReadStyle.Average)
                                 If f.Tag.Pictures.Length >= 1 Then
                                     Dim bin As Byte() = f.Tag.Pictures(0).Data.Data
-                                    Using ms As New MemoryStream(bin), fullImage As Image = Image.FromStream(ms)
-                                        Dim artwork_thumb As Image = fullImage.GetThumbnailImage(120, 120, Nothing, IntPtr.Zero)
-                                        Dim oldImage As Image = Label1.Image
-                                        Label1.Image = artwork_thumb
-                                        If oldImage IsNot Nothing Then oldImage.Dispose()
-                                    End Using
+                                    ShowCoverArt(Label1, bin)
                                 Else
                                     Dim Coverartfix As New Bitmap(My.Resources.smixer_win2, New Size(110, 70))
                                     Label1.Image = Coverartfix
@@ -263,12 +253,7 @@ Partial Public Class MusicPlayer
                         Dim f As TagLib.File = TagLib.File.Create(DropString, TagLib.ReadStyle.Average)
                         If f.Tag.Pictures.Length >= 1 Then
                             Dim bin As Byte() = f.Tag.Pictures(0).Data.Data
-                            Using ms As New MemoryStream(bin), fullImage As Image = Image.FromStream(ms)
-                                Dim artwork_thumb As Image = fullImage.GetThumbnailImage(120, 120, Nothing, IntPtr.Zero)
-                                Dim oldImage As Image = Label2.Image
-                                Label2.Image = artwork_thumb
-                                If oldImage IsNot Nothing Then oldImage.Dispose()
-                            End Using
+                            ShowCoverArt(Label2, bin)
                         Else
                             Dim Coverartfix As New Bitmap(My.Resources.smixer_win2, New Size(110, 70))
                             Label2.Image = Coverartfix
@@ -323,12 +308,7 @@ Partial Public Class MusicPlayer
                                 Dim f As TagLib.File = TagLib.File.Create(item, TagLib.ReadStyle.Average)
                                 If f.Tag.Pictures.Length >= 1 Then
                                     Dim bin As Byte() = f.Tag.Pictures(0).Data.Data
-                                    Using ms As New MemoryStream(bin), fullImage As Image = Image.FromStream(ms)
-                                        Dim artwork_thumb As Image = fullImage.GetThumbnailImage(120, 120, Nothing, IntPtr.Zero)
-                                        Dim oldImage As Image = Label2.Image
-                                        Label2.Image = artwork_thumb
-                                        If oldImage IsNot Nothing Then oldImage.Dispose()
-                                    End Using
+                                    ShowCoverArt(Label2, bin)
                                 Else
                                     Dim Coverartfix As New Bitmap(My.Resources.smixer_win2, New Size(110, 70))
                                     Label2.Image = Coverartfix

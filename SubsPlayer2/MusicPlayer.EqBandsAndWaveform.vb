@@ -602,8 +602,7 @@ Partial Public Class MusicPlayer
 
     Private Sub DrawWaveform(mp3Path As String, extpicture As Integer)
 
-        ' New Uri needs an absolute path or a full URL, so an existing local file is made absolute first.
-        Dim fileUri = New Uri(If(System.IO.File.Exists(mp3Path), System.IO.Path.GetFullPath(mp3Path), mp3Path))
+        Dim fileUri = MediaUri(mp3Path)
         Dim keyword As String = mp3Path
         Dim deckA As Boolean = keyword = SongA
 

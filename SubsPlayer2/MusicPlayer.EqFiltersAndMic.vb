@@ -90,8 +90,7 @@ Partial Public Class MusicPlayer
     Private Function GetEqualiserA(StrSour As String) As Object
         Dim channels As Integer = 2
 
-        ' New Uri needs an absolute path or a full URL, so an existing local file is made absolute first.
-        Dim uri1 As Uri = New Uri(If(System.IO.File.Exists(StrSour), System.IO.Path.GetFullPath(StrSour), StrSour))
+        Dim uri1 As Uri = MediaUri(StrSour)
         Dim source As ISampleSource = CodecFactory.Instance.GetCodec(uri1).ChangeSampleRate(48030).ToSampleSource()
 
         Dim filters As EqualizerChannelFilter() = New EqualizerChannelFilter() {
@@ -129,7 +128,7 @@ Partial Public Class MusicPlayer
     Private Function GetEqualiserB(StrSour As String) As Object
         Dim channels As Integer = 2
 
-        Dim uri1 As Uri = New Uri(If(System.IO.File.Exists(StrSour), System.IO.Path.GetFullPath(StrSour), StrSour))
+        Dim uri1 As Uri = MediaUri(StrSour)
         ' This mirrors deck A, with its own equalizer and slider fields.
         Dim source As ISampleSource = CodecFactory.Instance.GetCodec(uri1).ChangeSampleRate(48030).ToSampleSource()
 

@@ -42,11 +42,7 @@ Partial Public Class MusicPlayer
                             If tfile2.Tag.Pictures.Length >= 1 Then
                                 Dim bin2 As Byte() = tfile2.Tag.Pictures(0).Data.Data
                                 ' Cover art is scaled to 120x120 whatever its aspect ratio.
-                                Dim oldImage As System.Drawing.Image = Label1.Image
-                                Using ms As New MemoryStream(bin2), fullImage As System.Drawing.Image = System.Drawing.Image.FromStream(ms)
-                                    Label1.Image = fullImage.GetThumbnailImage(120, 120, Nothing, New IntPtr())
-                                End Using
-                                If oldImage IsNot Nothing Then oldImage.Dispose()
+                                ShowCoverArt(Label1, bin2)
                             Else
                                 Dim bm As New Bitmap(My.Resources.smixer_win2, New Size(110, 70))
                                 Label1.Image = bm
@@ -146,11 +142,7 @@ Partial Public Class MusicPlayer
                                 Dim tfile2 As TagLib.File = TagLib.File.Create(songPath)
                                 If tfile2.Tag.Pictures.Length >= 1 Then
                                     Dim bin2 As Byte() = tfile2.Tag.Pictures(0).Data.Data
-                                    Dim oldImage As System.Drawing.Image = Label2.Image
-                                    Using ms As New MemoryStream(bin2), fullImage As System.Drawing.Image = System.Drawing.Image.FromStream(ms)
-                                        Label2.Image = fullImage.GetThumbnailImage(120, 120, Nothing, New IntPtr())
-                                    End Using
-                                    If oldImage IsNot Nothing Then oldImage.Dispose()
+                                    ShowCoverArt(Label2, bin2)
                                 Else
                                     Dim bm As New Bitmap(My.Resources.smixer_win2, New Size(110, 70))
                                     Label2.Image = bm
@@ -247,11 +239,7 @@ Partial Public Class MusicPlayer
                         Dim tfile2 As TagLib.File = TagLib.File.Create(songPath)
                         If tfile2.Tag.Pictures.Length >= 1 Then
                             Dim bin2 As Byte() = tfile2.Tag.Pictures(0).Data.Data
-                            Dim oldImage As System.Drawing.Image = Label1.Image
-                            Using ms As New MemoryStream(bin2), fullImage As System.Drawing.Image = System.Drawing.Image.FromStream(ms)
-                                Label1.Image = fullImage.GetThumbnailImage(120, 120, Nothing, New IntPtr())
-                            End Using
-                            If oldImage IsNot Nothing Then oldImage.Dispose()
+                            ShowCoverArt(Label1, bin2)
                         Else
                             Dim bm As New Bitmap(My.Resources.smixer_win2, New Size(110, 70))
                             Label1.Image = bm
@@ -294,6 +282,18 @@ Partial Public Class MusicPlayer
             MessageBox.Show(ex.Message)
         End Try
 
+    End Sub
+
+    ''' <summary>
+    ''' Shows embedded cover art on a deck label as a 120x120 thumbnail, whatever its aspect ratio.
+    ''' The decoded full-size image and the label's previous image are disposed.
+    ''' </summary>
+    Private Sub ShowCoverArt(deckLabel As System.Windows.Forms.Label, pictureData As Byte())
+        Dim oldImage As System.Drawing.Image = deckLabel.Image
+        Using ms As New MemoryStream(pictureData), fullImage As System.Drawing.Image = System.Drawing.Image.FromStream(ms)
+            deckLabel.Image = fullImage.GetThumbnailImage(120, 120, Nothing, IntPtr.Zero)
+        End Using
+        If oldImage IsNot Nothing Then oldImage.Dispose()
     End Sub
 
 End Class

@@ -67,11 +67,7 @@ Partial Public Class MusicPlayer
                 Dim tagA As TagLib.File = TagLib.File.Create(StorB, ReadStyle.Average)
                 If tagA.Tag.Pictures.Length >= 1 Then
                     Dim pictureDataA As Byte() = tagA.Tag.Pictures(0).Data.Data
-                    Dim oldImage As Drawing.Image = Label2.Image
-                    Using ms As New System.IO.MemoryStream(pictureDataA), fullImage As Drawing.Image = Drawing.Image.FromStream(ms)
-                        Label2.Image = fullImage.GetThumbnailImage(120, 120, Nothing, Nothing)
-                    End Using
-                    If oldImage IsNot Nothing Then oldImage.Dispose()
+                    ShowCoverArt(Label2, pictureDataA)
                 Else
                     Dim bmp4 As New Bitmap(My.Resources.smixer_win2, New Size(110, 70))
                     Label2.Image = bmp4
@@ -156,11 +152,7 @@ Partial Public Class MusicPlayer
                 Dim tagA As TagLib.File = TagLib.File.Create(StorA, ReadStyle.Average)
                 If tagA.Tag.Pictures.Length >= 1 Then
                     Dim pictureDataA As Byte() = tagA.Tag.Pictures(0).Data.Data
-                    Dim oldImage As Drawing.Image = Label1.Image
-                    Using ms As New System.IO.MemoryStream(pictureDataA), fullImage As Drawing.Image = Drawing.Image.FromStream(ms)
-                        Label1.Image = fullImage.GetThumbnailImage(120, 120, Nothing, Nothing)
-                    End Using
-                    If oldImage IsNot Nothing Then oldImage.Dispose()
+                    ShowCoverArt(Label1, pictureDataA)
                 Else
                     Dim bmp4 As New Bitmap(My.Resources.smixer_win2, New Size(110, 70))
                     Label1.Image = bmp4
@@ -284,11 +276,7 @@ Partial Public Class MusicPlayer
                 Dim tagA As TagLib.File = TagLib.File.Create(StorB, ReadStyle.Average)
                 If tagA.Tag.Pictures.Length >= 1 Then
                     Dim pictureDataA As Byte() = tagA.Tag.Pictures(0).Data.Data
-                    Dim oldImage As Drawing.Image = Label2.Image
-                    Using ms As New System.IO.MemoryStream(pictureDataA), fullImage As Drawing.Image = Drawing.Image.FromStream(ms)
-                        Label2.Image = fullImage.GetThumbnailImage(120, 120, Nothing, Nothing)
-                    End Using
-                    If oldImage IsNot Nothing Then oldImage.Dispose()
+                    ShowCoverArt(Label2, pictureDataA)
                 Else
                     Dim bmp4 As New Bitmap(My.Resources.smixer_win2, New Size(110, 70))
                     Label2.Image = bmp4
