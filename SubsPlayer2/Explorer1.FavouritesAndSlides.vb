@@ -7,7 +7,7 @@ Partial Public Class Explorer1
 
     Private Sub NoProsthToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles NoProsthToolStripMenuItem.Click
         ' Only child nodes (with a parent) can be removed from the favourites.
-        If TreeView.Nodes.Count > 0 And TreeView.SelectedNode.Parent IsNot Nothing AndAlso My.Settings.FavorT.Contains(TreeView.SelectedNode.Text & ChrW(160)) Then
+        If TreeView.Nodes.Count > 0 And TreeView.SelectedNode?.Parent IsNot Nothing AndAlso My.Settings.FavorT.Contains(TreeView.SelectedNode.Text & ChrW(160)) Then
             Dim Fsl As Integer = InStrRev(My.Settings.FavorT, TreeView.SelectedNode.Text & ChrW(160))
             ' Each favourite is stored as one prefix character, the name, and ChrW(160). Matching
             ' the name with its ChrW(160) and taking the character before removes the whole entry.

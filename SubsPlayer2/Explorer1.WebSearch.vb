@@ -512,7 +512,7 @@ Partial Public Class Explorer1
     ''' digit.
     ''' </summary>
     Private Sub ProsthToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles ProsthToolStripMenuItem.Click
-        If TreeView.Nodes.Count > 0 And TreeView.SelectedNode.Parent IsNot Nothing Then
+        If TreeView.Nodes.Count > 0 And TreeView.SelectedNode?.Parent IsNot Nothing Then
             ' The fourth character of the parent name, minus one, is the stored prefix. A parent
             ' named "Key3" gives 2. CInt throws if that character is not a digit.
             Dim malex = CInt(Mid(TreeView.SelectedNode.Parent.Name, 4, 1)) - 1

@@ -189,7 +189,7 @@ Partial Public Class Form1
                 ' means "keep playing". The default margin is 500 ms before TotalMillSec.
                 If Application.OpenForms().OfType(Of FormList).Any Then
                     If FormList.ListView1.Items.Count > 1 Then
-                        If FormList.ListView1.SelectedItems(0).Index <> -1 Then
+                        If FormList.ListView1.SelectedItems.Count > 0 Then
                             ' On a non-DirectSound output with CList on, LstLoop off and a next
                             ' item in the list, the hand-off starts LstCross seconds earlier. For
                             ' example, TotalMillSec 200000 and LstCross 5 keep the track playing

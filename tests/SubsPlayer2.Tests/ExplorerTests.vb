@@ -247,6 +247,11 @@ Public Class ExplorerTests
         Dim x = OpenExplorer()
         Dim favs = Global.Subs_Player_2.My.MySettings.Default
         favs.FavorT = "5Test" & NBSP & "5Test TV" & NBSP
+        ' With no node chosen, adding and removal leave the favourites as they are.
+        x.TreeView.SelectedNode = Nothing
+        x.ProsthToolStripMenuItem.PerformClick()
+        x.NoProsthToolStripMenuItem.PerformClick()
+        Assert.Equal("5Test" & NBSP & "5Test TV" & NBSP, favs.FavorT)
         x.TreeView.SelectedNode = x.TreeView.Nodes("Key6")
         Choose(x.ListView, "Test")
         x.ToolStripMenuItem2.PerformClick()

@@ -240,6 +240,18 @@ Public Class Form1PlayTests
         Sets.Default.LstLoop = True
         Assert.True(PumpUntil(Function() f.TextBox5.Text = b AndAlso f.VlcControl1.IsPlaying AndAlso f.VlcControl1.Time < 1000, 8), $"loop {f.TextBox5.Text}|{f.VlcControl1.Time}|{f.VlcControl1.State}|{f.Label3.Text}|{f.Timer2.Enabled}")
         Sets.Default.LstLoop = False
+        ' Music from the list through the equalizer, with nothing selected in it, plays on.
+        Sets.Default.EqOn = True
+        list.Items.Clear()
+        f.TextBox4.Text = Media("listA.mp3", "-f lavfi -i sine=frequency=330:duration=8")
+        f.Button5.PerformClick()
+        f.TextBox4.Text = Media("listB.mp3", "-f lavfi -i sine=frequency=550:duration=8")
+        f.Button5.PerformClick()
+        Assert.True(PumpUntil(Function() _soundOut IsNot Nothing AndAlso _soundOut.PlaybackState = CSCore.SoundOut.PlaybackState.Playing), String.Join("|", Messages))
+        Dim song = _soundOut
+        list.SelectedItems.Clear()
+        Pump(1500)
+        Assert.Same(song, _soundOut)
         Sets.Default.CList = False
         f.ListToolStripMenuItem.PerformClick()
         f.Button3.PerformClick()
